@@ -1,0 +1,59 @@
+Imports System.ComponentModel
+Imports System.Collections.ObjectModel
+Imports System.Collections.Specialized
+Public Class LabelGrid
+
+    Public Sub New()
+        InitializeComponent()
+        'control stytle
+        SetStyle(ControlStyles.OptimizedDoubleBuffer Or ControlStyles.ResizeRedraw Or ControlStyles.SupportsTransparentBackColor, True)
+        ' UpdateStyles applies the styles set just above to the control.
+        UpdateStyles()
+
+        _items = New ObservableCollection(Of Item)()
+        ' Items added to or removed from this collection raise Items_CollectionChanged.
+        AddHandler _items.CollectionChanged, AddressOf Items_CollectionChanged
+    End Sub
+
+    Public Class Item
+        ''' <summary>
+        ''' Each Item gets its own pair of LinkLabels from these initializers, so the constructors
+        ''' can set Text at once. Child stays blank when only parentText is given.
+        ''' </summary>
+        Public Property Parent As New LinkLabel
+        Public Property Child As New LinkLabel
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(parentText As String)
+            Parent.Text = parentText
+        End Sub
+
+        Public Sub New(parentText As String, childText As String)
+            Parent.Text = parentText
+            Child.Text = childText
+        End Sub
+
+    End Class
+
+    Private _items As ObservableCollection(Of Item)
+
+    <Category(""), Description(""), Browsable(True)>
+    Public Property Items As ObservableCollection(Of Item)
+        Get
+            Return _items
+        End Get
+        Set(value As ObservableCollection(Of Item))
+            _items = value
+        End Set
+    End Property
+
+    Private Sub Items_CollectionChanged(sender As Object, e As NotifyCollectionChangedEventArgs)
+        Select Case e.Action
+            Case NotifyCollectionChangedAction.Add
+
+        End Select
+    End Sub
+
+End Class
