@@ -255,8 +255,8 @@ Public Class Browsers
 #Region " Detect_Browsers "
 
     ''' <summary>
-    ''' Checks run in a fixed order (Internet Explorer, Firefox, Opera, Chrome), which sets the
-    ''' order of the list. A value of 0 searches nothing.
+    ''' Checks run in a fixed order (Internet Explorer, Firefox, Opera, Chrome, Microsoft Edge),
+    ''' which sets the order of the list. A value of 0 searches nothing.
     ''' </summary>
     Private Sub DetectBrowsers(searchFor As BrowserIds)
         If searchFor <> BrowserIds.None Then
@@ -264,13 +264,14 @@ Public Class Browsers
             If (searchFor And BrowserIds.Firefox) = BrowserIds.Firefox Then Call DetectBrowser_Firefox()
             If (searchFor And BrowserIds.Opera) = BrowserIds.Opera Then Call DetectBrowser_Opera()
             If (searchFor And BrowserIds.Chrome) = BrowserIds.Chrome Then Call DetectBrowser_Chrome()
+            If (searchFor And BrowserIds.MicrosoftEdge) = BrowserIds.MicrosoftEdge Then Call DetectBrowser_MicrosoftEdge()
         End If
     End Sub
 
     Private Sub DetectBrowser_InternetExplorer()
         ' Tries the fixed 32-bit Program Files location first, then the App Paths
         ' registration. No version is recorded.
-        Dim exe As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFilesX86), "Internet Explorer\iexplore.exe")
+        Dim exe As String = Global.System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFilesX86), "Internet Explorer\iexplore.exe")
 
         Dim GotExe As Boolean = (exe.IsNotEmpty AndAlso IO.File.Exists(exe))
         If GotExe = False Then
@@ -294,7 +295,7 @@ Public Class Browsers
 
         Dim GotExe As Boolean = (exe.IsNotEmpty AndAlso IO.File.Exists(exe))
         If GotExe = False Then
-            exe = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFilesX86), "Mozilla Firefox\firefox.exe")
+            exe = Global.System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFilesX86), "Mozilla Firefox\firefox.exe")
             GotExe = (exe.IsNotEmpty AndAlso IO.File.Exists(exe))
         End If
         If GotExe = False Then
@@ -324,7 +325,7 @@ Public Class Browsers
 
         Dim GotExe As Boolean = (exe.IsNotEmpty AndAlso IO.File.Exists(exe))
         If GotExe = False Then
-            exe = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFilesX86), "Opera\opera.exe")
+            exe = Global.System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFilesX86), "Opera\opera.exe")
             GotExe = (exe.IsNotEmpty AndAlso IO.File.Exists(exe))
         End If
         If GotExe = False Then
@@ -343,7 +344,7 @@ Public Class Browsers
         ' file name is added.
         exe = Me.GetKeyValue(Registry.CurrentUser, "Software\Microsoft\Windows\CurrentVersion\Uninstall\Google Chrome", "InstallLocation")
         If exe IsNot Nothing AndAlso exe.Length > 0 Then
-            exe = Path.Combine(exe, "chrome.exe")
+            exe = Global.System.IO.Path.Combine(exe, "chrome.exe")
 
             Dim s As String = Me.GetKeyValue(Registry.CurrentUser, "Software\Microsoft\Windows\CurrentVersion\Uninstall\Google Chrome", "Version")
             If s.IsNotEmpty Then
@@ -363,9 +364,9 @@ Public Class Browsers
 
     Private Sub DetectBrowser_MicrosoftEdge()
         ' Only the first folder matching "Spartan_*" under Windows\SystemApps is checked.
-        Dim l As List(Of String) = IO.Directory.GetDirectories(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Windows), "SystemApps"), True, "Spartan_*", SearchOption.TopDirectoryOnly)
-        If l.Count = 0 Then Exit Sub
-        Dim exe As String = Path.Combine(l(0), "spartan_edge.exe")
+        Dim l As List(Of String) = IO.Directory.GetDirectories(Global.System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Windows), "SystemApps"), True, "Spartan_*", SearchOption.TopDirectoryOnly)
+        If l Is Nothing OrElse l.Count = 0 Then Exit Sub
+        Dim exe As String = Global.System.IO.Path.Combine(l(0), "spartan_edge.exe")
         If IO.File.Exists(exe) = True Then
             _list.Add(New Browser(BrowserIds.MicrosoftEdge, Nothing, exe))
         End If

@@ -15,7 +15,7 @@ Public NotInheritable Class Directory
             Throw New ArgumentException("Path is null (Nothing in Visual Basic) or empty.", "path")
         End If
         Try
-            Return System.IO.Directory.Exists(path)
+            Return Global.System.IO.Directory.Exists(path)
         Catch ex As Exception
             Return False
         End Try
@@ -31,12 +31,12 @@ Public NotInheritable Class Directory
         End If
 
         Try
-            Dim info As New System.IO.FileInfo(path)
+            Dim info As New Global.System.IO.FileInfo(path)
             Return (info.Attributes And FileAttributes.Directory) <> 0
         Catch ex As Exception
             ' Any failure is rethrown as IOException, with the original kept as the inner
             ' exception.
-            Throw New System.IO.IOException(ex.Message, ex)
+            Throw New Global.System.IO.IOException(ex.Message, ex)
         End Try
     End Function
 
@@ -59,18 +59,18 @@ Public NotInheritable Class Directory
         ' as "does not exist".
         If Directory.Exists(path) = False Then Return False
 
-        Dim testFile As String = IO.Path.Combine(path, "writable.test")
+        Dim testFile As String = Global.System.IO.Path.Combine(path, "writable.test")
         ' Any leftover test file is removed first, so CreateText starts from a fresh file. Any
         ' failure to create, write or delete the file counts as not writable.
         File.General.Delete(testFile)
         Try
-            Dim writer As IO.TextWriter = IO.File.CreateText(testFile)
+            Dim writer As Global.System.IO.TextWriter = Global.System.IO.File.CreateText(testFile)
             writer.WriteLine("This is a test by " & applicationName & " to see if this path is writable.")
             writer.WriteLine("This file should ordinarily be deleted by the program, but for some reason")
             writer.WriteLine("it wasn't, so feel free to delete it.")
             writer.Flush()
             writer.Close()
-            System.Windows.Forms.Application.DoEvents()
+            Global.System.Windows.Forms.Application.DoEvents()
             File.General.Delete(testFile)
         Catch exc As Exception
             Return False
@@ -94,7 +94,7 @@ Public NotInheritable Class Directory
 
         Dim files() As String
         Try
-            files = System.IO.Directory.GetFiles(path)
+            files = Global.System.IO.Directory.GetFiles(path)
             ' Files are checked first so the subfolder listing is skipped as soon as one file is
             ' found.
             If (files.Length > 0) Then Return False
@@ -104,7 +104,7 @@ Public NotInheritable Class Directory
         End Try
 
         Try
-            Dim dirs() As String = System.IO.Directory.GetDirectories(path)
+            Dim dirs() As String = Global.System.IO.Directory.GetDirectories(path)
             Return dirs.Length = 0
         Catch exc As Exception
             'there could be other issues with the directory not freely accessale
@@ -158,8 +158,8 @@ Public NotInheritable Class Directory
         Try
             ' Directory.Move only works within one volume. Roots are compared case-insensitively,
             ' and a move across volumes becomes a copy followed by a delete.
-            If IO.Path.GetPathRoot(sourcePath.ToLower) = IO.Path.GetPathRoot(destinationPath.ToLower) Then
-                System.IO.Directory.Move(sourcePath, destinationPath)
+            If Global.System.IO.Path.GetPathRoot(sourcePath.ToLower) = Global.System.IO.Path.GetPathRoot(destinationPath.ToLower) Then
+                Global.System.IO.Directory.Move(sourcePath, destinationPath)
             Else
                 My.Computer.FileSystem.CopyDirectory(sourcePath, destinationPath)
                 ' This is this class's Delete, which returns False instead of throwing. It runs
@@ -188,7 +188,7 @@ Public NotInheritable Class Directory
 
         Try
             ' CreateDirectory also creates every missing parent folder.
-            System.IO.Directory.CreateDirectory(path)
+            Global.System.IO.Directory.CreateDirectory(path)
             Return True
         Catch exc As Exception
             Return False
@@ -208,18 +208,18 @@ Public NotInheritable Class Directory
 
         ' Both listings are taken outside the Try, so an unreadable folder throws to the caller
         ' instead of being consumed.
-        Dim directories() As String = System.IO.Directory.GetDirectories(path)
-        Dim files() As String = System.IO.Directory.GetFiles(path)
+        Dim directories() As String = Global.System.IO.Directory.GetDirectories(path)
+        Dim files() As String = Global.System.IO.Directory.GetFiles(path)
 
         ' One Try covers both loops, so the first entry that fails ends the pass silently and
         ' leaves later entries in place.
         Try
             For Each dir As String In directories
-                Dim info As New System.IO.DirectoryInfo(dir)
-                If (info.Attributes And IO.FileAttributes.ReadOnly) = IO.FileAttributes.ReadOnly Then
+                Dim info As New Global.System.IO.DirectoryInfo(dir)
+                If (info.Attributes And Global.System.IO.FileAttributes.ReadOnly) = Global.System.IO.FileAttributes.ReadOnly Then
                     ' Assigning Normal replaces every attribute, so hidden, system and archive
                     ' flags are cleared along with read-only.
-                    info.Attributes = IO.FileAttributes.Normal
+                    info.Attributes = Global.System.IO.FileAttributes.Normal
                 End If
                 info = Nothing
                 ' This calls this class's Delete, which calls back into this method. Read-only
@@ -228,9 +228,9 @@ Public NotInheritable Class Directory
                 Directory.Delete(dir)
             Next
             For Each fileName As String In files
-                Dim info As New System.IO.FileInfo(fileName)
-                If (info.Attributes And IO.FileAttributes.ReadOnly) = IO.FileAttributes.ReadOnly Then
-                    info.Attributes = IO.FileAttributes.Normal
+                Dim info As New Global.System.IO.FileInfo(fileName)
+                If (info.Attributes And Global.System.IO.FileAttributes.ReadOnly) = Global.System.IO.FileAttributes.ReadOnly Then
+                    info.Attributes = Global.System.IO.FileAttributes.Normal
                 End If
                 info = Nothing
                 File.General.Delete(fileName)
@@ -255,7 +255,7 @@ Public NotInheritable Class Directory
                 ' Contents are cleared first so read-only entries have their flag removed, then
                 ' the recursive delete takes what remains. A missing path counts as success.
                 DeleteAllFilesInDirectory(path)
-                System.IO.Directory.Delete(path, True)
+                Global.System.IO.Directory.Delete(path, True)
             End If
             Return True
         Catch exc As Exception
@@ -367,7 +367,7 @@ Public NotInheritable Class Directory
 
         Dim fileEntries() As String
         Try
-            fileEntries = System.IO.Directory.GetFiles(path, searchPattern)
+            fileEntries = Global.System.IO.Directory.GetFiles(path, searchPattern)
         Catch exc As Exception
             Return entries
         End Try
@@ -382,7 +382,7 @@ Public NotInheritable Class Directory
         Dim subDirectoryStr As String
         ' This listing is outside a Try, so an error here propagates, while an unreadable file
         ' listing above only skips that folder.
-        Dim subDirectories As String() = System.IO.Directory.GetDirectories(path)
+        Dim subDirectories As String() = Global.System.IO.Directory.GetDirectories(path)
         For Each subDirectoryStr In subDirectories
             ' The callback fires before descending, so listeners see each folder before its files
             ' are added. The files of a folder always precede the files of its subfolders.
@@ -418,7 +418,7 @@ Public NotInheritable Class Directory
 
         Dim directoryEntries() As String
         Try
-            directoryEntries = System.IO.Directory.GetDirectories(path)
+            directoryEntries = Global.System.IO.Directory.GetDirectories(path)
         Catch exc As Exception
             Return entries
         End Try
@@ -457,7 +457,7 @@ Public NotInheritable Class Directory
     ''' *.jpg;*.jpg?;*.jpeg</remarks>
     Public Overloads Shared Function GetFiles(ByVal path As String, _
                                 Optional ByVal searchPattern As String = "*.*", _
-                                Optional ByVal searchOption As SearchOption = System.IO.SearchOption.AllDirectories, _
+                                Optional ByVal searchOption As SearchOption = Global.System.IO.SearchOption.AllDirectories, _
                                 Optional ByVal ignorePattern As String = Nothing, _
                                 Optional ByVal returnFullPath As Boolean = True _
                                 ) As List(Of String)
@@ -485,7 +485,7 @@ Public NotInheritable Class Directory
         ' Each ';' part is searched on its own, so a file matching two parts is listed twice. For
         ' example, "*.avi;*.mp4" runs two searches.
         For i = 0 To searchPatternArray.Length - 1
-            fileNames = System.IO.Directory.GetFiles(path, searchPatternArray(i), searchOption)
+            fileNames = Global.System.IO.Directory.GetFiles(path, searchPatternArray(i), searchOption)
             For x = 0 To fileNames.Length - 1
                 ' System.IO.Directory.GetFiles also returns longer extensions for a three-letter
                 ' pattern (*.jpg finds *.jpeg), so the Like test on the bare file name keeps only
@@ -493,12 +493,12 @@ Public NotInheritable Class Directory
                 ' the full path, so a dot in a folder name also passes, and ignorePattern must be
                 ' written to match a whole path.
                 If (fileNames(x).LastIndexOf(".", StringComparison.CurrentCultureIgnoreCase) > 0) AndAlso _
-                    IO.Path.GetFileName(fileNames(x)) Like searchPatternArray(i) AndAlso _
+                    Global.System.IO.Path.GetFileName(fileNames(x)) Like searchPatternArray(i) AndAlso _
                     fileNames(x) Like ignorePattern = False Then
                     If returnFullPath Then
                         files.Add(fileNames(x))
                     Else
-                        files.Add(IO.Path.GetFileName(fileNames(x)))
+                        files.Add(Global.System.IO.Path.GetFileName(fileNames(x)))
                     End If
                 End If
             Next
@@ -512,7 +512,7 @@ Public NotInheritable Class Directory
     ''' Validation repeats GetFiles' own checks so a missing path returns Nothing before any sorting
     ''' work is done.
     ''' </summary>
-    Public Shared Function GetFilesSortedByDate(ByVal path As String, ByVal searchPattern As String, Optional ByVal searchOption As SearchOption = System.IO.SearchOption.AllDirectories, Optional ByVal ignorePattern As String = Nothing, Optional ByVal returnFullPath As Boolean = False) As List(Of String)
+    Public Shared Function GetFilesSortedByDate(ByVal path As String, ByVal searchPattern As String, Optional ByVal searchOption As SearchOption = Global.System.IO.SearchOption.AllDirectories, Optional ByVal ignorePattern As String = Nothing, Optional ByVal returnFullPath As Boolean = False) As List(Of String)
 
         If path Is Nothing OrElse path.Length = 0 Then
             Throw New ArgumentException("Path is null (Nothing in Visual Basic) or empty.", "path")
@@ -528,11 +528,12 @@ Public NotInheritable Class Directory
         Dim dictionaryList As New List(Of GetFilesSortedByDateContainer)
         Dim sortedList As New List(Of String)
 
-        files = GetFiles(path, searchPattern, searchOption, ignorePattern, returnFullPath)
+        files = GetFiles(path, searchPattern, searchOption, ignorePattern, True)
 
         ' GetFiles returns Nothing only for a missing path, which was already rejected above.
         For i As Integer = 0 To files.Count - 1
-            dictionaryList.Add(New GetFilesSortedByDateContainer(files(i), New FileInfo(files(i)).CreationTime))
+            dictionaryList.Add(New GetFilesSortedByDateContainer(If(returnFullPath, files(i), Global.System.IO.Path.GetFileName(files(i))), New FileInfo(files(i)).CreationTime))
+
         Next
 
         ' List.Sort is not stable, so files with equal creation times may come back in any order.
@@ -624,7 +625,7 @@ Public NotInheritable Class Directory
 
         Try
             ' The search pattern is applied to folder names, not file names.
-            directories = System.IO.Directory.GetDirectories(path, searchPattern, searchOption)
+            directories = Global.System.IO.Directory.GetDirectories(path, searchPattern, searchOption)
         Catch exc As Exception
             Return Nothing
         End Try
@@ -649,14 +650,14 @@ Public NotInheritable Class Directory
             Throw New ArgumentException("Path is null (Nothing in Visual Basic) or empty.", "path")
         End If
 
-        Dim files() As String = System.IO.Directory.GetFiles(path)
+        Dim files() As String = Global.System.IO.Directory.GetFiles(path)
         If files Is Nothing Then Return
         If files.Length = 0 Then Return
 
         Try
             Dim i As Integer
             For i = 0 To files.Length - 1
-                Dim info As New System.IO.FileInfo(files(i))
+                Dim info As New Global.System.IO.FileInfo(files(i))
                 ' Assigning Normal also clears hidden, system and archive flags. Only files
                 ' directly in path are touched, not subfolders.
                 If info.IsReadOnly = True Then info.Attributes = FileAttributes.Normal

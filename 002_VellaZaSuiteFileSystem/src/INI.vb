@@ -120,7 +120,7 @@ Public Class INI
 		Catch
 		End Try
 
-		Return Convert.FromBase64String(defaultValue)
+		Return New Byte() {defaultValue}
 	End Function
 
 	''' <summary>
@@ -226,12 +226,15 @@ Public Class INI
 #End Region
 	'---------------------------------------------------------------------------------------------------'
 
-	Private Shared _Filename As String
 	''' <summary>
 	''' Size limit in characters, shared by single-value reads and the section name list.
 	''' </summary>
 	Private Shared MAX_ENTRY As Integer = 32765
-	Public Shared FileName As String = ""
+	''' <summary>
+	''' The file that a fileName of "?" stands for. The methods read it through the property's
+	''' backing field, _FileName.
+	''' </summary>
+	Public Shared Property FileName As String = ""
 
 	Public Shared Function GetSectionNames(Optional fileName As String = "?") As List(Of String)
 		If fileName = "?" Then fileName = _Filename

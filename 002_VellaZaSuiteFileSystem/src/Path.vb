@@ -14,11 +14,11 @@ Public Class Path
 	Public Shared Function AppendBackslash(ByVal path As String) As String
 		If (path Is Nothing) OrElse (path.Length = 0) Then Throw New ArgumentException("Path is null (Nothing in Visual Basic) or empty.", "path")
 
-		If (Not (path.EndsWith(IO.Path.DirectorySeparatorChar))) Then path += IO.Path.DirectorySeparatorChar
+		If (Not (path.EndsWith(Global.System.IO.Path.DirectorySeparatorChar))) Then path += Global.System.IO.Path.DirectorySeparatorChar
 
 		' This collapses every doubled separator in the string, not only the one just added,
 		' so "\\server\share" becomes "\server\share\".
-		Return path.Replace(IO.Path.DirectorySeparatorChar & IO.Path.DirectorySeparatorChar, IO.Path.DirectorySeparatorChar)
+		Return path.Replace(Global.System.IO.Path.DirectorySeparatorChar & Global.System.IO.Path.DirectorySeparatorChar, Global.System.IO.Path.DirectorySeparatorChar)
 	End Function
 
 	''' <summary>
@@ -60,9 +60,9 @@ Public Class Path
 
 		' IO.Path.Combine drops everything before a rooted part, so a rooted path2 or path3
 		' replaces whatever came before it.
-		Dim result As String = IO.Path.Combine(path1, path2)
+		Dim result As String = Global.System.IO.Path.Combine(path1, path2)
 
-		result = IO.Path.Combine(result, path3)
+		result = Global.System.IO.Path.Combine(result, path3)
 
 		Return result
 	End Function
@@ -126,12 +126,12 @@ Public Class Path
 		Dim result As String = ""
 
 		path = AppendBackslash(path)
-		path_array = path.Split(IO.Path.DirectorySeparatorChar)
-		If (path.StartsWith(IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase)) Then result = IO.Path.DirectorySeparatorChar
+		path_array = path.Split(Global.System.IO.Path.DirectorySeparatorChar)
+		If (path.StartsWith(Global.System.IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase)) Then result = Global.System.IO.Path.DirectorySeparatorChar
 		' Example: "C:\Audio\Catwalk\Music" becomes "C:\Audio\Catwalk\Music\", which splits
 		' into 5 parts ending in an empty one, and the first 3 are joined back. A root such as
 		' "C:\" leaves nothing to join, so AppendBackslash throws ArgumentException.
-		result += AppendBackslash(String.Join(IO.Path.DirectorySeparatorChar, path_array, 0, path_array.Length - 2))
+		result += AppendBackslash(String.Join(Global.System.IO.Path.DirectorySeparatorChar, path_array, 0, path_array.Length - 2))
 
 		Return result
 	End Function
@@ -147,17 +147,17 @@ Public Class Path
 		If (path Is Nothing) OrElse (path.Length = 0) Then Throw New ArgumentNullException("path", "Path is null (Nothing in Visual Basic) or empty.")
 		If (baseName Is Nothing) OrElse (baseName.Length = 0) Then Throw New ArgumentNullException("baseName", "BaseName is null (Nothing in Visual Basic) or empty.")
 
-		Dim result As String = IO.Path.Combine(path, baseName)
+		Dim result As String = Global.System.IO.Path.Combine(path, baseName)
 		Dim num As Integer = 1
 
 		' A "?" in baseName marks where the counter goes. It is stripped for the first check,
 		' and numbering then starts at 1, so "Take?" tries "Take", then "Take1", "Take2".
 		If (Not (Directory.Exists(result.Replace("?", "")))) Then Return GetLastPath(result.Replace("?", "")) 'Should be the base name, not the entire path.
 
-		result = IO.Path.Combine(path, baseName).Replace("?", num.ToString)
+		result = Global.System.IO.Path.Combine(path, baseName).Replace("?", num.ToString)
 		While (Directory.Exists(result))
 			num += 1
-			result = IO.Path.Combine(path, baseName).Replace("?", num.ToString)
+			result = Global.System.IO.Path.Combine(path, baseName).Replace("?", num.ToString)
 		End While
 
 		Return GetLastPath(result) 'Should be the base name, not the entire path.

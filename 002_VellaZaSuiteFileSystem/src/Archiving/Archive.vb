@@ -285,8 +285,8 @@ Namespace Archiving
             startInfo.RedirectStandardError = True
 
             p = Process.Start(startInfo)
-            Dim output As System.IO.StreamReader = p.StandardOutput
-            Dim errorOutput As System.IO.StreamReader = p.StandardError
+            Dim output As Global.System.IO.StreamReader = p.StandardOutput
+            Dim errorOutput As Global.System.IO.StreamReader = p.StandardError
             ' ReadToEnd returns only once the tool closes its standard output, so the process has
             ' usually finished by the wait below.
             _outputStandard = output.ReadToEnd
@@ -321,8 +321,8 @@ Namespace Archiving
             startInfo.RedirectStandardError = True
             startInfo.RedirectStandardOutput = True
             p = Process.Start(startInfo)
-            Dim output As System.IO.StreamReader = p.StandardOutput
-            Dim errorOutput As System.IO.StreamReader = p.StandardError
+            Dim output As Global.System.IO.StreamReader = p.StandardOutput
+            Dim errorOutput As Global.System.IO.StreamReader = p.StandardError
             _outputStandard = output.ReadToEnd
             If p IsNot Nothing AndAlso Not p.HasExited Then
                 p.WaitForExit()

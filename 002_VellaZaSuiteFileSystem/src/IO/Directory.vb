@@ -58,10 +58,10 @@ Partial Public NotInheritable Class Directory
         If handle.IsInvalid Then Continue Do
 
         ' Check for dots in the directory name, they refer to the current and parent directory respectively.
-        If searchOptions.SearchOption = System.IO.SearchOption.AllDirectories AndAlso lpFindFileData.cFileName <> "." AndAlso lpFindFileData.cFileName <> ".." AndAlso (lpFindFileData.dwFileAttributes And CType(FileAttributes.Directory, UInteger)) = CType(FileAttributes.Directory, UInteger) AndAlso Not searchOptions.IsSystemDirectory(lpFindFileData.cFileName) Then
+        If searchOptions.SearchOption = Global.System.IO.SearchOption.AllDirectories AndAlso lpFindFileData.cFileName <> "." AndAlso lpFindFileData.cFileName <> ".." AndAlso (lpFindFileData.dwFileAttributes And CType(FileAttributes.Directory, UInteger)) = CType(FileAttributes.Directory, UInteger) AndAlso Not searchOptions.IsSystemDirectory(lpFindFileData.cFileName) Then
 
           ' We've found a directory. Push it so that it is searched later.
-          Dim foundDirectory = System.IO.Path.Combine(path, lpFindFileData.cFileName)
+          Dim foundDirectory = Global.System.IO.Path.Combine(path, lpFindFileData.cFileName)
           stack.Push(foundDirectory)
 
         End If
@@ -76,13 +76,13 @@ Partial Public NotInheritable Class Directory
           If lpNextFindFileData.cFileName = "." Then Continue Do
           If lpNextFindFileData.cFileName = ".." Then Continue Do
 
-          If searchOptions.SearchOption = System.IO.SearchOption.AllDirectories AndAlso (lpNextFindFileData.dwFileAttributes And CType(FileAttributes.Directory, UInteger)) = CType(FileAttributes.Directory, UInteger) Then
+          If searchOptions.SearchOption = Global.System.IO.SearchOption.AllDirectories AndAlso (lpNextFindFileData.dwFileAttributes And CType(FileAttributes.Directory, UInteger)) = CType(FileAttributes.Directory, UInteger) Then
 
             If searchOptions.IsSystemDirectory(lpNextFindFileData.cFileName) Then Continue Do
 
             If Not searchOptions.IsSystemFile(lpNextFindFileData.cFileName) Then
               ' We've found a sub directory. Push it so that it is searched later.
-              Dim foundSubDirectory = System.IO.Path.Combine(currentPath, lpNextFindFileData.cFileName)
+              Dim foundSubDirectory = Global.System.IO.Path.Combine(currentPath, lpNextFindFileData.cFileName)
               stack.Push(foundSubDirectory)
             End If
 

@@ -13,10 +13,10 @@ Namespace IO
 			' Empty arguments throw instead of returning False.
 			If driveLetter.IsEmpty Then Throw New ArgumentNullException("driveLetter", "Drive is null (Nothing in Visual Basic) or empty.")
 			If fileName.IsEmpty Then Throw New ArgumentNullException("fileName", "fileName is null (Nothing in Visual Basic) or empty.")
-			Dim fileFreeInfo As System.IO.FileInfo = Nothing
+			Dim fileFreeInfo As Global.System.IO.FileInfo = Nothing
 			' A path FileInfo cannot accept yields False rather than an exception.
 			Try
-				fileFreeInfo = New System.IO.FileInfo(fileName)
+				fileFreeInfo = New Global.System.IO.FileInfo(fileName)
 			Catch ex As Exception
 				Return False
 			End Try

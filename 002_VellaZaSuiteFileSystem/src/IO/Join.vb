@@ -228,7 +228,7 @@ Namespace IO
 			outputFileStream.SetLength(totalSize)
 			RaiseEvent JoiningStarted(Me, EventArgs.Empty)
 
-			Dim watch As System.Diagnostics.Stopwatch = New System.Diagnostics.Stopwatch()
+			Dim watch As Global.System.Diagnostics.Stopwatch = New Global.System.Diagnostics.Stopwatch()
 			watch.Start()
 
 			For totalCounter As Integer = 0 To Me.FileParts.Count - 1
@@ -280,7 +280,6 @@ Namespace IO
 			End If
 
 			If outputFileStream IsNot Nothing Then
-				outputFileStream.Flush()
 				outputFileStream.Close()
 			End If
 
@@ -299,7 +298,7 @@ Namespace IO
 
 			Dim pattern As String = Nothing
 			Dim length As Integer = 0
-			Dim fileNameWithoutExtension As String = Path.GetFileNameWithoutExtension(Me.InputFile)
+			Dim fileNameWithoutExtension As String = Global.System.IO.Path.GetFileNameWithoutExtension(Me.InputFile)
 
 			'Find the digit portion.
 			For length = 0 To 100       'Looks for "part1", "part01" or "part001" etc. up to 100 leading 0's.
@@ -320,13 +319,13 @@ Namespace IO
 			' numbers are written with 3 digits.
 			length += 1
 
-			Dim directory As String = Path.GetDirectoryName(Me.InputFile)
-			Dim extension As String = Path.GetExtension(Me.InputFile)
+			Dim directory As String = Global.System.IO.Path.GetDirectoryName(Me.InputFile)
+			Dim extension As String = Global.System.IO.Path.GetExtension(Me.InputFile)
 
 			For i As Integer = 1 To 99999999
 				' With pattern "movie.part?" and width 3, i = 2 gives "movie.part002" plus the
 				' original extension.
-				Dim name As String = Path.Combine(directory, pattern.Replace("?", i.ToString(New String("0"c, length)))) & extension
+				Dim name As String = Global.System.IO.Path.Combine(directory, pattern.Replace("?", i.ToString(New String("0"c, length)))) & extension
 				' The search stops at the first missing number, so parts after a gap are not
 				' joined.
 				If Not File.Exists(name) Then Exit For
@@ -367,7 +366,7 @@ Namespace IO
 			r.Close()
 			fs.Close()
 
-			txt = System.Text.Encoding.ASCII.GetString(bin, 0, 3)
+			txt = Global.System.Text.Encoding.ASCII.GetString(bin, 0, 3)
 
 			'check begin of file and compare it to the known RAR archive signature
 			If txt.ToLower = "rar" Then
@@ -391,7 +390,7 @@ Namespace IO
 			fs.Close()
 
 			' Only the first two bytes are compared, ignoring case, with "7z".
-			txt = System.Text.Encoding.ASCII.GetString(bin, 0, 2)
+			txt = Global.System.Text.Encoding.ASCII.GetString(bin, 0, 2)
 
 			'check begin of file and compare it to the known 7-Zip archive signature
 			If txt.ToLower = "7z" Then

@@ -18,9 +18,9 @@ Namespace IO
         Public Shared Function AppendBackslash(path As String) As String
             If path.IsEmpty Then Throw New ArgumentNullException("path", "path is null (Nothing in Visual Basic) or empty.")
 
-            If path.EndsWith(System.IO.Path.DirectorySeparatorChar) = False Then path &= System.IO.Path.DirectorySeparatorChar
+            If path.EndsWith(Global.System.IO.Path.DirectorySeparatorChar) = False Then path &= Global.System.IO.Path.DirectorySeparatorChar
             ' Collapses doubled separators in one pass, e.g. "C:\a\\b" becomes "C:\a\b\".
-            Dim o As String = path.Replace(System.IO.Path.DirectorySeparatorChar & System.IO.Path.DirectorySeparatorChar, System.IO.Path.DirectorySeparatorChar)
+            Dim o As String = path.Replace(Global.System.IO.Path.DirectorySeparatorChar & Global.System.IO.Path.DirectorySeparatorChar, Global.System.IO.Path.DirectorySeparatorChar)
 
             Return o
         End Function
@@ -86,12 +86,12 @@ Namespace IO
             ' last two elements drops that element and the final segment. For example, "C:\a\b"
             ' splits to {"C:","a","b",""} and becomes "C:\a\".
             path = AppendBackslash(path)
-            Dim j() As String = path.Split(System.IO.Path.DirectorySeparatorChar)
-            If path.StartsWith(System.IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
-                e = System.IO.Path.DirectorySeparatorChar
+            Dim j() As String = path.Split(Global.System.IO.Path.DirectorySeparatorChar)
+            If path.StartsWith(Global.System.IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
+                e = Global.System.IO.Path.DirectorySeparatorChar
             End If
 
-            e &= AppendBackslash(String.Join(System.IO.Path.DirectorySeparatorChar, j, 0, j.Length - 2))
+            e &= AppendBackslash(String.Join(Global.System.IO.Path.DirectorySeparatorChar, j, 0, j.Length - 2))
 
             Return e
         End Function
@@ -109,16 +109,16 @@ Namespace IO
             If path.IsEmpty Then Throw New ArgumentNullException("path", "path is null (Nothing in Visual Basic) or empty.")
             If baseName.IsEmpty Then Throw New ArgumentNullException("baseName", "BaseName is null (Nothing in Visual Basic) or empty.")
 
-            Dim uniqueName = System.IO.Path.Combine(path, baseName)
+            Dim uniqueName = Global.System.IO.Path.Combine(path, baseName)
             Dim I As Integer = 1
             If Directory.Exists(uniqueName.Replace("?", "")) = False Then
                 Return GetLastPath(uniqueName.Replace("?", ""))
             End If
-            uniqueName = System.IO.Path.Combine(path, baseName).Replace("?", I.ToString)
+            uniqueName = Global.System.IO.Path.Combine(path, baseName).Replace("?", I.ToString)
 
             Do While Directory.Exists(uniqueName)
                 I = I + 1
-                uniqueName = System.IO.Path.Combine(path, baseName).Replace("?", I.ToString)
+                uniqueName = Global.System.IO.Path.Combine(path, baseName).Replace("?", I.ToString)
             Loop
 
             Return GetLastPath(uniqueName)

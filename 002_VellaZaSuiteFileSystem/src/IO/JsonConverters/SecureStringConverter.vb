@@ -17,7 +17,7 @@ Namespace IO.JsonConverters
             Return ObjectType Is GetType(SecureString)
         End Function
 
-        <System.Diagnostics.DebuggerStepThrough()>
+        <Global.System.Diagnostics.DebuggerStepThrough()>
         Public Overrides Function ReadJson(reader As JsonReader, objectType As Type, existingValue As Object, serializer As JsonSerializer) As Object
             ' WriteJson emits an empty string for an empty SecureString, so it reads back as an
             ' empty SecureString.
