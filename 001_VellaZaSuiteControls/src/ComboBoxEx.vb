@@ -4,7 +4,7 @@ Imports System.Drawing.Drawing2D
 Imports System.Windows.Forms.VisualStyles
 Imports System.Xml.Serialization
 Imports VellaZa.Suite.Controls.ExtensionMethodsEmpty.StringEmptyExtensions
-Imports VellaZa.Suite.Controls.Utility.Win32.Structures
+Imports RECT = VellaZa.Suite.Controls.Utility.Win32.Structures.RECT
 
 <System.ComponentModel.DefaultProperty("CueBanner")>
 <System.ComponentModel.DefaultEvent("SelectedItemChanged")>

@@ -5,11 +5,11 @@ Imports VellaZa.Suite.Controls.Utility.Win32.User32
 ''' The command-link style and the native messages below only apply on Vista or later. On older
 ''' Windows the control behaves as a plain Button.
 ''' </summary>
-<System.Drawing.ToolboxBitmap(GetType(Button))>
+<System.Drawing.ToolboxBitmap(GetType(System.Windows.Forms.Button))>
 <System.ComponentModel.DefaultEvent("Click")>
 <System.ComponentModel.DefaultProperty("Text")>
 Public Class CommandLink
-    Inherits Button
+    Inherits System.Windows.Forms.Button
     Private Const BCM_FIRST As UInteger = 5632
     Private Const BCM_SETSHIELD As UInteger = 5644
     Private Const BS_COMMANDLINK As UInteger = 14

@@ -287,7 +287,7 @@ Partial Public Class FlexiPanel
                         ' distance from the right edge when the panel resizes, without another
                         ' layout pass. Tag holds the item so ButtonClicked can map the control
                         ' back to it.
-                        ._button = New Button() With {.Text = currentButton.Text, .Top = 8, .FlatStyle = FlatStyle.System, .Anchor = AnchorStyles.Top Or AnchorStyles.Right, .Tag = currentButton}
+                        ._button = New System.Windows.Forms.Button() With {.Text = currentButton.Text, .Top = 8, .FlatStyle = FlatStyle.System, .Anchor = AnchorStyles.Top Or AnchorStyles.Right, .Tag = currentButton}
                         ' Because the walk runs in reverse, when several items set
                         ' IsAcceptButton, the one nearest the end of the list takes the form's
                         ' AcceptButton and the bold font. accept is local, so this holds only
@@ -891,8 +891,8 @@ Partial Public Class FlexiPanel
     ''' </summary>
     Private Sub ButtonClicked(sender As Object, e As EventArgs)
         For Each itm As ButtonItem In Me._buttons
-            If CType(sender, Button).Tag Is itm Then
-                RaiseEvent ButtonClick(sender, New ButtonClickEventArgs(CType(CType(sender, Button).Tag, ButtonItem)))
+            If CType(sender, System.Windows.Forms.Button).Tag Is itm Then
+                RaiseEvent ButtonClick(sender, New ButtonClickEventArgs(CType(CType(sender, System.Windows.Forms.Button).Tag, ButtonItem)))
             End If
         Next
     End Sub
@@ -1245,12 +1245,12 @@ Partial Public Class FlexiPanel
         ''' during layout, and stays Nothing until then. It exists only at run time and is kept
         ''' out of XML and JSON.
         ''' </summary>
-        Protected Friend _button As Button
+        Protected Friend _button As System.Windows.Forms.Button
 
         <Browsable(False)>
         <XmlIgnore>
         <JsonIgnore>
-        Public ReadOnly Property Button() As Button
+        Public ReadOnly Property Button() As System.Windows.Forms.Button
             Get
                 Return Me._button
             End Get

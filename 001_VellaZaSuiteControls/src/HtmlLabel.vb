@@ -21,7 +21,8 @@ Partial Public Class HtmlLabel
     Private flags As StyleFlags = StyleFlags.Normal
     ''' <summary>
     ''' Holds one font per single style flag, plus fontH1. Only RecreateFonts builds it, and only
-    ''' the Font setter calls that.
+    ''' the constructor and the Font setter call that.
+
     ''' </summary>
     Private fonts As Dictionary(Of StyleFlags, Font)
     Private fontH1 As Font
@@ -30,13 +31,15 @@ Partial Public Class HtmlLabel
 
 #Region "Construction"
     Public Sub New()
+        ' Sets the backing field directly, so the setter's dispose, base assignment and redraw do
+        ' not run here. It comes first, as InitializeComponent's AutoScaleMode reads the font.
+        Me._font = New Font("Tahoma", 8.25!, FontStyle.Regular)
+        Me.RecreateFonts()
         Me.InitializeComponent()
         ' SupportsTransparentBackColor lets BackColor be Transparent, which switches OnPaint to
         ' drawing the text straight onto the paint surface.
         Me.SetStyle(ControlStyles.UserPaint Or ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.SupportsTransparentBackColor, True)
-        ' Sets the backing field directly, so the setter's dispose, base assignment and font table
-        ' build do not run here.
-        Me._font = New Font("Tahoma", 8.25!, FontStyle.Regular)
+
         Me._supportedTags = New List(Of String)
         ' Reported through SupportedTags only; the parser does not read this list.
         Me._supportedTags.AddRange(New String() {"b", "i", "u", "s", "h1", "font color", "font bcolor"})

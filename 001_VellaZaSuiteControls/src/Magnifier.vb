@@ -5,8 +5,8 @@ Imports VellaZa.Suite.Controls.Utility.Win32
 Imports VellaZa.Suite.Controls.Utility.Win32.Constants
 Imports VellaZa.Suite.Controls.Utility.Win32.Structures
 
-<System.ComponentModel.DefaultProperty(NameOf(Magnification))>
-<System.ComponentModel.DefaultEvent(NameOf(MagnificationChanged))>
+<System.ComponentModel.DefaultProperty(NameOf(Magnifier.Magnification))>
+<System.ComponentModel.DefaultEvent(NameOf(Magnifier.MagnificationChanged))>
 <XmlType("Controls.Magnifier")>
 Public Class Magnifier
 	Inherits UserControl
@@ -39,7 +39,7 @@ Public Class Magnifier
 	Private _isInitialized As Boolean
 	Private _magnificationHwnd As IntPtr
 	Private magWindowRect As New RECT()
-	Private mousePoint As New Structures.Point()
+	Private mousePoint As New Structures.POINTS()
 	Private sourceRect As New RECT()
 
 	#End Region
@@ -94,7 +94,7 @@ Public Class Magnifier
 			' SetupMagnifier applies it later. Once the window exists, the event is raised on
 			' every assignment, even when the value is unchanged.
 			If Not _magnificationHwnd.Equals(IntPtr.Zero) Then
-				Dim magnificationTransform = New Structures.Transformation(_magnification)
+				Dim magnificationTransform = New Transformation(_magnification)
 
 				Utility.Win32.Magnification.UnsafeNativeMethods.MagSetWindowTransform(_magnificationHwnd, magnificationTransform)
 
@@ -333,7 +333,7 @@ Public Class Magnifier
 			_excludeForms.Count, _excludeForms.Item(0))
 		End If
 
-		Dim magnificationTransform = New Structures.Transformation(_magnification)
+		Dim magnificationTransform = New Transformation(_magnification)
 
 		Return Utility.Win32.Magnification.UnsafeNativeMethods.MagSetWindowTransform(_magnificationHwnd, magnificationTransform)
 	End Function

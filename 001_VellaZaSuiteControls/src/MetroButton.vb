@@ -2,6 +2,7 @@ Imports System.Windows.Forms
 Imports System.Drawing
 Imports System.ComponentModel
 Imports System.Drawing.Imaging
+Imports VellaZa.Suite.Controls.ExtensionMethodsEmpty
 
 <DefaultProperty("Image")>
 <DefaultEvent("Click")>

@@ -297,7 +297,7 @@ Partial Public Class SimpleLabel
 						.AllowTransparencies = _allowSwatchTransparencies
 					}
 					pickerPopup = New Popup(Me, pickerContainer)
-					pickerPopup.Show(FindForm(), Popup.PopupPosition.BottomLeft, False, Nothing)
+					pickerPopup.Show(FindForm(), Popup.PopupPosition.Bottom, False, Nothing)
 				End If
 			Else
 				If _overrideSwatchClick Then
@@ -448,9 +448,9 @@ Partial Public Class SimpleLabel
 	<EditorBrowsable(EditorBrowsableState.Advanced)>
 	Public Enum BorderStyleFlag
 		''' <summary>
-		''' Each value mirrors Border3DStyle so that Redraw can cast between the two types directly.
+		''' Each value but None mirrors Border3DStyle so that Redraw can cast between the two types directly.
 		''' </summary>
-		None = CInt(Border3DStyle.None)
+		None = 0
 		RaisedOuter = CInt(Border3DStyle.RaisedOuter)
 		SunkenOuter = CInt(Border3DStyle.SunkenOuter)
 		RaisedInner = CInt(Border3DStyle.RaisedInner)

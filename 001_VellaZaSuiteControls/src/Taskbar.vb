@@ -396,7 +396,10 @@ Partial Public Class Taskbar
         ''' <summary>
         ''' The TaskbarList COM object is the one in the shell that handles the taskbar.
         ''' </summary>
-        Friend Class TaskbarList
+        <ComImport>
+        <Guid("56fdf344-fd6d-11d0-958a-006097c9a090")>
+        <ClassInterface(ClassInterfaceType.None)>
+        Friend Class CTaskbarList
         End Class
 
         ''' <summary>

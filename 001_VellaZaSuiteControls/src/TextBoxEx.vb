@@ -20,7 +20,7 @@ Public Class TextBoxEx
 
 #Region "[ Variables and Objects ]"
 
-    Protected Friend ToolTip As ToolTip
+    Protected Friend ToolTip As System.Windows.Forms.ToolTip
 
 #End Region
 
@@ -37,7 +37,7 @@ Public Class TextBoxEx
             End If
         End If
 
-        ToolTip = New ToolTip
+        ToolTip = New System.Windows.Forms.ToolTip
     End Sub
 
 #End Region

@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 
 Namespace Common
-    Public Class TreeView
+    Partial Public Class TreeView
         Private Shared WM_NOTIFY As Integer = &H4E
         Private Const TVM_SORTCHILDREN As Integer = &H1100 + 19
 

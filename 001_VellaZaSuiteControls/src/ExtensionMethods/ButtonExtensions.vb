@@ -46,7 +46,7 @@ Public Module ButtonExtensions
     ''' Parameter 'button' cannot be 'null' or disposed.
     ''' </exception>
     <Runtime.CompilerServices.Extension>
-    Public Sub SetImage(ByVal button As Button, ByVal image As Bitmap)
+    Public Sub SetImage(ByVal button As System.Windows.Forms.Button, ByVal image As Bitmap)
         ' A disposed button is rejected with the same ArgumentNullException as Nothing, before
         ' Handle is read.
         If (button Is Nothing) OrElse button.IsDisposed Then

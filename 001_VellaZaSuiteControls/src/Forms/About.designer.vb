@@ -256,7 +256,7 @@ Partial Class About
     End Sub
     Friend WithEvents graTop As GradientPanel
     Friend WithEvents graBottom As GradientPanel
-    Friend WithEvents cmdClose As Button
+    Friend WithEvents cmdClose As System.Windows.Forms.Button
     Friend WithEvents picBottomLink As PictureBox
     Friend WithEvents lnkBottomLink As LinkLabel
     Friend WithEvents labDisclaimer As Label

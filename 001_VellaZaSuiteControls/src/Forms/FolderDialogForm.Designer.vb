@@ -32,9 +32,9 @@ Partial Class FolderDialogForm
         Me.tbrMain = New System.Windows.Forms.ToolStrip()
         Me.ToolStripButton1 = New System.Windows.Forms.ToolStripButton()
         Me.tbrMain_NewFolder = New System.Windows.Forms.ToolStripButton()
-        Me.panelShadow = New VellaZa.Suite.Controls.Forms.SimpleGradientPanel()
-        Me.tvwItems = New VellaZa.Suite.Controls.Forms.FolderTreeView()
-        Me.graFooter = New VellaZa.Suite.Controls.Forms.GradientPanel()
+        Me.panelShadow = New VellaZa.Suite.Controls.SimpleGradientPanel()
+        Me.tvwItems = New VellaZa.Suite.Controls.FolderTreeView()
+        Me.graFooter = New VellaZa.Suite.Controls.GradientPanel()
         Me.tbrMain.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -88,7 +88,7 @@ Partial Class FolderDialogForm
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.tvwItems.Location = New System.Drawing.Point(3, 34)
         Me.tvwItems.Name = "tvwItems"
-        Me.tvwItems.Options = VellaZa.Suite.Controls.Forms.FolderTreeView.FolderOptions.None
+        Me.tvwItems.Options = VellaZa.Suite.Controls.FolderTreeView.FolderOptions.None
         Me.tvwItems.Size = New System.Drawing.Size(438, 347)
         Me.tvwItems.TabIndex = 0
         '
@@ -96,7 +96,7 @@ Partial Class FolderDialogForm
         '
         Me.graFooter.BorderHighlight = System.Drawing.SystemColors.ControlDark
         Me.graFooter.BorderLowlight = System.Drawing.SystemColors.ControlLightLight
-        Me.graFooter.Borders = VellaZa.Suite.Controls.Forms.GradientPanel.BordersFlag.Top
+        Me.graFooter.Borders = VellaZa.Suite.Controls.GradientPanel.BordersFlag.Top
         Me.graFooter.Button1Text = "&Cancel"
         Me.graFooter.Button2Text = "&OK"
         Me.graFooter.DisplayGradient = False

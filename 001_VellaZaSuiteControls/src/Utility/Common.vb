@@ -229,7 +229,7 @@ Namespace Utility
 				' The object is written to a sibling file first, so "data.xml" is written as
 				' "data.bqsxmltemp". The target is replaced only after serialization completes, so
 				' a failed write leaves the old file in place.
-				Dim tempextension As String = Path.ChangeExtension(fileName, ".bqsxmltemp")
+				Dim tempextension As String = IO.Path.ChangeExtension(fileName, ".bqsxmltemp")
 				Dim xs As XmlSerializer
 				Try
 					xs = New XmlSerializer(objectToSave.GetType)

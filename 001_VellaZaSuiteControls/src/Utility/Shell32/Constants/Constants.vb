@@ -3,7 +3,7 @@ Option Strict On
  
 Imports System.Xml.Serialization
 
-Namespace Utility.Shell32.Constants
+Namespace Utility.Win32.Constants
     ''' <summary>
     ''' These WA_ values are compared with the low word of the WM_ACTIVATE wParam.
     ''' </summary>

@@ -1,6 +1,6 @@
 Imports System.Drawing
 Imports System.Windows.Forms
-Namespace Utility.Shell32.Structures
+Namespace Utility.Win32.Structures
 ''' <summary>
 ''' Field order must match the native layout, since the fields are passed by position.
 ''' </summary>

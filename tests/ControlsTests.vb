@@ -1,0 +1,107 @@
+Imports System.Reflection
+Imports VellaZa.Suite.Controls
+Imports VellaZa.Suite.Controls.Common
+Imports VellaZa.Suite.Controls.ExtensionMethodsEmpty
+
+Public Class ControlsTests
+
+    ''' <summary>Shows the controls on a form and lets it paint.</summary>
+    Friend Shared Function Show(ParamArray controls As Control()) As System.Windows.Forms.Form
+        Dim form As New System.Windows.Forms.Form With {.Width = 600, .Height = 400}
+        form.Controls.AddRange(controls)
+        form.Show()
+        Application.DoEvents()
+        Return form
+    End Function
+
+    Friend Shared Sub Press(ByVal control As Control, ByVal key As Char, ByRef handled As Boolean)
+        Dim e As New KeyPressEventArgs(key)
+        GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, {e})
+        handled = e.Handled
+    End Sub
+
+    <Fact>
+    Public Sub ControlsShowWithTheCallersValues()
+        Dim image As New Bitmap(16, 16)
+        Dim button As New VellaZa.Suite.Controls.Button With {.Text = "Save", .TextBody = "Keep the changes", .Image = image, .Size = New Size(200, 50)}
+        Dim combo As New ComboBoxEx With {.Top = 60}
+        combo.Items.Add(New ComboBoxEx.ComboBoxExItem With {.Text = "One", .Image = image})
+        combo.Items.Add(New ComboBoxEx.ComboBoxExItem With {.Text = "Two", .TextSubtitle = "second"})
+        Dim panel As New GradientPanel With {.Title = "Title", .Body = "Body", .Button1Text = "Cancel", .Button2Text = "OK", .Top = 100, .Size = New Size(400, 80)}
+        Dim html As New HtmlLabel With {.Text = "plain <b>bold</b> <i>it</i><font color=red>red</font>", .Top = 200, .Size = New Size(300, 40)}
+        Using form As System.Windows.Forms.Form = Show(button, combo, panel, html)
+            Dim changed As ComboBoxEx.ComboBoxExItem = Nothing
+            AddHandler combo.SelectedItemChanged, Sub(s, e) changed = e.NewItem
+            combo.SelectedIndex = 1
+            Assert.Equal("Two", changed.Text)
+
+            Dim clicked As Boolean
+            AddHandler panel.Button1Clicked, Sub(s, e) clicked = True
+            panel.SetupDefaultButtons()
+            Assert.Same(form.CancelButton, panel.Button1)
+            panel.Button1.PerformClick()
+            Assert.True(clicked)
+
+            Using shot As New Bitmap(html.Width, html.Height)
+                html.DrawToBitmap(shot, New Rectangle(Point.Empty, shot.Size))
+                Assert.Contains(Enumerable.Range(0, shot.Width).SelectMany(Function(x) Enumerable.Range(0, shot.Height).Select(Function(y) shot.GetPixel(x, y))), Function(c) c.R > 200 AndAlso c.G < 80)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TextBoxExFiltersInputByItsOptions()
+        Dim box As New TextBoxEx With {.Options = TextBoxEx.InputOptions.Number}
+        Dim invalid As New List(Of String)
+        AddHandler box.InvalidInputEntered, Sub(s, e) invalid.AddRange(e.InvalidInputCharacters)
+        Using Show(box)
+            Dim handled As Boolean
+            Press(box, "7"c, handled) : Assert.False(handled)
+            Press(box, "x"c, handled) : Assert.True(handled)
+            box.Options = TextBoxEx.InputOptions.NumberWithPlusMinus
+            Press(box, "-"c, handled) : Assert.False(handled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ParametersContainSwitchesWhole()
+        Dim parameters As New Parameters({"/FOO", "-bar", "baz", "/name:x"})
+        Assert.True(parameters.Contains("foo"))
+        Assert.True(parameters.Contains("/bar"))
+        Assert.False(parameters.Contains("baz"))
+        Assert.False(parameters.Contains("name"))
+        Assert.True(parameters.DoesNotContain("qux"))
+        Assert.False(New Parameters().Contains("foo"))
+        Assert.Throws(Of ArgumentNullException)(Function() parameters.Contains(""))
+    End Sub
+
+    <Fact>
+    Public Sub IsEmptyFamilyTreatsNothingAsEmpty()
+        Dim nothingString As String = Nothing, nothingList As List(Of Integer) = Nothing
+        Assert.True(nothingString.IsEmpty())
+        Assert.True("  ".IsEmpty(True))
+        Assert.False("  ".IsEmpty())
+        Assert.True("a".IsNotEmpty())
+        Assert.True(nothingList.IsEmpty())
+        Assert.True(New List(Of Integer) From {1}.IsNotEmpty())
+        Assert.True(New Integer() {}.IsEmpty())
+    End Sub
+
+    Public Class Settings
+        Public Name As String
+        Public Sizes As New List(Of Integer)
+    End Class
+
+    <Fact>
+    Public Sub FileSavesAndLoadsXml()
+        Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xml")
+        Assert.Null(Utility.File.SaveXml(New Settings With {.Name = "first", .Sizes = {1, 2}.ToList()}, file))
+        Assert.Null(Utility.File.SaveXml(New Settings With {.Name = "second"}, file))
+        Dim loaded As Settings = Utility.File.LoadXml(Of Settings)(file)
+        Assert.Equal("second", loaded.Name)
+        Assert.Empty(loaded.Sizes)
+        Assert.Null(Utility.File.LoadXml(Of Settings)(file & ".missing"))
+        Utility.File.Delete(file)
+        Assert.False(Global.System.IO.File.Exists(file))
+    End Sub
+End Class
