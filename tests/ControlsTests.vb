@@ -3,6 +3,8 @@ Imports VellaZa.Suite.Controls
 Imports VellaZa.Suite.Controls.Common
 Imports VellaZa.Suite.Controls.ExtensionMethodsEmpty
 
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Public Class ControlsTests
 
     ''' <summary>Shows the controls on a form and lets it paint.</summary>

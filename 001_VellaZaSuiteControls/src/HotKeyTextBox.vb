@@ -751,7 +751,9 @@ Partial Public Class HotKeyTextBox
                 ' to 187. arrowRectangle is updated only here, so it stays empty until the arrow
                 ' is first drawn and mouse hits miss it.
                 Me.arrowRectangle = New Rectangle(ClientRectangle.X + ClientRectangle.Width - ARROW_WIDTH, ClientRectangle.Y, ARROW_WIDTH, ClientRectangle.Height)
-                ComboBoxRenderer.DrawDropDownButton(g, arrowRectangle, visualState)
+                ' Without visual styles the renderer throws, so the classic button is drawn.
+                If ComboBoxRenderer.IsSupported Then ComboBoxRenderer.DrawDropDownButton(g, arrowRectangle, visualState) Else ControlPaint.DrawComboButton(g, arrowRectangle, If(visualState = ComboBoxState.Pressed, ButtonState.Pushed, ButtonState.Normal))
+
             End If
         End Using
         ' The buffer is drawn off-screen, and invalidating makes OnPaint copy the new buffer.

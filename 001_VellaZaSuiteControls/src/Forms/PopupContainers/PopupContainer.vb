@@ -101,7 +101,20 @@ Public Class PopupContainer
     End Sub
 #End Region
 
+#Region "Procedures"
+    ''' <summary>
+    ''' The old brush is disposed before it is replaced, because this runs on every size, colour or
+    ''' direction change.
+    ''' </summary>
+    Private Sub CreateLinearGradientBrush()
+        If LinearGradientBrush IsNot Nothing Then LinearGradientBrush.Dispose()
+        ControlBounds = New Rectangle(0, 0, Width, Height)
+        LinearGradientBrush = New LinearGradientBrush(ControlBounds, _startColor, _endColor, _gradientDirection)
+    End Sub
+#End Region
+
 #Region "Private variables"
+
     Private LinearGradientBrush As LinearGradientBrush
     Private ControlBounds As Rectangle
 #End Region
