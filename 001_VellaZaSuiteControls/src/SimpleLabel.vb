@@ -357,6 +357,22 @@ Partial Public Class SimpleLabel
 		RaiseEvent ColorSelected(sender, e)
 	End Sub
 
+	''' <summary>
+	''' Raises ColorSelected for a colour that a palette set on this swatch.
+	''' </summary>
+	Friend Sub RaiseEvent_SwatchColorChanged(newColor As Color, oldColor As Color)
+		RaiseEvent ColorSelected(Me, New ColorPickerContainer.ColorSelectedEventArgs(oldColor, newColor, ColorPickerContainer.ColorSource.Unknown))
+	End Sub
+
+	''' <summary>
+	''' Draws the swatch and its Image again, so an image changed in place shows.
+	''' </summary>
+	Public Overrides Sub Refresh()
+		Redraw()
+		MyBase.Refresh()
+	End Sub
+
+
 	Private Sub Recreate()
 		' A Bitmap cannot be created with a zero width or height, so a zero-sized control keeps
 		' its old bitmap or none at all.

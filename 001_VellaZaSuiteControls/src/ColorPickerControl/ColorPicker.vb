@@ -1,5 +1,3 @@
-Imports VellaZa.Suite.Controls.Utility
-
 Namespace ColorPickerControl
 ''' <summary>
 ''' Modal colour dialog. The wheel, swatches and number fields all feed one colour, and each input
@@ -40,12 +38,14 @@ Public Class ColorPicker
         ' labOldColor is set only here, so it keeps the starting colour beside the new one.
         labOldColor.BackColor = color
         labNewColor.BackColor = color
-        Me.ColorChangingCallback = colorChangingCallback
         ' The wheel must exist before Color is assigned, because the Color setter uses
         ' myColorWheel directly.
         myColorWheel = New ColorWheel(labColorWheel, labBrightness, panelAlpha)
         Me.Title = title
         Me.Color = color
+        ' Set after the starting colour, so the callback hears only the changes.
+        Me.ColorChangingCallback = colorChangingCallback
+
     End Sub
 
     <System.ComponentModel.Category(""), _
@@ -94,6 +94,9 @@ Public Class ColorPicker
         labBrightness.Image = myColorWheel.BrightnessImage
         panelAlpha.BackgroundImage = myColorWheel.AlphaImage
         AddSwatchHandlers()
+        labColorWheel.Refresh()
+
+
     End Sub
 
     Private Sub ColorPicker_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
@@ -150,15 +153,23 @@ Public Class ColorPicker
     ''' The wheel reports changes from mouse drags; this pushes them into the number fields and
     ''' preview.
     ''' </summary>
-    Private Sub myColorWheel_ColorChanged(ByVal sender As Object, ByVal e As Utility.ColorChangedEventArgs) Handles myColorWheel.ColorChanged
+    Private Sub myColorWheel_ColorChanged(ByVal sender As Object, ByVal e As ColorChangedEventArgs) Handles myColorWheel.ColorChanged
         SetRGB(e.RGB)
         SetHSV(e.HSV)
         labNewColor.BackColor = e.Color
         labNewColor.Refresh()
+        If ColorChangingCallback IsNot Nothing Then ColorChangingCallback.ColorChanged(e.Color)
     End Sub
 
     Private Sub HandleHSVChange(ByVal sender As Object, ByVal e As System.EventArgs) Handles updHue.ValueChanged, updSaturation.ValueChanged, updBrightness.ValueChanged
+        If isInUpdate = False Then
+            changeType = ChangeStyle.HSV
+            HSV = New ColorHandler.HSV(System.Convert.ToInt32(updHue.Value), System.Convert.ToInt32(updSaturation.Value), System.Convert.ToInt32(updBrightness.Value), System.Convert.ToInt32(updAlpha.Value))
+            SetRGB(ColorHandler.HSVtoRGB(HSV))
+            RefreshColorWheel()
+        End If
     End Sub
+
 
     Private Sub HandleTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles updBlue.TextChanged, updGreen.TextChanged, updRed.TextChanged, _
         updAlpha.TextChanged, updHue.TextChanged, updSaturation.TextChanged, updBrightness.TextChanged
