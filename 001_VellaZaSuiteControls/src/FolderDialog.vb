@@ -38,6 +38,17 @@ Public Class FolderDialog
     Public Property CheckBoxes() As Boolean
 
     ''' <summary>
+    ''' The path of the folder chosen when the dialog last closed with OK.
+    ''' </summary>
+    Public ReadOnly Property SelectedPath() As String
+        Get
+            Return _selectedPath
+        End Get
+    End Property
+    Friend _selectedPath As String
+
+
+    ''' <summary>
     ''' folderOptions overrides Options for this call only; the Options property keeps its value.
     ''' </summary>
     Public Shadows Function ShowDialog(ByVal parent As System.Windows.Forms.IWin32Window, ByVal folderOptions As FolderTreeView.FolderOptions) As System.Windows.Forms.DialogResult

@@ -269,7 +269,7 @@ Public Class FolderTreeViewOld
     Public Property Path As String
         Get
             ' The getter reports the selected node's path, not the last value assigned. Assigning
-            ' Path does not move the selection.
+            ' a new Path selects its node, or the deepest folder of it that is found.
             If SelectedBaseNode IsNot Nothing Then
                 Return SelectedBaseNode.Path
             Else
@@ -283,6 +283,7 @@ Public Class FolderTreeViewOld
                 Dim oldPath As String = _path
                 _path = value
                 RaiseEvent PathChanged(Me, New PathChangedEventArgs(oldPath, _path))
+                NavigateToPath()
             Else
                 _path = value
             End If
@@ -450,9 +451,29 @@ Public Class FolderTreeViewOld
         Return Nothing
     End Function
 
+    ''' <summary>
+    ''' Selects the node of the assigned path, expanding the Computer node, the drive holding it
+    ''' and each folder on the way.
+    ''' </summary>
     Private Sub NavigateToPath()
-
+        If String.IsNullOrEmpty(_path) Then Exit Sub
+        If Me.Nodes.Count = 0 Then PopulateRoot()
+        Dim node As BaseNode = CType(Me.Nodes(0), BaseNode)
+        node.Expand()
+        ' The longest drive root that starts the path holds it, e.g. "/tmp/" before "/".
+        Dim drive As DriveNode = node.Nodes.OfType(Of DriveNode)().Where(Function(d) _path.StartsWith(d.Path, StringComparison.OrdinalIgnoreCase)).OrderByDescending(Function(d) d.Path.Length).FirstOrDefault()
+        If drive Is Nothing Then Exit Sub
+        node = drive
+        For Each name As String In _path.Substring(drive.Path.Length).Split({"\"c, "/"c}, StringSplitOptions.RemoveEmptyEntries)
+            node.Expand()
+            Dim child As FolderNode = node.Nodes.OfType(Of FolderNode)().FirstOrDefault(Function(f) String.Equals(f.Text, name, StringComparison.OrdinalIgnoreCase))
+            If child Is Nothing Then Exit For
+            node = child
+        Next
+        Me.SelectedNode = node
+        node.Expand()
     End Sub
+
 
 #End Region
 

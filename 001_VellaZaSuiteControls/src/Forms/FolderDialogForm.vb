@@ -68,7 +68,9 @@ Public Class FolderDialogForm
     End Sub
 
     Private Sub graFooter_Button2Clicked(sender As Object, e As EventArgs) Handles graFooter.Button2Clicked
+        _ParentFolderDialog._selectedPath = tvwItems.Path
         Me.DialogResult = Windows.Forms.DialogResult.OK
+
     End Sub
 #End Region
 
