@@ -49,11 +49,20 @@ Public Class LabelGrid
         End Set
     End Property
 
+    ''' <summary>
+    ''' Each added item takes a row: its Parent link in the left half, its Child link in the right.
+    ''' </summary>
     Private Sub Items_CollectionChanged(sender As Object, e As NotifyCollectionChangedEventArgs)
         Select Case e.Action
             Case NotifyCollectionChangedAction.Add
-
+                For Each item As Item In e.NewItems
+                    Dim top As Integer = _items.IndexOf(item) * 20
+                    item.Parent.SetBounds(0, top, Width \ 2, 20)
+                    item.Child.SetBounds(Width \ 2, top, Width - Width \ 2, 20)
+                    Controls.AddRange({item.Parent, item.Child})
+                Next
         End Select
     End Sub
+
 
 End Class

@@ -48,12 +48,8 @@ Partial Public Class ListPage
             End If
             If value IsNot Nothing Then
                 _selectedPage = value
-                If value.Text = "Author" Then
-                    value.Panel.BackColor = Color.Red
-                Else
-                    value.Panel.BackColor = Color.Blue
-                End If
                 value.Panel.Visible = True
+
                 ' All page panels fill the same area, so the selected panel must also be
                 ' brought to the top of the z-order.
                 value.Panel.BringToFront()

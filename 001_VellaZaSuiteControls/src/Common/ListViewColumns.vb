@@ -22,13 +22,30 @@ Partial Public Class ListView
         End Sub
 
 
+        ''' <summary>
+        ''' Gives each column of the list view named in List its text, position and width; a
+        ''' column that is not Visible gets no width.
+        ''' </summary>
         Public Sub Load()
-
+            For Each column As Column In List
+                Dim header As ColumnHeader = ListView.Columns(column.Name)
+                If header Is Nothing Then Continue For
+                header.Text = column.Text
+                header.DisplayIndex = column.Index
+                header.Width = If(column.Visible, column.Width, 0)
+            Next
         End Sub
 
+        ''' <summary>
+        ''' Puts the list view's columns into List, in their order.
+        ''' </summary>
         Public Sub Save()
-
+            List.Clear()
+            For Each header As ColumnHeader In ListView.Columns
+                List.Add(New Column With {.Name = header.Name, .Text = header.Text, .Index = header.DisplayIndex, .Width = header.Width, .Visible = header.Width > 0})
+            Next
         End Sub
+
 
 
         ''' <summary>

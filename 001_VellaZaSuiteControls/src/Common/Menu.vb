@@ -402,14 +402,17 @@ Namespace Common
             End Sub
 
             ''' <summary>
-            ''' When the file yields nothing, a new empty list bound to parentMenu is returned
-            ''' instead.
+            ''' The loaded list is bound to parentMenu. When the file yields nothing, a new empty
+            ''' list bound to parentMenu is returned instead.
             ''' </summary>
             Public Shared Function Load(parentMenu As ToolStripMenuItem, fileName As String) As MostRecentlyUsed
                 Dim mru = Utility.File.LoadXml(Of MostRecentlyUsed)(fileName)
                 If mru Is Nothing Then
                     mru = New MostRecentlyUsed(parentMenu)
+                Else
+                    mru.ParentMenu = parentMenu
                 End If
+
 
                 Return mru
             End Function

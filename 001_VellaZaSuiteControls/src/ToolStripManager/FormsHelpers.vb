@@ -768,6 +768,7 @@ End Class
 Public Class Toast
 
     Public Shared Sub Queue(toastControl As Forms.Controls.ToastControls.ToastBaseControl, options As ToastOptions)
+        Call New Forms.ToastForm(toastControl).Show()
     End Sub
 
     Public Shared Sub Queue(options As ToastOptions)
@@ -789,16 +790,21 @@ Public Class Toast
     End Sub
 
     Public Shared Sub Queue(title As String, text As String, options As ToastOptions)
+        Queue(title, text, Nothing, options)
     End Sub
 
     Public Shared Sub Queue(title As String, text As String, image As Image)
+        Queue(title, text, image, ToastOptions.None)
     End Sub
 
     Public Shared Sub Queue(title As String, text As String)
+        Queue(title, text, Nothing, ToastOptions.None)
     End Sub
 
     Public Shared Sub Queue(text As String)
+        Queue("", text, Nothing, ToastOptions.None)
     End Sub
+
 
     Public Class ToastProperties
         ''' <summary>
