@@ -1,0 +1,270 @@
+Imports System.ComponentModel
+Imports System.ComponentModel.Design
+Imports System.Drawing.Design
+Imports System.Windows.Forms.Design
+Imports VellaZa.Suite.Controls
+Imports VellaZa.Suite.Controls.ExtensionMethods
+Imports CommonForm = VellaZa.Suite.Controls.Common.Form
+Imports MostRecentlyUsed = VellaZa.Suite.Controls.Common.Menu.MostRecentlyUsed
+
+''' <summary>
+''' Does the Windows Forms designer's part for the design-time editors: shows their dialog or
+''' drop-down and lets the test act on it as a user would.
+''' </summary>
+Friend Class DesignerHost
+    Implements ITypeDescriptorContext, IWindowsFormsEditorService
+
+    Private ReadOnly _instance As Object
+    Private ReadOnly _edit As Action(Of Control)
+
+    Sub New(ByVal instance As Object, ByVal edit As Action(Of Control))
+        _instance = instance
+        _edit = edit
+    End Sub
+
+    Public Function GetService(ByVal serviceType As Type) As Object Implements IServiceProvider.GetService
+        Return If(serviceType Is GetType(IWindowsFormsEditorService), Me, Nothing)
+    End Function
+
+    Public Function ShowDialog(ByVal dialog As System.Windows.Forms.Form) As DialogResult Implements IWindowsFormsEditorService.ShowDialog
+        dialog.Show()
+        _edit(dialog)
+        Return dialog.DialogResult
+    End Function
+
+    Public Sub DropDownControl(ByVal control As Control) Implements IWindowsFormsEditorService.DropDownControl
+        Using form As System.Windows.Forms.Form = ControlsTests.Show(control)
+            _edit(control)
+        End Using
+    End Sub
+
+    Public Sub CloseDropDown() Implements IWindowsFormsEditorService.CloseDropDown
+    End Sub
+
+    Public ReadOnly Property Container As IContainer Implements ITypeDescriptorContext.Container
+    Public ReadOnly Property Instance As Object Implements ITypeDescriptorContext.Instance
+        Get
+            Return _instance
+        End Get
+    End Property
+    Public ReadOnly Property PropertyDescriptor As PropertyDescriptor Implements ITypeDescriptorContext.PropertyDescriptor
+
+    Public Sub OnComponentChanged() Implements ITypeDescriptorContext.OnComponentChanged
+    End Sub
+
+    Public Function OnComponentChanging() As Boolean Implements ITypeDescriptorContext.OnComponentChanging
+        Return True
+    End Function
+End Class
+
+Public Class JobsTests
+
+    Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean))
+        Dim until As Date = Date.Now.AddSeconds(5)
+        While Not condition() AndAlso Date.Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(5)
+        End While
+    End Sub
+
+    <Fact>
+    Public Sub DesignEditorsEditFlexiPanelGradientPanelAndListPage()
+        Dim panel As New FlexiPanel()
+        Dim host As New DesignerHost(panel, Sub(dialog)
+                                                Dim form = DirectCast(dialog, UITypeEditors.FlexiPanelItemForm)
+                                                form.tbrMain_Add.PerformButtonClick()
+                                                form.txtTextItem_Text.Text = "Hello"
+                                                form.graFooter.Button2.PerformClick()
+                                            End Sub)
+        Dim texts = DirectCast(New FlexiPanel.FlexiPanelItemEditor().EditValue(host, host, panel.Texts), FlexiPanel.FlexiPanelTextItemCollection)
+        Assert.Equal({"Hello"}, texts.Cast(Of FlexiPanel.TextItem)().Select(Function(t) t.Text))
+
+        host = New DesignerHost(Nothing, Sub(control) DirectCast(control, UITypeEditors.GradientPanelBordersControl).chkLeft.Checked = True)
+        Assert.Equal(GradientPanel.BordersFlag.Top Or GradientPanel.BordersFlag.Left, New GradientPanel.GradientPanelBordersEditor().EditValue(host, host, GradientPanel.BordersFlag.Top))
+
+        Dim listPage As New ListPage()
+        listPage.Pages.Add(New ListPageItem("Added") With {.Panel = New Panel()})
+        host = New DesignerHost(listPage, Sub(dialog) DirectCast(dialog, System.Windows.Forms.Form).Close())
+        Call New ListPageItemCollectionEditor(GetType(ListPageItemCollection)).EditValue(host, host, listPage.Pages)
+        Assert.Equal("Added", listPage.Controls.OfType(Of System.Windows.Forms.TreeView)().Single().Nodes(0).Text)
+    End Sub
+
+    <Fact>
+    Public Sub RichTextBoxTakesConsoleOutputAndStyledLines()
+        Dim box As New VellaZa.Suite.Controls.RichTextBox With {.Size = New Size(300, 100)}
+        Using form As System.Windows.Forms.Form = ControlsTests.Show(box)
+            box.AddLine("plain")
+            box.Add("red", Color.Red)
+            Dim console As IO.TextWriter = System.Console.Out
+            System.Console.SetOut(New ConsoleRedirector(box) With {.LinePrefix = ConsoleRedirector.LinePrefixes.None})
+            System.Console.Write("redirected")
+            System.Console.SetOut(console)
+            Assert.Equal("plain" & vbLf & "redredirected", box.ca.Text)
+            box.ca.Select(6, 1)
+            Assert.Equal(Color.Red.ToArgb(), box.ca.SelectionColor.ToArgb())
+            box.IsReadOnly = True
+            Dim e As New KeyPressEventArgs("x"c)
+            GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box.ca, {e})
+            Assert.True(e.Handled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PulseTimesOutAndSequenceRunsOnce()
+        Dim pulse As New Pulse With {.Interval = 50}
+        Dim beats As Integer = -1
+        AddHandler pulse.TimedOut, Sub(s, e) beats = e.Beats.Count
+        pulse.Enabled = True
+        pulse.Beat() : pulse.Beat()
+        WaitFor(Function() beats >= 0)
+        Assert.Equal(2, beats)
+        Assert.True(pulse.IsTimedOut)
+
+        Dim sequence As New Sequence With {.EndValue = 3, .Interval = 10, .Direction = Sequence.Directions.ForwardOneShot}
+        Dim values As New List(Of Integer), ended As Boolean
+        AddHandler sequence.PlayingSequence, Sub(s, e) values.Add(e.CurrentValue)
+        AddHandler sequence.EndingSequence, Sub(s, e) ended = True
+        sequence.Start()
+        WaitFor(Function() values.Contains(-1))
+        Assert.Equal({1, 2, -1}, values)
+        Assert.True(ended)
+    End Sub
+
+    <Fact>
+    Public Sub PanelsPagesAndGridsRespondToTheCaller()
+        Dim flexi As New FlexiPanel With {.Size = New Size(300, 100)}
+        Dim tabs As New TabControlEx With {.Top = 100, .Size = New Size(300, 100)}
+        Dim pages As New ListPage With {.Top = 200, .Size = New Size(300, 100)}
+        Dim grid As New LabelGrid With {.Left = 300, .Size = New Size(200, 100)}
+        Dim map As New ItemMap With {.Left = 300, .Top = 100, .Size = New Size(100, 40)}
+        Using form As System.Windows.Forms.Form = ControlsTests.Show(flexi, tabs, pages, grid, map)
+            Dim clicked As String = Nothing
+            AddHandler flexi.ButtonClick, Sub(s, e) clicked = e.Button.Key
+            flexi.Buttons.Add(New FlexiPanel.ButtonItem("Go", "go"))
+            flexi.Redraw()
+            flexi.Controls.OfType(Of System.Windows.Forms.Button)().Single().PerformClick()
+            Assert.Equal("go", clicked)
+
+            tabs.TabPages.Add(New TabControlExPage With {.Text = "One"})
+            tabs.TabPages.Add(New TabControlExPage With {.Text = "Two"})
+            tabs.PageIndex = 1
+            Assert.Equal("Two", tabs.ActiveTabPage.Text)
+
+            Dim first As New ListPageItem("First"), second As New ListPageItem("Second")
+            pages.Pages.AddRange({first, second})
+            second.Panel.BackColor = Color.White
+            pages.BuildPages()
+            pages.SelectedPage = first
+            pages.SelectedPage = second
+            Assert.Equal({False, True}, {first.Panel.Visible, second.Panel.Visible})
+            Assert.Equal(Color.White, second.Panel.BackColor)
+
+            grid.Items.Add(New LabelGrid.Item("Parent", "Child"))
+            grid.Items.Add(New LabelGrid.Item("Second"))
+            Assert.Equal(New Point(100, 20), grid.Items(1).Child.Location)
+
+            map.Items.AddRange({New ItemMap.Item(map, ItemMap.ItemStates.Good), New ItemMap.Item(map, ItemMap.ItemStates.Bad)})
+            map.UpdateItems()
+            Dim hit As ItemMap.Item = Nothing
+            AddHandler map.ItemClicked, Sub(s, e) hit = e.NewItem
+            GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(map, {New MouseEventArgs(MouseButtons.Left, 1, map.Items(1).ZoneRectangle.X + 2, 2, 0)})
+            Assert.Same(map.Items(1), hit)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TreeViewMovesNodes()
+        Dim tree As New VellaZa.Suite.Controls.TreeView()
+        Dim a As TreeNode = tree.Nodes.Add("a"), b As TreeNode = tree.Nodes.Add("b"), c As TreeNode = tree.Nodes.Add("c")
+        Dim order = Function() String.Join(",", tree.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
+        tree.MoveItemUp(c)
+        Assert.Equal("a,c,b", order())
+        tree.MoveItemToTop(b)
+        Assert.Equal("b,a,c", order())
+        tree.MoveItemToBottom(tree.Nodes(0))
+        tree.MoveItemDown(tree.Nodes(0))
+        Assert.Equal("c,a,b", order())
+    End Sub
+
+    <Fact>
+    Public Sub MostRecentlyUsedNumbersItemsAndLoadsBackIntoTheMenu()
+        Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xml")
+        Dim menu As New ToolStripMenuItem("Recent")
+        Dim mru As New MostRecentlyUsed(menu)
+        mru.AddItem(New MostRecentlyUsed.Item("one", "/tmp/one.txt"))
+        mru.AddItem(New MostRecentlyUsed.Item("two", "/tmp/two.txt"))
+        mru.AddItem(New MostRecentlyUsed.Item("one", "/tmp/one.txt"))
+        Dim texts = Function(m As ToolStripMenuItem) m.DropDownItems.Cast(Of ToolStripMenuItem)().Select(Function(i) i.Text).ToArray()
+        Assert.Equal({"1. one", "2. two"}, texts(menu))
+        Assert.Equal(Keys.Control Or Keys.D1, DirectCast(menu.DropDownItems(0), ToolStripMenuItem).ShortcutKeys)
+        Assert.True(mru.Save(file))
+
+        Dim loadedMenu As New ToolStripMenuItem("Recent")
+        Dim loaded As MostRecentlyUsed = MostRecentlyUsed.Load(loadedMenu, file)
+        loaded.PopulateMenu()
+        loaded.AddItem(New MostRecentlyUsed.Item("three", "/tmp/three.txt"))
+        Assert.Equal({"1. three", "2. two", "3. one"}.OrderBy(Function(t) t.Substring(3)), texts(loadedMenu).OrderBy(Function(t) t.Substring(3)))
+        Assert.Equal("1. three", texts(loadedMenu)(0))
+        Dim chosen As MostRecentlyUsed.Item = Nothing
+        AddHandler loaded.ItemClick, Sub(s, e) chosen = e.Item
+        loadedMenu.DropDownItems(0).PerformClick()
+        Assert.Equal("/tmp/three.txt", chosen.File)
+        IO.File.Delete(file)
+    End Sub
+
+    <Fact>
+    Public Sub ListViewSortsByColumnAndKeepsColumnLayouts()
+        Dim list As New System.Windows.Forms.ListView With {.View = View.Details}
+        list.Columns.Add("name", "Name", 100)
+        list.Columns.Add("date", "Date", 80)
+        For Each row In {({"b", "2020-01-02"}), ({"a", "2021-01-01"}), ({"c", "2019-05-05"})}
+            list.Items.Add(New ListViewItem(row))
+        Next
+        Dim form As System.Windows.Forms.Form = ControlsTests.Show(list)
+        Dim sorter As New Common.ListViewItemComparer(list) With {.DateColumn = 1}
+        Dim names = Function() String.Join("", list.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
+        sorter.ColumnClicked(New ColumnClickEventArgs(0))
+        Assert.Equal("cba", names())
+        sorter.ColumnClicked(New ColumnClickEventArgs(1))
+        Assert.Equal("cba", names())
+        sorter.SortColumn = 5
+        sorter.ColumnClicked(New ColumnClickEventArgs(0))
+        Assert.Equal("abc", names())
+
+        Dim layout As New Common.ListView.Columns(list) With {.List = New List(Of Common.ListView.Columns.Column)}
+        list.Columns(1).Width = 0
+        layout.Save()
+        list.Columns(0).Width = 30
+        list.Columns(1).Width = 30
+        layout.Load()
+        Assert.Equal({100, 0}, {list.Columns(0).Width, list.Columns(1).Width})
+        Assert.False(layout.List(1).Visible)
+        form.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub FormHelpersPlaceSaveAndCloseForms()
+        Using form As New System.Windows.Forms.Form With {.StartPosition = FormStartPosition.Manual, .Bounds = New Rectangle(50, 60, 300, 200)}
+            form.Show()
+            Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xml")
+            Assert.Null(Utility.File.SaveXml(New CommonForm.Metric(form), file))
+            form.SetPosition(FormExtensions.FormPosition.BottomRight)
+            Dim area As Rectangle = Screen.FromControl(form).WorkingArea
+            Assert.Equal(New Point(area.Right - form.Width, area.Bottom - form.Height), form.Location)
+            Utility.File.LoadXml(Of CommonForm.Metric)(file).Apply(form)
+            Assert.Equal(New Rectangle(50, 60, 300, 200), form.Bounds)
+            IO.File.Delete(file)
+            form.CloseAsync()
+            WaitFor(Function() form.IsDisposed)
+            Assert.True(form.IsDisposed)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AboutBoxShowsItsDisclaimer()
+        Using about As New Forms.About()
+            about.Show()
+            Assert.StartsWith("This software is provided", about.labDisclaimer.Text)
+        End Using
+    End Sub
+End Class
