@@ -62,8 +62,37 @@ Public Class ControlsTests
             Press(box, "x"c, handled) : Assert.True(handled)
             box.Options = TextBoxEx.InputOptions.NumberWithPlusMinus
             Press(box, "-"c, handled) : Assert.False(handled)
+
+            Dim accepted As Integer, clicked As String = Nothing
+            AddHandler box.TextDelayedAcceptanceChanged, Sub(s, e) accepted += 1
+            AddHandler box.ButtonClicked, Sub(s, e) clicked = e.Button.Key
+            box.DelayedAcceptance = True
+            box.DelayedAcceptanceTimeout = 20
+            box.Text = "1" : box.Text = "12"
+            Dim until As Date = Date.Now.AddSeconds(2)
+            While accepted = 0 AndAlso Date.Now < until
+                Application.DoEvents()
+            End While
+            Assert.Equal(1, accepted)
+            box.AddButton("clear", New Bitmap(16, 16))
+            box.Controls.OfType(Of PictureBox)().Single().GetType().GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(box.Controls.OfType(Of PictureBox)().Single(), {EventArgs.Empty})
+            Assert.Equal("clear", clicked)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub MarkdownLabelDrawsItsStyles()
+        Dim ink = Function(text As String)
+                      Using label As New MarkdownLabel With {.Size = New Size(200, 40), .MarkdownText = text}, shot As New Bitmap(200, 40)
+                          label.DrawToBitmap(shot, New Rectangle(0, 0, 200, 40))
+                          Return Enumerable.Range(0, 200).Sum(Function(x) Enumerable.Range(0, 40).Count(Function(y) shot.GetPixel(x, y).GetBrightness() < 0.3))
+                      End Using
+                  End Function
+        Assert.True(ink("**word**") > ink("word"))
+        Assert.True(ink("# word") > ink("**word**"))
+        Assert.Equal(ink("word"), ink("*" & "*" & "*" & "*word"))
+    End Sub
+
 
     <Fact>
     Public Sub ParametersContainSwitchesWhole()

@@ -31,7 +31,9 @@ Public Class MarkdownLabel
         End Get
         Set(ByVal Value As String)
             _markdownText = Value
+            Invalidate()
         End Set
+
     End Property
 
     Protected Overrides Sub OnResize(ByVal e As EventArgs)
@@ -62,22 +64,74 @@ Public Class MarkdownLabel
         Dim isOk As Boolean = True
         Dim isEmphasis As Boolean = False
 
+        Dim x As Integer, y As Integer, lineHeight As Integer, heading As Integer
+        Dim atLineStart As Boolean = True
+
         Dim contextPos As Integer
         For contextPos = 0 To txtLength - 1
 
             ' Reads one character per step, using the Substring result as a Char.
             contextChar = _markdownText.Substring(contextPos, 1)
+            Dim nextChar As String = If(contextPos + 1 < txtLength, _markdownText.Substring(contextPos + 1, 1), "")
+            Dim style As FontStyle = If(isBold OrElse heading > 0, FontStyle.Bold, FontStyle.Regular) Or
+                If(isItalic, FontStyle.Italic, FontStyle.Regular) Or If(isStrikethrough, FontStyle.Strikeout, FontStyle.Regular)
+            ' "#" to "###" at the start of a line make a heading; "**" is bold, "*" italic and
+            ' "~~" struck through; each toggles, and the text before it is drawn first.
             Select Case contextChar
-                Case "*"
-                    If isEmphasis = False Then
-
+                Case "#"
+                    If atLineStart OrElse heading > 0 AndAlso workString = "" Then
+                        heading = Math.Min(heading + 1, 3)
+                        Continue For
                     End If
-                Case ""
+                    workString &= contextChar
+                Case "*"
+                    DrawWork(e.Graphics, workString, style, heading, drawColor, x, y, lineHeight)
+                    If nextChar = "*" Then
+                        isBold = Not isBold
+                        contextPos += 1
+                    Else
+                        isItalic = Not isItalic
+                    End If
+                Case "~"
+                    If nextChar = "~" Then
+                        DrawWork(e.Graphics, workString, style, heading, drawColor, x, y, lineHeight)
+                        isStrikethrough = Not isStrikethrough
+                        contextPos += 1
+                    Else
+                        workString &= contextChar
+                    End If
+                Case vbLf
+                    DrawWork(e.Graphics, workString, style, heading, drawColor, x, y, lineHeight)
+                    y += If(lineHeight = 0, Font.Height, lineHeight)
+                    x = 0
+                    lineHeight = 0
+                    heading = 0
+                Case vbCr
+                Case Else
+                    If Not (contextChar = " " AndAlso heading > 0 AndAlso workString = "") Then workString &= contextChar
             End Select
-
+            atLineStart = (contextChar = vbLf)
+            If contextPos = txtLength - 1 Then DrawWork(e.Graphics, workString, style, heading, drawColor, x, y, lineHeight)
         Next
 
     End Sub
+
+    ''' <summary>
+    ''' Draws the text gathered so far in the style (headings larger and bold) and moves x past it.
+    ''' </summary>
+    Private Sub DrawWork(g As Graphics, ByRef workString As String, style As FontStyle, heading As Integer, color As Color, ByRef x As Integer, y As Integer, ByRef lineHeight As Integer)
+        If workString = "" Then Return
+        Using textFont As New Font(Font.FontFamily, Font.Size * {1.0F, 1.6F, 1.4F, 1.2F}(heading), style)
+            ' Measured with a bar after it and without the bar's width, so trailing spaces count.
+            Dim size As Size = TextRenderer.MeasureText(g, workString & "|", textFont, New Size(Integer.MaxValue, Integer.MaxValue), TextFormatFlags.NoPadding)
+            TextRenderer.DrawText(g, workString, textFont, New Point(x, y), color, TextFormatFlags.NoPadding)
+            x += size.Width - TextRenderer.MeasureText(g, "|", textFont, New Size(Integer.MaxValue, Integer.MaxValue), TextFormatFlags.NoPadding).Width
+
+            lineHeight = Math.Max(lineHeight, size.Height)
+        End Using
+        workString = ""
+    End Sub
+
 
     ''' <summary>
     ''' Flags values combine bitwise. For example, Bold Or Italic is 3.
