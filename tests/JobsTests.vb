@@ -261,7 +261,52 @@ Public Class JobsTests
     End Sub
 
     <Fact>
+    Public Sub DisplayControlsPaintTheCallersValues()
+        Dim controls As Control() = {
+            New VellaZa.Suite.Controls.ProgressBar With {.Value = 60},
+            New Separator With {.Text = "Section"},
+            New Seperator(),
+            New GradientHeader With {.Text = "Header"},
+            New SimpleGradientPanel(),
+            New MetroButton With {.Text = "Metro"},
+            New Strength With {.Value = 3},
+            New ItemGrid With {.ColumnCount = 4, .RowCount = 3, .HighlightColumn = 1},
+            New BreadcrumbLabel With {.Path = "/usr/share/doc"},
+            New ScrollLabel With {.Text = "scrolling text"},
+            New PictureBoxEx With {.Image = New Bitmap(40, 40), .Zoom = 2}}
+        Using form As System.Windows.Forms.Form = ControlsTests.Show(controls)
+            For Each control As Control In controls
+                control.Size = New Size(160, 40)
+                Using shot As New Bitmap(160, 40)
+                    control.DrawToBitmap(shot, New Rectangle(0, 0, 160, 40))
+                    Dim colours As Integer = Enumerable.Range(0, 160).SelectMany(Function(x) Enumerable.Range(0, 40).Select(Function(y) shot.GetPixel(x, y).ToArgb())).Distinct().Count()
+                    Assert.True(colours > 1, control.GetType().Name)
+                End Using
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TrackPadFollowsTheMouseAndItsValues()
+        Dim pad As New TrackPad With {.Size = New Size(200, 100), .MaximumHorizontalValue = 400, .MaximumVerticalValue = 50}
+        Using form As System.Windows.Forms.Form = ControlsTests.Show(pad)
+            For Each method In {"OnMouseDown", "OnMouseUp"}
+                GetType(Control).GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(pad, {New MouseEventArgs(MouseButtons.Left, 1, 50, 60, 0)})
+            Next
+            Assert.Equal({100, 30}, {pad.HorizontalValue, pad.VerticalValue})
+            pad.HorizontalValue = 400
+            pad.VerticalValue = 0
+            Using shot As New Bitmap(200, 100)
+                pad.DrawToBitmap(shot, New Rectangle(0, 0, 200, 100))
+                Assert.Equal(Color.LightSalmon.ToArgb(), shot.GetPixel(199 - pad.IndicatorSize.Width \ 2, 0).ToArgb())
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AboutBoxShowsItsDisclaimer()
+
+
         Using about As New Forms.About()
             about.Show()
             Assert.StartsWith("This software is provided", about.labDisclaimer.Text)

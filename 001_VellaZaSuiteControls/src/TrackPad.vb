@@ -94,6 +94,7 @@ Public Class TrackPad
         End Get
         Set(value As Integer)
             _horizontalValue = value
+            CalculateIndicatorRectangle()
         End Set
     End Property
 
@@ -108,6 +109,7 @@ Public Class TrackPad
         End Get
         Set(value As Integer)
             _verticalValue = value
+            CalculateIndicatorRectangle()
         End Set
     End Property
 
@@ -226,6 +228,7 @@ Public Class TrackPad
             Console.WriteLine("Within indicator")
         Else
             indicatorRectangle = New Rectangle(e.X - Me.IndicatorSize.Width, e.Y - Me.IndicatorSize.Height, Me.IndicatorSize.Width, Me.IndicatorSize.Height)
+            SetValues(e.Location)
         End If
 
         Me.Invalidate()
@@ -241,6 +244,7 @@ Public Class TrackPad
                 Console.WriteLine("Within indicator")
             Else
                 indicatorRectangle = New Rectangle(e.X - Me.IndicatorSize.Width, e.Y - Me.IndicatorSize.Height, Me.IndicatorSize.Width, Me.IndicatorSize.Height)
+                SetValues(e.Location)
             End If
 
             Me.Invalidate()
@@ -257,10 +261,23 @@ Public Class TrackPad
 
     End Sub
 
+    ''' <summary>
+    ''' Places the indicator, as a mouse press would, at the point of the current values.
+    ''' </summary>
     Private Sub CalculateIndicatorRectangle()
-
-        indicatorRectangle = Nothing
-
+        Dim x As Integer = (_horizontalValue - _minimumHorizontalValue) * Width \ Math.Max(1, _maximumHorizontalValue - _minimumHorizontalValue)
+        Dim y As Integer = (_verticalValue - _minimumVerticalValue) * Height \ Math.Max(1, _maximumVerticalValue - _minimumVerticalValue)
+        indicatorRectangle = New Rectangle(x - Me.IndicatorSize.Width, y - Me.IndicatorSize.Height, Me.IndicatorSize.Width, Me.IndicatorSize.Height)
+        Me.Invalidate()
     End Sub
+
+    ''' <summary>
+    ''' The values at a point: the minimums at the top left, the maximums at the bottom right.
+    ''' </summary>
+    Private Sub SetValues(point As Point)
+        _horizontalValue = _minimumHorizontalValue + Math.Max(0, Math.Min(point.X, Width)) * (_maximumHorizontalValue - _minimumHorizontalValue) \ Math.Max(1, Width)
+        _verticalValue = _minimumVerticalValue + Math.Max(0, Math.Min(point.Y, Height)) * (_maximumVerticalValue - _minimumVerticalValue) \ Math.Max(1, Height)
+    End Sub
+
 
 End Class
