@@ -262,6 +262,8 @@ Public Class JobsTests
 
     <Fact>
     Public Sub DisplayControlsPaintTheCallersValues()
+        Dim red As New Bitmap(20, 20)
+        Graphics.FromImage(red).Clear(Color.Red)
         Dim controls As Control() = {
             New VellaZa.Suite.Controls.ProgressBar With {.Value = 60},
             New Separator With {.Text = "Section"},
@@ -273,7 +275,7 @@ Public Class JobsTests
             New ItemGrid With {.ColumnCount = 4, .RowCount = 3, .HighlightColumn = 1},
             New BreadcrumbLabel With {.Path = "/usr/share/doc"},
             New ScrollLabel With {.Text = "scrolling text"},
-            New PictureBoxEx With {.Image = New Bitmap(40, 40), .Zoom = 2}}
+            New PictureBoxEx With {.Image = red, .Zoom = 2}}
         Using form As System.Windows.Forms.Form = ControlsTests.Show(controls)
             For Each control As Control In controls
                 control.Size = New Size(160, 40)
