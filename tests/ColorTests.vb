@@ -6,24 +6,6 @@ Imports SuiteForms = VellaZa.Suite.Controls.Forms
 
 Public Class ColorTests
 
-    Private Shared Sub Raise(ByVal target As Object, ByVal method As String, ByVal e As EventArgs)
-        GetType(Control).GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {e})
-    End Sub
-
-    Private Shared Function Open(Of T As Form)() As T
-        Application.DoEvents()
-        Return Application.OpenForms.OfType(Of T)().Single()
-    End Function
-
-    Private Shared Sub WhenShown(ByVal action As Action)
-        Dim timer As New Timer With {.Interval = 50}
-        AddHandler timer.Tick, Sub()
-                                   timer.Dispose()
-                                   action()
-                               End Sub
-        timer.Start()
-    End Sub
-
     <Fact>
     Public Sub ColorPickerDialogFollowsWheelFieldsAndSwatches()
         Dim heard As New List(Of Color)
@@ -92,7 +74,7 @@ Public Class ColorTests
         Dim hovered As New List(Of Color), selected As New List(Of ColorPickerContainer.ColorSelectedEventArgs)
         AddHandler swatch.ColorHover, Sub(s, e) hovered.Add(e.Color)
         AddHandler swatch.ColorSelected, Sub(s, e) selected.Add(e)
-        Using form As Form = ControlsTests.Show(swatch)
+        Using form As Form = Show(swatch)
             Cursor.Position = swatch.PointToScreen(New Point(swatch.Width - 8, swatch.Height \ 2))
             Raise(swatch, "OnClick", EventArgs.Empty)
             Dim popup As SuiteForms.Popup = Open(Of SuiteForms.Popup)()
@@ -122,7 +104,7 @@ Public Class ColorTests
         Dim label As New ToolStripStatusSwatchLabel With {.BackColor = Color.Red, .AutoSize = False, .Size = New Size(40, 20)}
         Dim strip As New StatusStrip()
         strip.Items.Add(label)
-        Using form As Form = ControlsTests.Show(strip)
+        Using form As Form = Show(strip)
             Using shot As New Bitmap(strip.Width, strip.Height)
                 strip.DrawToBitmap(shot, New Rectangle(Point.Empty, shot.Size))
                 Assert.Equal(Color.Red.ToArgb(), shot.GetPixel(label.Bounds.Left + 10, label.Bounds.Top + 8).ToArgb())

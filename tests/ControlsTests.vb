@@ -7,18 +7,9 @@ Imports VellaZa.Suite.Controls.ExtensionMethodsEmpty
 
 Public Class ControlsTests
 
-    ''' <summary>Shows the controls on a form and lets it paint.</summary>
-    Friend Shared Function Show(ParamArray controls As Control()) As System.Windows.Forms.Form
-        Dim form As New System.Windows.Forms.Form With {.Width = 600, .Height = 400}
-        form.Controls.AddRange(controls)
-        form.Show()
-        Application.DoEvents()
-        Return form
-    End Function
-
-    Friend Shared Sub Press(ByVal control As Control, ByVal key As Char, ByRef handled As Boolean)
+    Private Shared Sub Press(ByVal control As Control, ByVal key As Char, ByRef handled As Boolean)
         Dim e As New KeyPressEventArgs(key)
-        GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, {e})
+        Raise(control, "OnKeyPress", e)
         handled = e.Handled
     End Sub
 
@@ -75,7 +66,7 @@ Public Class ControlsTests
             End While
             Assert.Equal(1, accepted)
             box.AddButton("clear", New Bitmap(16, 16))
-            box.Controls.OfType(Of PictureBox)().Single().GetType().GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(box.Controls.OfType(Of PictureBox)().Single(), {EventArgs.Empty})
+            Raise(box.Controls.OfType(Of PictureBox)().Single(), "OnClick", EventArgs.Empty)
             Assert.Equal("clear", clicked)
         End Using
     End Sub

@@ -15,22 +15,13 @@ Public Class FolderTests
         Directory.Delete(folder, True)
     End Sub
 
-    Private Shared Sub WhenShown(ByVal action As Action(Of SuiteForms.FolderDialogForm))
-        Dim timer As New Timer With {.Interval = 50}
-        AddHandler timer.Tick, Sub()
-                                   timer.Dispose()
-                                   Application.DoEvents()
-                                   action(Application.OpenForms.OfType(Of SuiteForms.FolderDialogForm)().Single())
-                               End Sub
-        timer.Start()
-    End Sub
-
     <Fact>
     Public Sub FolderDialogReturnsTheChosenFolderOnOKOnly()
         Dim dialog As New FolderDialog With {.Title = "Pick a folder", .ShowNewFolderButton = False}
         Using owner As New System.Windows.Forms.Form()
             owner.Show()
-            WhenShown(Sub(form)
+            WhenShown(Sub()
+                          Dim form As SuiteForms.FolderDialogForm = Open(Of SuiteForms.FolderDialogForm)()
                           Assert.Equal("Pick a folder", form.Text)
                           Assert.False(form.tbrMain_NewFolder.Visible)
                           form.tvwItems.SelectedNode = form.tvwItems.Nodes(0)
@@ -42,7 +33,8 @@ Public Class FolderTests
             Assert.Equal(DialogResult.OK, dialog.ShowDialog(owner))
             Assert.Equal(Path.Combine(folder, "beta"), dialog.SelectedPath.TrimEnd(Path.DirectorySeparatorChar))
 
-            WhenShown(Sub(form)
+            WhenShown(Sub()
+                          Dim form As SuiteForms.FolderDialogForm = Open(Of SuiteForms.FolderDialogForm)()
                           form.tvwItems.Path = Path.Combine(folder, "alpha")
                           form.graFooter.Button1.PerformClick()
                       End Sub)
@@ -57,7 +49,7 @@ Public Class FolderTests
         Dim types As New List(Of FolderTreeView.NodeTypes), paths As New List(Of String)
         AddHandler tree.SelectedNodeChanged, Sub(s, e) types.Add(e.NodeType)
         AddHandler tree.PathChanged, Sub(s, e) paths.Add(e.NewPath)
-        Using form As System.Windows.Forms.Form = ControlsTests.Show(tree)
+        Using form As System.Windows.Forms.Form = Show(tree)
             tree.Path = folder
             Assert.Equal(folder, tree.Path.TrimEnd(Path.DirectorySeparatorChar))
             Assert.True(tree.SelectedNode.IsExpanded)
@@ -82,7 +74,7 @@ Public Class FolderTests
             list.Items.Add("item " & i)
         Next
         list.AlternateLineColor = Color.LightBlue
-        Using form As System.Windows.Forms.Form = ControlsTests.Show(list)
+        Using form As System.Windows.Forms.Form = Show(list)
             list.Items.Add("item 3")
             list.Refresh()
             Assert.Equal({list.BackColor, Color.LightBlue, list.BackColor, Color.LightBlue}, list.Items.Cast(Of ListViewItem)().Select(Function(i) i.BackColor))

@@ -33,7 +33,7 @@ Friend Class DesignerHost
     End Function
 
     Public Sub DropDownControl(ByVal control As Control) Implements IWindowsFormsEditorService.DropDownControl
-        Using form As System.Windows.Forms.Form = ControlsTests.Show(control)
+        Using form As System.Windows.Forms.Form = Show(control)
             _edit(control)
         End Using
     End Sub
@@ -58,14 +58,6 @@ Friend Class DesignerHost
 End Class
 
 Public Class JobsTests
-
-    Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean))
-        Dim until As Date = Date.Now.AddSeconds(5)
-        While Not condition() AndAlso Date.Now < until
-            Application.DoEvents()
-            Threading.Thread.Sleep(5)
-        End While
-    End Sub
 
     <Fact>
     Public Sub DesignEditorsEditFlexiPanelGradientPanelAndListPage()
@@ -92,7 +84,7 @@ Public Class JobsTests
     <Fact>
     Public Sub RichTextBoxTakesConsoleOutputAndStyledLines()
         Dim box As New VellaZa.Suite.Controls.RichTextBox With {.Size = New Size(300, 100)}
-        Using form As System.Windows.Forms.Form = ControlsTests.Show(box)
+        Using form As System.Windows.Forms.Form = Show(box)
             box.AddLine("plain")
             box.Add("red", Color.Red)
             Dim console As IO.TextWriter = System.Console.Out
@@ -104,7 +96,7 @@ Public Class JobsTests
             Assert.Equal(Color.Red.ToArgb(), box.ca.SelectionColor.ToArgb())
             box.IsReadOnly = True
             Dim e As New KeyPressEventArgs("x"c)
-            GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box.ca, {e})
+            Raise(box.ca, "OnKeyPress", e)
             Assert.True(e.Handled)
         End Using
     End Sub
@@ -137,7 +129,7 @@ Public Class JobsTests
         Dim pages As New ListPage With {.Top = 200, .Size = New Size(300, 100)}
         Dim grid As New LabelGrid With {.Left = 300, .Size = New Size(200, 100)}
         Dim map As New ItemMap With {.Left = 300, .Top = 100, .Size = New Size(100, 40)}
-        Using form As System.Windows.Forms.Form = ControlsTests.Show(flexi, tabs, pages, grid, map)
+        Using form As System.Windows.Forms.Form = Show(flexi, tabs, pages, grid, map)
             Dim clicked As String = Nothing
             AddHandler flexi.ButtonClick, Sub(s, e) clicked = e.Button.Key
             flexi.Buttons.Add(New FlexiPanel.ButtonItem("Go", "go"))
@@ -167,7 +159,7 @@ Public Class JobsTests
             map.UpdateItems()
             Dim hit As ItemMap.Item = Nothing
             AddHandler map.ItemClicked, Sub(s, e) hit = e.NewItem
-            GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(map, {New MouseEventArgs(MouseButtons.Left, 1, map.Items(1).ZoneRectangle.X + 2, 2, 0)})
+            Raise(map, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, map.Items(1).ZoneRectangle.X + 2, 2, 0))
             Assert.Same(map.Items(1), hit)
         End Using
     End Sub
@@ -220,7 +212,7 @@ Public Class JobsTests
         For Each row In {({"b", "2020-01-02"}), ({"a", "2021-01-01"}), ({"c", "2019-05-05"})}
             list.Items.Add(New ListViewItem(row))
         Next
-        Dim form As System.Windows.Forms.Form = ControlsTests.Show(list)
+        Dim form As System.Windows.Forms.Form = Show(list)
         Dim sorter As New Common.ListViewItemComparer(list) With {.DateColumn = 1}
         Dim names = Function() String.Join("", list.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
         sorter.ColumnClicked(New ColumnClickEventArgs(0))
@@ -276,7 +268,7 @@ Public Class JobsTests
             New BreadcrumbLabel With {.Path = "/usr/share/doc"},
             New ScrollLabel With {.Text = "scrolling text"},
             New PictureBoxEx With {.Image = red, .Zoom = 2}}
-        Using form As System.Windows.Forms.Form = ControlsTests.Show(controls)
+        Using form As System.Windows.Forms.Form = Show(controls)
             For Each control As Control In controls
                 control.Size = New Size(160, 40)
                 Using shot As New Bitmap(160, 40)
@@ -291,9 +283,9 @@ Public Class JobsTests
     <Fact>
     Public Sub TrackPadFollowsTheMouseAndItsValues()
         Dim pad As New TrackPad With {.Size = New Size(200, 100), .MaximumHorizontalValue = 400, .MaximumVerticalValue = 50}
-        Using form As System.Windows.Forms.Form = ControlsTests.Show(pad)
+        Using form As System.Windows.Forms.Form = Show(pad)
             For Each method In {"OnMouseDown", "OnMouseUp"}
-                GetType(Control).GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(pad, {New MouseEventArgs(MouseButtons.Left, 1, 50, 60, 0)})
+                Raise(pad, method, New MouseEventArgs(MouseButtons.Left, 1, 50, 60, 0))
             Next
             Assert.Equal({100, 30}, {pad.HorizontalValue, pad.VerticalValue})
             pad.HorizontalValue = 400

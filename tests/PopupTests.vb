@@ -6,29 +6,10 @@ Imports SuiteForms = VellaZa.Suite.Controls.Forms
 
 Public Class PopupTests
 
-    Private Shared Function Open(Of T As System.Windows.Forms.Form)() As T
-        Application.DoEvents()
-        Return Application.OpenForms.OfType(Of T)().Single()
-    End Function
-
-    ''' <summary>Runs the action once the modal dialog that the call opens is shown.</summary>
-    Private Shared Sub WhenShown(ByVal action As Action)
-        Dim timer As New Timer With {.Interval = 50}
-        AddHandler timer.Tick, Sub()
-                                   timer.Dispose()
-                                   action()
-                               End Sub
-        timer.Start()
-    End Sub
-
-    Private Shared Sub Raise(ByVal target As Object, ByVal method As String, ByVal e As EventArgs)
-        GetType(Control).GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {e})
-    End Sub
-
     <Fact>
     Public Sub KeyDescriptionPopupOpensBelowAndPutsTheChosenKeyInTheTextBox()
         Dim box As New TextBox With {.Text = "Hello ", .Location = New Point(20, 30)}
-        Using form As System.Windows.Forms.Form = ControlsTests.Show(box)
+        Using form As System.Windows.Forms.Form = Show(box)
             box.Select(box.TextLength, 0)
             Popup.ShowKeyDescriptionPopup({New KeyValueContainer.KeyDescription("%name%", "The user's name")}.ToList(), box, box, Popup.PopupPosition.Bottom)
             Dim shown As SuiteForms.Popup = Open(Of SuiteForms.Popup)()
@@ -44,7 +25,7 @@ Public Class PopupTests
     <Fact>
     Public Sub ProcessesPopupReturnsTheChosenProcess()
         Dim box As New TextBox With {.Width = 300}
-        Using form As System.Windows.Forms.Form = ControlsTests.Show(box)
+        Using form As System.Windows.Forms.Form = Show(box)
             WhenShown(Sub()
                           Dim container As ProcessesContainer = DirectCast(Open(Of SuiteForms.Popup)().PopupContainer, ProcessesContainer)
                           Dim own As ListViewItem = container.lvwProcesses.Items.Cast(Of ListViewItem)().First(Function(i) DirectCast(i.Tag, Process).Id = Process.GetCurrentProcess().Id)
@@ -59,7 +40,7 @@ Public Class PopupTests
     <Fact>
     Public Sub HotKeyDropDownSetsTheWindowsModifier()
         Dim hotKeyBox As New HotKeyTextBox With {.Width = 150}
-        Using form As System.Windows.Forms.Form = ControlsTests.Show(hotKeyBox)
+        Using form As System.Windows.Forms.Form = Show(hotKeyBox)
             hotKeyBox.HotKey = Keys.F5
             Raise(hotKeyBox, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, hotKeyBox.Width - 5, 5, 0))
             Dim shown As SuiteForms.Popup = Open(Of SuiteForms.Popup)()
@@ -75,7 +56,7 @@ Public Class PopupTests
     Public Sub PopupSliderCallsBackWithTheValue()
         Dim button As New System.Windows.Forms.Button()
         Dim values As New List(Of Integer)
-        Using form As System.Windows.Forms.Form = ControlsTests.Show(button)
+        Using form As System.Windows.Forms.Form = Show(button)
             PopupSlider.Show(form, button, Sub(value) values.Add(value), 0, 10, 5)
             Open(Of SuiteForms.PopupSlider)().trkValue.Value = 8
             Assert.Equal({8}, values)
@@ -85,7 +66,7 @@ Public Class PopupTests
     <Fact>
     Public Sub ErrorOverlayDimsTheControlAndClosesOnAClick()
         Dim panel As New Panel With {.Size = New Size(200, 100), .Location = New Point(10, 10)}
-        Using form As System.Windows.Forms.Form = ControlsTests.Show(panel)
+        Using form As System.Windows.Forms.Form = Show(panel)
             Overlay.ShowErrorOverlay(panel, "Disk full")
             Dim overlays = Application.OpenForms.OfType(Of SuiteForms.Overlays.BaseOverlay)().ToList()
             Assert.Equal(2, overlays.Count)
@@ -131,7 +112,7 @@ Public Class PopupTests
     Public Sub TreeViewDragShowsTheToolTipAndMovesTheNode()
         Dim tree As New VellaZa.Suite.Controls.TreeView With {.AllowDragDropNodes = True, .Size = New Size(200, 200)}
         Dim folder As TreeNode = tree.Nodes.Add("Folder"), file As TreeNode = tree.Nodes.Add("File")
-        Using form As System.Windows.Forms.Form = ControlsTests.Show(tree)
+        Using form As System.Windows.Forms.Form = Show(tree)
             Dim target As Point = tree.PointToScreen(New Point(folder.Bounds.X + 2, folder.Bounds.Y + 2))
             Dim data As New DataObject(file)
             Raise(tree, "OnDragOver", New DragEventArgs(data, 0, target.X, target.Y, DragDropEffects.Move, DragDropEffects.None))
