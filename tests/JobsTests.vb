@@ -155,7 +155,20 @@ Public Class JobsTests
             grid.Items.Add(New LabelGrid.Item("Second"))
             Assert.Equal(New Point(100, 20), grid.Items(1).Child.Location)
 
-            map.Items.AddRange({New ItemMap.Item(map, ItemMap.ItemStates.Good), New ItemMap.Item(map, ItemMap.ItemStates.Bad)})
+            Dim list As New ItemList With {.Top = 300, .Size = New Size(200, 60)}
+            form.Controls.Add(list)
+            list.Items.AddRange({New ItemList.Item("one", "1"), New ItemList.Item("two", "2")})
+            list.CalculateBounds()
+            Dim row As Rectangle = list.Items(1).Bounds
+            Dim listClicked As Object = Nothing
+            AddHandler list.ItemClick, Sub(s, e) listClicked = s
+            Raise(list, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 5, row.Top + 2, 0))
+            Raise(list, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 5, row.Top + 2, 0))
+            Assert.Equal({False, True}, list.Items.Select(Function(i) i.IsHighlighted))
+            Assert.Same(list.Items(1), listClicked)
+
+            map.Items.AddRange(
+{New ItemMap.Item(map, ItemMap.ItemStates.Good), New ItemMap.Item(map, ItemMap.ItemStates.Bad)})
             map.UpdateItems()
             Dim hit As ItemMap.Item = Nothing
             AddHandler map.ItemClicked, Sub(s, e) hit = e.NewItem

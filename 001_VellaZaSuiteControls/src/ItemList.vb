@@ -90,9 +90,27 @@ Public Class ItemList
 
 #Region "States"
 
+    ''' <summary>
+    ''' The row under the mouse is highlighted.
+    ''' </summary>
     Private Sub ItemList_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
-
+        For Each item As Item In _items
+            Dim isUnderMouse As Boolean = item.Bounds.Contains(e.Location)
+            If item.IsHighlighted <> isUnderMouse Then
+                item.IsHighlighted = isUnderMouse
+                Invalidate(item.Bounds)
+            End If
+        Next
     End Sub
+
+    ''' <summary>
+    ''' A click on a row raises ItemClick with that row's Item as the sender.
+    ''' </summary>
+    Private Sub ItemList_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseClick
+        Dim clicked As Item = _items.FirstOrDefault(Function(item) item.Bounds.Contains(e.Location))
+        If clicked IsNot Nothing Then RaiseEvent ItemClick(clicked, EventArgs.Empty)
+    End Sub
+
 
 #End Region
 
