@@ -48,8 +48,7 @@ Namespace IO
             End Function
 
             Public Shared Sub SaveJson(ByVal value As Object, ByVal fileName As String, ByVal options As SerializerOptions)
-                Global.System.IO.File.WriteAllText(fileName, JsonConvert.SerializeObject(value, Formatting.Indented, New VersionConverter())
-)
+                Global.System.IO.File.WriteAllText(fileName, JsonConvert.SerializeObject(value, Formatting.Indented, New VersionConverter()))
             End Sub
 
         End Class
