@@ -27,6 +27,9 @@ Public Class ControlsTests
             AddHandler combo.SelectedItemChanged, Sub(s, e) changed = e.NewItem
             combo.SelectedIndex = 1
             Assert.Equal("Two", changed.Text)
+            Dim zero As New ComboBoxEx.ComboBoxExItem With {.Text = "Zero"}
+            combo.Items.Insert(0, zero)
+            Assert.Same(zero, DirectCast(combo, System.Windows.Forms.ComboBox).Items(0))
 
             Dim clicked As Boolean
             AddHandler panel.Button1Clicked, Sub(s, e) clicked = True
@@ -38,6 +41,29 @@ Public Class ControlsTests
             Using shot As New Bitmap(html.Width, html.Height)
                 html.DrawToBitmap(shot, New Rectangle(Point.Empty, shot.Size))
                 Assert.Contains(Enumerable.Range(0, shot.Width).SelectMany(Function(x) Enumerable.Range(0, shot.Height).Select(Function(y) shot.GetPixel(x, y))), Function(c) c.R > 200 AndAlso c.G < 80)
+            End Using
+            html.Text = "ab"
+            Using shot As New Bitmap(html.Width, html.Height)
+                html.DrawToBitmap(shot, New Rectangle(Point.Empty, shot.Size))
+                Assert.DoesNotContain(Enumerable.Range(0, shot.Width).SelectMany(Function(x) Enumerable.Range(0, shot.Height).Select(Function(y) shot.GetPixel(x, y))), Function(c) c.R > 200 AndAlso c.G < 80)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ManagedMagnifierCentresTheCursor()
+        Dim target As New Panel With {.BackColor = Color.White, .Size = New Size(400, 300)}
+        Dim spot As New Panel With {.BackColor = Color.Black, .Bounds = New Rectangle(195, 145, 10, 10)}
+        target.Controls.Add(spot)
+        Dim magnifier As New ManagedMagnifier With {.Left = 420, .Size = New Size(160, 160), .Zoom = 4, .ShowGrid = False, .ShowCrosshair = False}
+        Using form As System.Windows.Forms.Form = Show(target, magnifier)
+            magnifier.Enabled = True
+            Cursor.Position = spot.PointToScreen(New Point(5, 5))
+            Dim settled As Date = Date.Now.AddMilliseconds(300)
+            WaitFor(Function() Date.Now > settled)
+            Using shot As New Bitmap(160, 160)
+                magnifier.DrawToBitmap(shot, New Rectangle(0, 0, 160, 160))
+                Assert.Equal(Color.Black.ToArgb(), shot.GetPixel(80, 80).ToArgb())
             End Using
         End Using
     End Sub

@@ -56,7 +56,9 @@ Public Class FolderTests
             Assert.Equal({"alpha", "beta"}, tree.SelectedNode.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text).OrderBy(Function(t) t))
             Dim beta As TreeNode = tree.SelectedNode.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "beta")
             Assert.IsType(Of FolderTreeViewOld.PlaceholderNode)(beta.Nodes(0))
+            Dim selections As Integer = types.Count
             tree.SelectedNode = beta
+            Assert.Equal({selections + 1, 0}, {types.Count, If(beta.IsExpanded, 1, 0)})
             Assert.Equal(FolderTreeView.NodeTypes.Folder, types.Last())
             Assert.Equal(Path.Combine(folder, "beta"), paths.Last().TrimEnd(Path.DirectorySeparatorChar))
             tree.SelectedNode = tree.Nodes(0)

@@ -76,9 +76,16 @@ Public Class JobsTests
 
         Dim listPage As New ListPage()
         listPage.Pages.Add(New ListPageItem("Added") With {.Panel = New Panel()})
-        host = New DesignerHost(listPage, Sub(dialog) DirectCast(dialog, System.Windows.Forms.Form).Close())
+        host = New DesignerHost(listPage, Sub(dialog)
+                                              Dim buttons = dialog.Controls.OfType(Of System.Windows.Forms.Button)()
+                                              buttons.Single(Function(b) b.Text = "Add").PerformClick()
+                                              buttons.Single(Function(b) b.Text = "OK").PerformClick()
+                                          End Sub)
         Call New ListPageItemCollectionEditor(GetType(ListPageItemCollection)).EditValue(host, host, listPage.Pages)
         Assert.Equal("Added", listPage.Controls.OfType(Of System.Windows.Forms.TreeView)().Single().Nodes(0).Text)
+        listPage.SelectedPage = listPage.Pages(1)
+        Assert.Same(listPage, listPage.SelectedPage.ListPage)
+        Assert.IsType(Of ListPageItemConverter)(TypeDescriptor.GetConverter(GetType(ListPageItem)))
     End Sub
 
     <Fact>
@@ -136,11 +143,26 @@ Public Class JobsTests
             flexi.Redraw()
             flexi.Controls.OfType(Of System.Windows.Forms.Button)().Single().PerformClick()
             Assert.Equal("go", clicked)
+            Dim red As New Bitmap(4, 4)
+            Graphics.FromImage(red).Clear(Color.Red)
+            flexi.Images.Add(New FlexiPanel.ImageItem(red, 10, 10))
+            Using shot As New Bitmap(300, 100)
+                flexi.DrawToBitmap(shot, New Rectangle(0, 0, 300, 100))
+                Assert.Equal(Color.Red.ToArgb(), shot.GetPixel(11, 11).ToArgb())
+            End Using
 
             tabs.TabPages.Add(New TabControlExPage With {.Text = "One"})
             tabs.TabPages.Add(New TabControlExPage With {.Text = "Two"})
             tabs.PageIndex = 1
             Assert.Equal("Two", tabs.ActiveTabPage.Text)
+            tabs.TabPages.Add(New TabControlExPage With {.Text = "Three"})
+            tabs.PageIndex = 0
+            Dim strip As TabControlExTabs = tabs.Controls.OfType(Of TabControlExTabs)().Single()
+            Using shot As New Bitmap(strip.Width, strip.Height)
+                strip.DrawToBitmap(shot, New Rectangle(Point.Empty, shot.Size))
+                ' The third title is drawn in orange in its own slot, below the second.
+                Assert.Contains(Enumerable.Range(0, shot.Width).SelectMany(Function(x) Enumerable.Range(64, shot.Height - 64).Select(Function(y) shot.GetPixel(x, y))), Function(c) c.R > 200 AndAlso c.B < 100)
+            End Using
 
             Dim first As New ListPageItem("First"), second As New ListPageItem("Second")
             pages.Pages.AddRange({first, second})
@@ -158,7 +180,9 @@ Public Class JobsTests
             Dim list As New ItemList With {.Top = 300, .Size = New Size(200, 60)}
             form.Controls.Add(list)
             list.Items.AddRange({New ItemList.Item("one", "1"), New ItemList.Item("two", "2")})
+            list.Columns.AddRange({New ItemList.Column(120), New ItemList.Column(80)})
             list.CalculateBounds()
+            Assert.Equal({0, 120}, list.Items(1).Text.Select(Function(t) t.Bounds.X))
             Dim row As Rectangle = list.Items(1).Bounds
             Dim listClicked As Object = Nothing
             AddHandler list.ItemClick, Sub(s, e) listClicked = s
@@ -189,6 +213,11 @@ Public Class JobsTests
         tree.MoveItemToBottom(tree.Nodes(0))
         tree.MoveItemDown(tree.Nodes(0))
         Assert.Equal("c,a,b", order())
+        Dim b1 As TreeNode = b.Nodes.Add("b1"), b2 As TreeNode = b.Nodes.Add("b2")
+        tree.MoveItemUp(b2)
+        tree.MoveItemDown(b1)
+        Assert.Equal("c,a,b", order())
+        Assert.Equal({b2, b1}, b.Nodes.Cast(Of TreeNode)())
     End Sub
 
     <Fact>
@@ -244,6 +273,9 @@ Public Class JobsTests
         layout.Load()
         Assert.Equal({100, 0}, {list.Columns(0).Width, list.Columns(1).Width})
         Assert.False(layout.List(1).Visible)
+        list.Items(0).Selected = True
+        Common.ListView.SelectItems(list, Common.ListView.ItemSelections.Inverse)
+        Assert.Equal({1, 2}, list.SelectedIndices.Cast(Of Integer)())
         form.Dispose()
     End Sub
 
@@ -259,6 +291,8 @@ Public Class JobsTests
             Utility.File.LoadXml(Of CommonForm.Metric)(file).Apply(form)
             Assert.Equal(New Rectangle(50, 60, 300, 200), form.Bounds)
             IO.File.Delete(file)
+            Call New Utility.NativeWindow(form).Dispose()
+            Assert.True(form.IsHandleCreated)
             form.CloseAsync()
             WaitFor(Function() form.IsDisposed)
             Assert.True(form.IsDisposed)
@@ -314,9 +348,10 @@ Public Class JobsTests
     Public Sub AboutBoxShowsItsDisclaimer()
 
 
-        Using about As New Forms.About()
+        Using about As New Forms.About With {.BottomLinkText = "Home page"}
             about.Show()
             Assert.StartsWith("This software is provided", about.labDisclaimer.Text)
+            Assert.True(about.lnkBottomLink.Visible)
         End Using
     End Sub
 End Class

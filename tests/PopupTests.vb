@@ -20,6 +20,23 @@ Public Class PopupTests
             Assert.Equal("Hello %name%", box.Text)
             Assert.True(shown.IsDisposed)
         End Using
+        Dim combo As New ComboBox With {.Text = "Log_%NAME%"}
+        Dim errors As New List(Of Exception)
+        Dim onError As Threading.ThreadExceptionEventHandler = Sub(s, e) errors.Add(e.Exception)
+        AddHandler Application.ThreadException, onError
+        Using form As System.Windows.Forms.Form = Show(combo)
+            Popup.ShowKeyDescriptionPopup({New KeyValueContainer.KeyDescription("%NAME%", "Name")}.ToList(), combo, combo, Popup.PopupPosition.Bottom, Popup.KeyDescriptionOptions.Unique)
+            Dim shown As SuiteForms.Popup = Open(Of SuiteForms.Popup)()
+            Dim list As System.Windows.Forms.ListView = DirectCast(shown.PopupContainer, KeyValueContainer).lvwKeys
+            Dim spot As Point = list.PointToScreen(New Point(20, list.Items(0).Bounds.Top + 5))
+            Process.Start("xdotool", $"mousemove {spot.X} {spot.Y} click --repeat 2 --delay 80 1").WaitForExit()
+            WaitFor(Function() shown.IsDisposed)
+            Dim settled As Date = Date.Now.AddMilliseconds(300)
+            WaitFor(Function() Date.Now > settled)
+            Assert.Equal("Log_%NAME%", combo.Text)
+        End Using
+        RemoveHandler Application.ThreadException, onError
+        Assert.Empty(errors)
     End Sub
 
     <Fact>
@@ -101,6 +118,10 @@ Public Class PopupTests
     Public Sub ToastShowsTitleAndText()
         Toast.Queue("Saved", "All files were saved.", New Bitmap(16, 16), Toast.ToastOptions.None)
         Dim window As SuiteForms.ToastForm = Open(Of SuiteForms.ToastForm)()
+        Toast.Queue("Next", "Shown above the first.", Toast.ToastOptions.None)
+        Dim above As SuiteForms.ToastForm = Application.OpenForms.OfType(Of SuiteForms.ToastForm)().Last()
+        Assert.False(above.Bounds.IntersectsWith(window.Bounds))
+        above.Close()
         Dim texts = window.Controls(0).Controls.OfType(Of Label)().Select(Function(l) l.Text).ToList()
         Assert.Contains("Saved", texts)
         Assert.Contains("All files were saved.", texts)

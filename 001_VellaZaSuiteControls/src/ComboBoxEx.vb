@@ -781,7 +781,8 @@ Partial Public Class ComboBoxEx
 			Select Case e.Action
 				Case NotifyCollectionChangedAction.Add
 					For Each item As ComboBoxExBaseItem In e.NewItems
-						MyBase.Items.Add(item)
+						' Insert carries its index; the other adds append.
+						If e.NewStartingIndex < 0 Then MyBase.Items.Add(item) Else MyBase.Items.Insert(e.NewStartingIndex, item)
 					Next
 				Case NotifyCollectionChangedAction.Remove
 					If e.OldItems IsNot Nothing Then
@@ -1024,7 +1025,7 @@ Partial Public Class ComboBoxEx
 
 		Public Sub Insert(ByVal index As Integer, ByVal item As ComboBoxExBaseItem) Implements IList(Of ComboBoxExBaseItem).Insert
 			list.Insert(index, item)
-			RaiseEvent CollectionChanged(Me, New NotifyCollectionChangedEventArgs(NotifyCollectionChangedAction.Add, item))
+			RaiseEvent CollectionChanged(Me, New NotifyCollectionChangedEventArgs(NotifyCollectionChangedAction.Add, item, index))
 		End Sub
 
 		Default Public Property Item(ByVal index As Integer) As ComboBoxExBaseItem Implements IList(Of ComboBoxExBaseItem).Item

@@ -62,7 +62,7 @@ Partial Public Class FlexiPanel
     ''' Images
     ''' </summary>
     ''' <remarks></remarks>
-    Private _images As New FlexiPanelImageItemCollection(Me)
+    Private WithEvents _images As New FlexiPanelImageItemCollection(Me)
 
     ''' <summary>
     ''' Borders
@@ -119,6 +119,14 @@ Partial Public Class FlexiPanel
     ''' its setter moves this handler to the new collection.
     ''' </summary>
     Friend Sub _texts_CollectionChanged(ByVal sender As Object, ByVal e As NotifyCollectionChangedEventArgs) Handles _texts.CollectionChanged
+        MyBase.Invalidate()
+    End Sub
+
+    ''' <summary>
+    ''' Images are baked into the cached bitmap, so a change to the collection redraws it.
+    ''' </summary>
+    Friend Sub _images_CollectionChanged(ByVal sender As Object, ByVal e As NotifyCollectionChangedEventArgs) Handles _images.CollectionChanged
+        Redraw()
         MyBase.Invalidate()
     End Sub
 

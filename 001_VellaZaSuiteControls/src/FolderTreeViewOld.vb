@@ -283,7 +283,8 @@ Public Class FolderTreeViewOld
                 Dim oldPath As String = _path
                 _path = value
                 RaiseEvent PathChanged(Me, New PathChangedEventArgs(oldPath, _path))
-                NavigateToPath()
+                ' A click sets the selected node's own path, which needs no navigation.
+                If SelectedBaseNode Is Nothing OrElse SelectedBaseNode.Path <> value Then NavigateToPath()
             Else
                 _path = value
             End If

@@ -251,6 +251,8 @@ Partial Public Class HtmlLabel
         Dim disposeG As Boolean = (g Is Nothing)
         If disposeG Then
             g = Graphics.FromImage(Me._bitmap)
+            ' The bitmap still holds the last text; clear it before drawing the new one.
+            g.Clear(Me.BackColor)
         End If
 
         Dim c As Char

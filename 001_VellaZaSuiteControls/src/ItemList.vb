@@ -209,12 +209,13 @@ Public Class ItemList
             Item.Bounds = New Rectangle(0, y, Me.Width, Font.Height + 2)
 
             For Each Text As TextItem In Item.Text
-                ' Increment the x position by the width of the previous 
-                ' column if necessary.
-                If columnIndex <= _columns.Count - 1 Then x = x + _columns(columnIndex).Width
-
                 ' Set subitem bounds
                 Text.Bounds = New Rectangle(x, y, 80, Font.Height + 2)
+
+                ' Increment the x position by the width of this column, so the
+                ' next subitem starts after the previous column.
+                If columnIndex <= _columns.Count - 1 Then x = x + _columns(columnIndex).Width
+
 
                 ' Increment the column index to get the next column width
                 columnIndex = columnIndex + 1

@@ -155,7 +155,7 @@ End Class
 ' *
 ' ************************************************************
 '
-<TypeConverter("ListPageItemConverter")> _
+<TypeConverter(GetType(ListPageItemConverter))> _
 Public Class ListPageItem
     'private Fields
     Private _text As String = ""
@@ -293,21 +293,29 @@ Public Class ListPageItemCollection
     End Function
 
     Public Overloads Function Add(ByVal item As ListPageItem) As Integer
+        Dim result As Integer = Me.List.Add(item)
+        Me.Owner.BuildPages()
+        Return result
+
+    End Function
+
+    ''' <summary>
+    ''' Runs for Add and for IList.Add, which the collection editor uses. The editor re-adds the
+    ''' pages it keeps, so a page that has a panel keeps it.
+    ''' </summary>
+    Protected Overrides Sub OnInsert(ByVal index As Integer, ByVal value As Object)
+        Dim item As ListPageItem = CType(value, ListPageItem)
         item.ListPage = Me.Owner
         ' Each page gets its own panel. It starts hidden and is shown only when SelectedPage
         ' is set to this page.
-        item.Panel = New Panel With {.Dock = DockStyle.Fill, .Visible = False}
+        If item.Panel Is Nothing Then item.Panel = New Panel With {.Dock = DockStyle.Fill, .Visible = False}
         If item.Image IsNot Nothing Then
             ' Pages that share one Image instance share one key, so each image is stored once.
             If Not Me.Owner.ImageList.Images.ContainsKey(item.Image.GetHashCode) Then
                 Me.Owner.ImageList.Images.Add(item.Image.GetHashCode, item.Image)
             End If
         End If
-        Dim result As Integer = Me.List.Add(item)
-        Me.Owner.BuildPages()
-        Return result
-
-    End Function
+    End Sub
 
     Public Sub AddRange(ByVal pages() As ListPageItem)
         If pages Is Nothing Then

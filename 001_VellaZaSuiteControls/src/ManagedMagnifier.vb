@@ -271,8 +271,9 @@ Public Class ManagedMagnifier
     End Sub
 
     Private Sub tmrUpdateMagnifier_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrUpdateMagnifier.Tick
-        ' Screen coordinates: the cursor position minus half the control's size.
-        _sourceArea = New Drawing.Point(System.Windows.Forms.Cursor.Position.X - (Me.Width \ 2), System.Windows.Forms.Cursor.Position.Y - (Me.Height \ 2))
+        ' Screen coordinates: the cursor position minus half the captured chunk, so the cursor is
+        ' at the centre at every zoom.
+        _sourceArea = New Drawing.Point(System.Windows.Forms.Cursor.Position.X - CInt(_screenChunkWidth / 2), System.Windows.Forms.Cursor.Position.Y - CInt(_screenChunkHeight / 2))
         Me.Invalidate()
     End Sub
 

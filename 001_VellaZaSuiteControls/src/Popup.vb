@@ -150,7 +150,7 @@ Public Class Popup
   End Sub
 
   Public Shared Sub ShowKeyDescriptionPopup(keyValues As List(Of KeyValueContainer.KeyDescription), parentControl As Control, parentComboBox As ComboBox, position As PopupPosition, Optional options As KeyDescriptionOptions = KeyDescriptionOptions.None)
-    Dim keyContainer = New KeyValueContainer(keyValues, parentComboBox, KeyDescriptionOptions.None)
+    Dim keyContainer = New KeyValueContainer(keyValues, parentComboBox, options)
     Dim keyPopup As New Popup(parentControl, keyContainer)
     keyPopup.Show(parentControl.FindForm, position)
   End Sub

@@ -217,8 +217,8 @@ Partial Public Class TabControlExTabs
             For Each page As TabControlExPage In tabControl.TabPages
                 If tabRectangleSelected Is Nothing OrElse tabRectangleSelected.RelatedPage IsNot page Then
                     gfx.DrawString(page.Text, Me.Font, brush, New Rectangle(17, yCoord + 1, Me.ClientSize.Width - 20, _tabHeight), fmt)
-                    yCoord += _tabHeight
                 End If
+                yCoord += _tabHeight
             Next
         End Using
 

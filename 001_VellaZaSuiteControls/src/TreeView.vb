@@ -409,6 +409,9 @@ Public Class TreeView
             End If
         End If
 
+        'the node moves among its siblings: its parent's nodes, or the tree's for a top-level node
+        Dim siblings As TreeNodeCollection = If(node.Parent Is Nothing, Me.Nodes, node.Parent.Nodes)
+
         'make sure the node has somewhere to go
         If node.Index <> 0 Then
             ' Suppresses redrawing between the remove and the insert, so the node never flickers
@@ -420,10 +423,10 @@ Public Class TreeView
             Dim insertIndex As Integer = node.Index - 1 'the index we're moving to
 
             'remove the node
-            Me.Nodes.RemoveAt(node.Index)
+            siblings.RemoveAt(node.Index)
 
             'insert the node in the new location
-            Me.Nodes.Insert(insertIndex, node)
+            siblings.Insert(insertIndex, node)
 
             'note: reselect node or treeview will forget that it's selected
             Me.SelectedNode = node
@@ -449,8 +452,10 @@ Public Class TreeView
             End If
         End If
 
+        Dim siblings As TreeNodeCollection = If(node.Parent Is Nothing, Me.Nodes, node.Parent.Nodes)
+
         'make sure the node has somewhere to go
-        If node.Index < (Me.Nodes.Count - 1) Then
+        If node.Index < (siblings.Count - 1) Then
             ' For example, a node at index 2 of 5 is removed, leaving 4 nodes, and is inserted at
             ' 3. It ends one place lower.
             Dim insertIndex As Integer = node.Index + 1 'the index we're moving to
@@ -458,10 +463,10 @@ Public Class TreeView
             Me.BeginUpdate()
 
             'remove the node
-            Me.Nodes.RemoveAt(node.Index)
+            siblings.RemoveAt(node.Index)
 
             'insert the node in the new location
-            Me.Nodes.Insert(insertIndex, node)
+            siblings.Insert(insertIndex, node)
 
             'note: reselect node or treeview will forget that it's selected
             Me.SelectedNode = node
@@ -487,14 +492,16 @@ Public Class TreeView
             End If
         End If
 
+        Dim siblings As TreeNodeCollection = If(node.Parent Is Nothing, Me.Nodes, node.Parent.Nodes)
+
         If node.Index > 0 Then
             Me.BeginUpdate()
 
             'remove the node
-            Me.Nodes.RemoveAt(node.Index)
+            siblings.RemoveAt(node.Index)
 
             'insert the node in the new location
-            Me.Nodes.Insert(0, node)
+            siblings.Insert(0, node)
 
             'note: reselect node or treeview will forget that it's selected
             Me.SelectedNode = node
@@ -520,15 +527,17 @@ Public Class TreeView
             End If
         End If
 
+        Dim siblings As TreeNodeCollection = If(node.Parent Is Nothing, Me.Nodes, node.Parent.Nodes)
+
         'make sure the node has somewhere to go
-        If node.Index < (Me.Nodes.Count - 1) Then
+        If node.Index < (siblings.Count - 1) Then
             Me.BeginUpdate()
 
             'remove the node
-            Me.Nodes.RemoveAt(node.Index)
+            siblings.RemoveAt(node.Index)
 
             'insert the node in the new location
-            Me.Nodes.Insert(Me.Nodes.Count, node)
+            siblings.Insert(siblings.Count, node)
 
             'note: reselect node or treeview will forget that it's selected
             Me.SelectedNode = node

@@ -307,8 +307,9 @@ Partial Public Class ListView
     End Sub
 
     Public Shared Sub SelectItems(ByVal listView As System.Windows.Forms.ListView, ByVal mode As VellaZa.Suite.Controls.Common.ListView.ItemSelections)
-        ' The existing selection is cleared before the mode is applied to each item.
-        If listView IsNot Nothing AndAlso listView.SelectedItems.Count > 0 Then
+        ' The existing selection is cleared before the mode is applied to each item, except for
+        ' Inverse, which inverts the selection as it was.
+        If listView IsNot Nothing AndAlso mode <> ItemSelections.Inverse AndAlso listView.SelectedItems.Count > 0 Then
             listView.SelectedItems.Clear()
         End If
 

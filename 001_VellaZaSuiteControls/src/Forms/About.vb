@@ -242,11 +242,10 @@ Public Class About
         Set(ByVal value As String)
             _bottomLinkText = value
             lnkBottomLink.Text = value
-            ' An empty text hides both the icon and the link. The link's visibility follows the
-            ' icon's, so setting BottomLinkImage alone never shows anything. Value must not be
-            ' Nothing.
+            ' An empty text hides both the icon and the link, so setting BottomLinkImage alone
+            ' never shows anything. Value must not be Nothing.
             picBottomLink.Visible = value.Length > 0
-            lnkBottomLink.Visible = picBottomLink.Visible
+            lnkBottomLink.Visible = value.Length > 0
         End Set
     End Property
     Private _bottomLinkText As String = ""

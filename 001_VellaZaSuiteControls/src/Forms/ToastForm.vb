@@ -21,7 +21,9 @@ Namespace Forms
             toastControl.Dock = DockStyle.Fill
             Me.Controls.Add(toastControl)
             Dim area As Rectangle = Screen.PrimaryScreen.WorkingArea
-            Location = New Point(area.Right - Width - 8, area.Bottom - Height - 8)
+            ' Stacked above the toasts still open, so none covers another.
+            Dim bottom As Integer = Application.OpenForms.OfType(Of ToastForm)().Select(Function(t) t.Top).DefaultIfEmpty(area.Bottom).Min()
+            Location = New Point(area.Right - Width - 8, bottom - Height - 8)
         End Sub
 
         Protected Overrides ReadOnly Property ShowWithoutActivation As Boolean

@@ -31,7 +31,8 @@ Namespace Utility
 		Protected Overridable Sub Dispose(disposing As Boolean)
 			If Not Me.disposedValue Then
 				If disposing Then
-					DestroyHandle()
+					' The handle is the form's; it is released, not destroyed.
+					ReleaseHandle()
 				End If
 			End If
 			Me.disposedValue = True

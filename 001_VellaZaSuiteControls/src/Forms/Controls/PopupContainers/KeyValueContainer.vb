@@ -64,7 +64,9 @@ Namespace Forms.Controls.PopupContainers
         End Sub
 
         Private Sub lvwKeys_ItemActivate(ByVal sender As Object, ByVal e As EventArgs) Handles lvwKeys.ItemActivate
-            If lvwKeys.SelectedItems.Count > 0 Then Choose(lvwKeys.SelectedItems(0))
+            ' Chosen once the list has finished handling the click or key, since Choose closes
+            ' the pop-up.
+            If lvwKeys.SelectedItems.Count > 0 Then BeginInvoke(New Action(Of ListViewItem)(AddressOf Choose), lvwKeys.SelectedItems(0))
         End Sub
 
     End Class
