@@ -504,6 +504,17 @@ Partial Public Class Taskbar
             <PreserveSig()> Sub SetTabActive(ByVal hWndTab As IntPtr, ByVal hWndInsertBefore As IntPtr, ByVal dwReserved As UInteger)
 
             ''' <summary>
+            ''' Adds thumbnail toolbar buttons. This and the two methods below hold their vtable
+            ''' slots before SetOverlayIcon; nothing calls them, so the buttons stay as pointers.
+            ''' </summary>
+            <PreserveSig()> Sub ThumbBarAddButtons(ByVal hWnd As IntPtr, ByVal cButtons As UInteger, ByVal pButtons As IntPtr)
+
+            <PreserveSig()> Sub ThumbBarUpdateButtons(ByVal hWnd As IntPtr, ByVal cButtons As UInteger, ByVal pButtons As IntPtr)
+
+            <PreserveSig()> Sub ThumbBarSetImageList(ByVal hWnd As IntPtr, ByVal himl As IntPtr)
+
+
+            ''' <summary>
             ''' Applies an overlay to a window's taskbar button to indicate application status or a notification to the user.
             ''' </summary>
             ''' <param name="hwnd">The handle to the window whose associated taskbar button is

@@ -74,10 +74,10 @@ Public Class TextBoxEx
             _cueBanner = value
 
             If Not DesignMode Then
-                ' cueBannerEnabled is set only in the constructor. Without it, the new text is
-                ' stored but not sent to the window.
-                If cueBannerEnabled Then
+                ' Sent on Windows XP or later, as in the constructor.
+                If Utility.OperatingSystem.IsWindowsXpOrAbove Then
                     UnsafeNativeMethods.SendMessage(Handle, EM_SETCUEBANNER, IntPtr.Zero, _cueBanner)
+                    cueBannerEnabled = True
                 End If
             End If
         End Set

@@ -380,6 +380,56 @@ Partial Public Class ListView
 
 #End Region
 
+#Region "SetGroup"
+
+    ''' <summary>
+    ''' Sends LVM_SETGROUPINFO (Windows Vista and later) for the group. The list view knows the
+    ''' group by the framework's internal group ID.
+    ''' </summary>
+    Private Shared Function SetGroupInfo(listView As System.Windows.Forms.ListView, group As ListViewGroup, info As LVGROUP) As Boolean
+        info.cbSize = Marshal.SizeOf(GetType(LVGROUP))
+        Dim id As Integer = GetType(ListViewGroup).GetProperty("ID", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(group, Nothing)
+        Return UnsafeNativeMethods.SendMessage(listView.Handle, ListViewMessages.LVM_SETGROUPINFO, New IntPtr(id), info) <> New IntPtr(-1)
+    End Function
+
+    ''' <summary>
+    ''' Gives every group of the list view the state. Returns False when any group refused it.
+    ''' </summary>
+    Public Shared Function SetGroupState(listView As System.Windows.Forms.ListView, state As VellaZa.Suite.Controls.ListView.ListViewGroupState) As Boolean
+        Dim result As Boolean = True
+        For Each group As ListViewGroup In listView.Groups
+            result = SetGroupInfo(listView, group, New LVGROUP With {.mask = ListViewGroupFlags.LVGF_STATE, .stateMask = &HFF, .state = state}) AndAlso result
+        Next
+        Return result
+    End Function
+
+    Public Shared Sub SetGroupState(listView As System.Windows.Forms.ListView, group As ListViewGroup, state As VellaZa.Suite.Controls.ListView.ListViewGroupState)
+        SetGroupInfo(listView, group, New LVGROUP With {.mask = ListViewGroupFlags.LVGF_STATE, .stateMask = &HFF, .state = state})
+    End Sub
+
+    Public Shared Sub SetGroupTitleImage(listView As System.Windows.Forms.ListView, group As ListViewGroup, imageIndex As Integer)
+        SetGroupInfo(listView, group, New LVGROUP With {.mask = ListViewGroupFlags.LVGF_TITLEIMAGE, .iTitleImage = imageIndex})
+    End Sub
+
+    Public Shared Sub SetGroupExtendedImage(listView As System.Windows.Forms.ListView, group As ListViewGroup, imageIndex As Integer)
+        SetGroupInfo(listView, group, New LVGROUP With {.mask = ListViewGroupFlags.LVGF_EXTENDEDIMAGE, .iExtendedImage = imageIndex})
+    End Sub
+
+    Public Shared Sub SetGroupSubtitle(listView As System.Windows.Forms.ListView, group As ListViewGroup, text As String)
+        SetGroupInfo(listView, group, New LVGROUP With {.mask = ListViewGroupFlags.LVGF_SUBTITLE, .pszSubtitle = text, .cchSubtitle = text.Length})
+    End Sub
+
+    ''' <summary>
+    ''' The footer's alignment is LVGA_FOOTER_LEFT (8) shifted by align; the header keeps the
+    ''' group's own alignment (LVGA_HEADER_LEFT 1, CENTER 2, RIGHT 4).
+    ''' </summary>
+    Public Shared Sub SetGroupFooter(listView As System.Windows.Forms.ListView, group As ListViewGroup, text As String, align As VellaZa.Suite.Controls.ListView.HeaderFooterAlign)
+        Dim headerAlign As Integer = If(group.HeaderAlignment = HorizontalAlignment.Left, 1, If(group.HeaderAlignment = HorizontalAlignment.Center, 2, 4))
+        SetGroupInfo(listView, group, New LVGROUP With {.mask = ListViewGroupFlags.LVGF_FOOTER Or ListViewGroupFlags.LVGF_ALIGN, .pszFooter = text, .cchFooter = text.Length, .uAlign = headerAlign Or (8 << align)})
+    End Sub
+
+#End Region
+
 #Region "GetItemHeight"
 
     Public Shared Function GetItemHeight(ByVal listView As System.Windows.Forms.ListView) As Integer

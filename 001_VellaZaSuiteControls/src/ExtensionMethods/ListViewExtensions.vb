@@ -94,28 +94,27 @@ Public Module ListViewExtensions
     End Function
 
     Public Function SetGroupState(ByVal listView As System.Windows.Forms.ListView, ByVal state As ListView.ListViewGroupState) As Boolean
-        SetGroupState(listView, state)
-        Return Nothing
+        Return VellaZa.Suite.Controls.Common.ListView.SetGroupState(listView, state)
     End Function
 
-    Public Sub SetGroupTitleImage(ByVal listView As System.Windows.Forms.ListView, ByVal group As ListView.ListViewGroupState, ByVal imageIndex As Integer)
-        SetGroupTitleImage(listView, group, imageIndex)
+    Public Sub SetGroupTitleImage(ByVal listView As System.Windows.Forms.ListView, ByVal group As System.Windows.Forms.ListViewGroup, ByVal imageIndex As Integer)
+        VellaZa.Suite.Controls.Common.ListView.SetGroupTitleImage(listView, group, imageIndex)
     End Sub
 
-    Public Sub SetGroupExtendedImage(ByVal listView As System.Windows.Forms.ListView, ByVal group As ListView.ListViewGroupState, ByVal imageIndex As Integer)
-        SetGroupExtendedImage(listView, group, imageIndex)
+    Public Sub SetGroupExtendedImage(ByVal listView As System.Windows.Forms.ListView, ByVal group As System.Windows.Forms.ListViewGroup, ByVal imageIndex As Integer)
+        VellaZa.Suite.Controls.Common.ListView.SetGroupExtendedImage(listView, group, imageIndex)
     End Sub
 
     Public Sub SetGroupState(ByVal listView As System.Windows.Forms.ListView, ByVal group As System.Windows.Forms.ListViewGroup, ByVal state As ListView.ListViewGroupState)
-        SetGroupState(listView, group, state)
+        VellaZa.Suite.Controls.Common.ListView.SetGroupState(listView, group, state)
     End Sub
 
     Public Sub SetGroupSubtitle(ByVal listView As System.Windows.Forms.ListView, ByVal group As System.Windows.Forms.ListViewGroup, ByVal text As String)
-        SetGroupSubtitle(listView, group, text)
+        VellaZa.Suite.Controls.Common.ListView.SetGroupSubtitle(listView, group, text)
     End Sub
 
     Public Sub SetGroupFooter(ByVal listView As System.Windows.Forms.ListView, ByVal group As System.Windows.Forms.ListViewGroup, ByVal text As String, ByVal align As ListView.HeaderFooterAlign)
-        SetGroupFooter(listView, group, text, align)
+        VellaZa.Suite.Controls.Common.ListView.SetGroupFooter(listView, group, text, align)
     End Sub
 
 

@@ -38,6 +38,10 @@ Namespace Utility.Win32
             Public Shared Function SendMessage(ByVal hWnd As IntPtr, ByVal msg As Integer, ByVal wParam As Boolean, ByVal lParam As IntPtr) As IntPtr
             End Function
 
+            <DllImport("user32.dll", CharSet:=CharSet.Unicode)>
+            Public Shared Function SendMessage(ByVal hWnd As IntPtr, ByVal msg As Integer, ByVal wParam As IntPtr, ByRef lParam As LVGROUP) As IntPtr
+            End Function
+
             <DllImport("user32.dll", EntryPoint:="SendMessageW")>
             Public Shared Function SendMessageAsInteger(ByVal hWnd As IntPtr, ByVal msg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As Integer
             End Function

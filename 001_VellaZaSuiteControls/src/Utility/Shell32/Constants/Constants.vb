@@ -181,6 +181,19 @@ Namespace Utility.Win32.Constants
         LVM_GETSUBITEMRECT = (LVM_FIRST + 56)
         LVM_GETITEMSTATE = (LVM_FIRST + 44)
         LVM_GETITEMTEXTW = (LVM_FIRST + 115)
+        LVM_SETGROUPINFO = (LVM_FIRST + 147)
+    End Enum
+
+    ''' <summary>
+    ''' The LVGROUP members that LVM_SETGROUPINFO sets.
+    ''' </summary>
+    Public Enum ListViewGroupFlags As Integer
+        LVGF_FOOTER = &H2
+        LVGF_STATE = &H4
+        LVGF_ALIGN = &H8
+        LVGF_SUBTITLE = &H100
+        LVGF_TITLEIMAGE = &H1000
+        LVGF_EXTENDEDIMAGE = &H2000
     End Enum
 
     Public Enum ListViewNotifications As Integer

@@ -32,6 +32,37 @@ Public Structure POINTS
     Public y As Integer
 End Structure
 
+''' <summary>
+''' A list view group's details for LVM_SETGROUPINFO (the Windows Vista layout).
+''' </summary>
+<System.Runtime.InteropServices.StructLayout(System.Runtime.InteropServices.LayoutKind.Sequential, CharSet:=System.Runtime.InteropServices.CharSet.Unicode)> _
+Public Structure LVGROUP
+    Public cbSize As Integer
+    Public mask As Integer
+    Public pszHeader As String
+    Public cchHeader As Integer
+    Public pszFooter As String
+    Public cchFooter As Integer
+    Public iGroupId As Integer
+    Public stateMask As Integer
+    Public state As Integer
+    Public uAlign As Integer
+    Public pszSubtitle As String
+    Public cchSubtitle As Integer
+    Public pszTask As String
+    Public cchTask As Integer
+    Public pszDescriptionTop As String
+    Public cchDescriptionTop As Integer
+    Public pszDescriptionBottom As String
+    Public cchDescriptionBottom As Integer
+    Public iTitleImage As Integer
+    Public iExtendedImage As Integer
+    Public iFirstItem As Integer
+    Public cItems As Integer
+    Public pszSubsetTitle As String
+    Public cchSubsetTitle As Integer
+End Structure
+
 <System.Runtime.InteropServices.StructLayout(System.Runtime.InteropServices.LayoutKind.Sequential)> _
 Public Structure RECT
     Public left As Integer
