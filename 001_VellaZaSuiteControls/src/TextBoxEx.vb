@@ -31,9 +31,10 @@ Public Class TextBoxEx
         tmrDelayedAcceptance = New Timer With {.Interval = 500}
 
         If Not DesignMode Then
-            If _cueBanner.IsNotEmpty AndAlso Utility.OperatingSystem.IsWindowsXpOrAbove Then
+            ' Cue banners need Windows XP or later; the CueBanner setter sends them once this is set.
+            cueBannerEnabled = Utility.OperatingSystem.IsWindowsXpOrAbove
+            If _cueBanner.IsNotEmpty AndAlso cueBannerEnabled Then
                 UnsafeNativeMethods.SendMessage(Handle, EM_SETCUEBANNER, IntPtr.Zero, _cueBanner)
-                cueBannerEnabled = True
             End If
         End If
 
@@ -74,10 +75,9 @@ Public Class TextBoxEx
             _cueBanner = value
 
             If Not DesignMode Then
-                ' Sent on Windows XP or later, as in the constructor.
-                If Utility.OperatingSystem.IsWindowsXpOrAbove Then
+                ' cueBannerEnabled is decided once, in the constructor: Windows XP or later.
+                If cueBannerEnabled Then
                     UnsafeNativeMethods.SendMessage(Handle, EM_SETCUEBANNER, IntPtr.Zero, _cueBanner)
-                    cueBannerEnabled = True
                 End If
             End If
         End Set
