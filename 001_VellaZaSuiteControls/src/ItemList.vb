@@ -216,7 +216,6 @@ Public Class ItemList
                 ' next subitem starts after the previous column.
                 If columnIndex <= _columns.Count - 1 Then x = x + _columns(columnIndex).Width
 
-
                 ' Increment the column index to get the next column width
                 columnIndex = columnIndex + 1
             Next

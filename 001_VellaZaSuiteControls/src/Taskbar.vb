@@ -513,7 +513,6 @@ Partial Public Class Taskbar
 
             <PreserveSig()> Sub ThumbBarSetImageList(ByVal hWnd As IntPtr, ByVal himl As IntPtr)
 
-
             ''' <summary>
             ''' Applies an overlay to a window's taskbar button to indicate application status or a notification to the user.
             ''' </summary>

@@ -114,7 +114,6 @@ Public Class PopupContainer
 #End Region
 
 #Region "Private variables"
-
     Private LinearGradientBrush As LinearGradientBrush
     Private ControlBounds As Rectangle
 #End Region
