@@ -40,12 +40,12 @@ Public Class ControlsTests
 
             Using shot As New Bitmap(html.Width, html.Height)
                 html.DrawToBitmap(shot, New Rectangle(Point.Empty, shot.Size))
-                Assert.Contains(Enumerable.Range(0, shot.Width).SelectMany(Function(x) Enumerable.Range(0, shot.Height).Select(Function(y) shot.GetPixel(x, y))), Function(c) c.R > 200 AndAlso c.G < 80)
+                Assert.Contains(Pixels(shot), Function(c) c.R > 200 AndAlso c.G < 80)
             End Using
             html.Text = "ab"
             Using shot As New Bitmap(html.Width, html.Height)
                 html.DrawToBitmap(shot, New Rectangle(Point.Empty, shot.Size))
-                Assert.DoesNotContain(Enumerable.Range(0, shot.Width).SelectMany(Function(x) Enumerable.Range(0, shot.Height).Select(Function(y) shot.GetPixel(x, y))), Function(c) c.R > 200 AndAlso c.G < 80)
+                Assert.DoesNotContain(Pixels(shot), Function(c) c.R > 200 AndAlso c.G < 80)
             End Using
         End Using
     End Sub

@@ -161,7 +161,7 @@ Public Class JobsTests
             Using shot As New Bitmap(strip.Width, strip.Height)
                 strip.DrawToBitmap(shot, New Rectangle(Point.Empty, shot.Size))
                 ' The third title is drawn in orange in its own slot, below the second.
-                Assert.Contains(Enumerable.Range(0, shot.Width).SelectMany(Function(x) Enumerable.Range(64, shot.Height - 64).Select(Function(y) shot.GetPixel(x, y))), Function(c) c.R > 200 AndAlso c.B < 100)
+                Assert.Contains(Pixels(shot, 64), Function(c) c.R > 200 AndAlso c.B < 100)
             End Using
 
             Dim first As New ListPageItem("First"), second As New ListPageItem("Second")
@@ -320,7 +320,7 @@ Public Class JobsTests
                 control.Size = New Size(160, 40)
                 Using shot As New Bitmap(160, 40)
                     control.DrawToBitmap(shot, New Rectangle(0, 0, 160, 40))
-                    Dim colours As Integer = Enumerable.Range(0, 160).SelectMany(Function(x) Enumerable.Range(0, 40).Select(Function(y) shot.GetPixel(x, y).ToArgb())).Distinct().Count()
+                    Dim colours As Integer = Pixels(shot).Select(Function(c) c.ToArgb()).Distinct().Count()
                     Assert.True(colours > 1, control.GetType().Name)
                 End Using
             Next

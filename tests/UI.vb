@@ -35,6 +35,11 @@ Friend Module UI
         timer.Start()
     End Sub
 
+    ''' <summary>The colours of a picture of a control, from row top down.</summary>
+    Function Pixels(ByVal shot As Bitmap, Optional ByVal top As Integer = 0) As IEnumerable(Of Color)
+        Return Enumerable.Range(0, shot.Width).SelectMany(Function(x) Enumerable.Range(top, shot.Height - top).Select(Function(y) shot.GetPixel(x, y)))
+    End Function
+
     Sub WaitFor(ByVal condition As Func(Of Boolean))
         Dim until As Date = Date.Now.AddSeconds(5)
         While Not condition() AndAlso Date.Now < until
