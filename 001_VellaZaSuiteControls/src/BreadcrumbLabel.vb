@@ -142,11 +142,16 @@ Partial Public Class BreadcrumbLabel
                 subtraction = 3
             End If
 
+            pathItemSize = TextRenderer.MeasureText(pathItemName, Font, e.ClipRectangle.Size, TextFormatFlags.NoPrefix Or
+                                                TextFormatFlags.WordEllipsis Or
+                                                TextFormatFlags.SingleLine)
             If Not item.IsMouseOver Then
-                pathItemSize = TextRenderer.MeasureText(pathItemName, Font, e.ClipRectangle.Size, TextFormatFlags.NoPrefix Or
-                                                    TextFormatFlags.WordEllipsis Or
-                                                    TextFormatFlags.SingleLine)
                 TextRenderer.DrawText(e.Graphics, pathItemName, Font, New Rectangle(runningXPos, 0, Width, Height), ForeColor,
+                                  TextFormatFlags.NoPrefix Or
+                                  TextFormatFlags.SingleLine Or
+                                  TextFormatFlags.WordEllipsis)
+            Else
+                TextRenderer.DrawText(e.Graphics, pathItemName, Font, New Rectangle(runningXPos, 0, Width, Height), SystemColors.HotTrack,
                                   TextFormatFlags.NoPrefix Or
                                   TextFormatFlags.SingleLine Or
                                   TextFormatFlags.WordEllipsis)
