@@ -301,7 +301,7 @@ Partial Public Class Button
     End Property
 
     <Category("")> _
-    <DefaultValue(GetType(SystemColors), "Control")> _
+    <DefaultValue(GetType(Color), "Control")> _
     <Description("")> _
     <[Browsable](True)> _
     Public Property NormalStartColor() As Color
@@ -316,7 +316,7 @@ Partial Public Class Button
     End Property
 
     <Category("")> _
-    <DefaultValue(GetType(SystemColors), "Control")> _
+    <DefaultValue(GetType(Color), "Control")> _
     <Description("")> _
     <[Browsable](True)> _
     Public Property NormalEndColor() As Color
@@ -461,8 +461,9 @@ Partial Public Class Button
         End Get
         Set(ByVal value As Color)
             _CheckedHighlightBorderColor = value
-            ' This only repaints. The checked border pen is built from these colours inside
-            ' RecreateGradientBrushes.
+            ' The checked border pen is built from these colours inside RecreateGradientBrushes,
+            ' so it is rebuilt before the repaint.
+            Call RecreateGradientBrushes()
             If _checkable AndAlso _checked Then Invalidate()
         End Set
     End Property
@@ -477,6 +478,7 @@ Partial Public Class Button
         End Get
         Set(ByVal value As Color)
             _checkedLowlightBorderColor = value
+            Call RecreateGradientBrushes()
             If _checkable AndAlso _checked Then Invalidate()
         End Set
     End Property
@@ -498,7 +500,7 @@ Partial Public Class Button
             ' The control disposes the previous font when a new one is set, including a font that
             ' was passed in earlier.
             If value IsNot Nothing Then
-                _font?.Dispose()
+                If value IsNot _font Then _font?.Dispose()
                 _fontBold?.Dispose()
                 _font = value
                 ' The bold variant is always derived from the current font and is used for the
@@ -595,6 +597,8 @@ Partial Public Class Button
             ' Clearing the image also clears both derived images and the image to draw, so nothing
             ' stale is painted.
             If _image Is Nothing Then
+                _imageCold?.Dispose()
+                _imageHot?.Dispose()
                 _imageCold = Nothing
                 _imageHot = Nothing
                 _imageToDraw = Nothing
@@ -603,13 +607,16 @@ Partial Public Class Button
             End If
 
             'Do cold image first
+            _imageCold?.Dispose()
+            _imageHot?.Dispose()
             _imageCold = Utility.Image.GreyscaleImage(_image, _imageColdAlpha)
 
             ' The hot image is a copy of the original, redrawn over itself with saturation factor
             ' 2.0.
             _imageHot = New Bitmap(_image)
-            Using g As Graphics = Graphics.FromImage(_imageHot)
-                g.DrawImage(_image, New Rectangle(0, 0, _image.Width, _image.Height), 0, 0, _image.Width, _image.Height, GraphicsUnit.Pixel, PictureBoxEx.GetSaturationImageAttributes(2.0F))
+            Using g As Graphics = Graphics.FromImage(_imageHot),
+                  atts As Imaging.ImageAttributes = PictureBoxEx.GetSaturationImageAttributes(2.0F)
+                g.DrawImage(_image, New Rectangle(0, 0, _image.Width, _image.Height), 0, 0, _image.Width, _image.Height, GraphicsUnit.Pixel, atts)
             End Using
 
             ' Reapplies the current mode so _imageToDraw points at one of the new images and the
@@ -656,10 +663,11 @@ Partial Public Class Button
             _imageColdAlpha = value
             If _image IsNot Nothing Then
                 'Do cold image
+                _imageCold?.Dispose()
                 _imageCold = Utility.Image.GreyscaleImage(_image, _imageColdAlpha)
                 ' The cold image is rebuilt from the original image, not from the previous cold
                 ' image.
-                If _imageMode = ImageModes.Cold Then Me.Invalidate()
+                If _imageMode = ImageModes.Cold Then ImageMode = _imageMode
             End If
         End Set
     End Property
@@ -729,6 +737,8 @@ Partial Public Class Button
     ''' colours, direction and size. It must run whenever any of these change.
     ''' </summary>
     Private Sub RecreateGradientBrushes()
+        ' The current brushes are kept while the control is too small for any gradient.
+        If Me.DisplayRectangle.Width < 1 OrElse Me.DisplayRectangle.Height < 1 OrElse Me.Width < 1 OrElse CInt(Height / 2.25) < 1 Then Exit Sub
         'Sanity
         If _normalGradientBrush IsNot Nothing Then _normalGradientBrush.Dispose()
         If _highlightGradientBrush IsNot Nothing Then _highlightGradientBrush.Dispose()
@@ -759,6 +769,7 @@ Partial Public Class Button
         _highlightGradientBrush.InterpolationColors = _blendColor
 
         'For normal back color
+        If _normalBackPen IsNot Nothing Then _normalBackPen.Dispose()
         _normalBackPen = New Pen(_normalStartColor)
 
     End Sub
