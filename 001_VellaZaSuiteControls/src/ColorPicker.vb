@@ -60,16 +60,16 @@ Public Class ColorPicker
     ''' Brings up the dialog, with the current title, and the specified color
     ''' </summary>
     Public Function ShowDialog(parent As System.Windows.Forms.Form, Colour As System.Drawing.Color) As System.Windows.Forms.DialogResult
-        ' This passes Nothing as the callback, so any callback set through ColorChangeCallback is
-        ' cleared. The parameterless overloads clear it too, since they chain through here.
-        Return ShowDialog(parent, Title, Colour, Nothing)
+        ' This passes the callback set through ColorChangeCallback, so it is kept. The parameterless
+        ' overloads keep it too, since they chain through here.
+        Return ShowDialog(parent, Title, Colour, ColorChangeCallback)
     End Function
 
     ''' <summary>
     ''' Brings up the dialog, with the specified title, and color
     ''' </summary>
     Public Function ShowDialog(parent As System.Windows.Forms.Form, title As String, Colour As System.Drawing.Color) As System.Windows.Forms.DialogResult
-        Return ShowDialog(parent, title, Colour, Nothing)
+        Return ShowDialog(parent, title, Colour, ColorChangeCallback)
     End Function
 
     ''' <summary>
