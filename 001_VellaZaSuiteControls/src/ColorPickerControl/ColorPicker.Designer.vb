@@ -17,7 +17,8 @@ Partial Class ColorPicker
 	Private components As System.ComponentModel.IContainer
 
 	<System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
-		Me.tmrColourCopied = New System.Windows.Forms.Timer()
+		Me.components = New System.ComponentModel.Container()
+		Me.tmrColourCopied = New System.Windows.Forms.Timer(Me.components)
 		Me.graBottom = New VellaZa.Suite.Controls.GradientPanel()
 		Me.labColourCopiedOk = New System.Windows.Forms.Label()
 		Me.GradientPanel1 = New VellaZa.Suite.Controls.GradientPanel()
