@@ -26,6 +26,7 @@ Public Class CommandLink
 
     Private _displayUacShield As Boolean
     Private _image As Bitmap
+    Private _hIcon As IntPtr = IntPtr.Zero
     Private _note As String = ""
     Private _isCommandLink As Boolean
 
@@ -96,13 +97,20 @@ Public Class CommandLink
             If Not OperatingSystem.IsWindowsVistaOrAbove() Then
                 MyBase.Image = _image
             Else
+                Dim oldIcon As IntPtr = _hIcon
                 If Not (_image Is Nothing) Then
                     ' The wParam of 1 matches IMAGE_ICON, because GetHicon hands over an icon
-                    ' handle, not a bitmap. Each set creates a new icon handle.
-                    UnsafeNativeMethods.SendMessage(Me.Handle, BM_SETIMAGE, New IntPtr(1), New IntPtr(_image.GetHicon().ToInt32()))
+                    ' handle, not a bitmap. Each set creates a new icon handle and the previous
+                    ' one is destroyed.
+                    _hIcon = _image.GetHicon()
+                    UnsafeNativeMethods.SendMessage(Me.Handle, BM_SETIMAGE, New IntPtr(1), _hIcon)
                 Else
                     ' A zero handle removes the image from the native button.
+                    _hIcon = IntPtr.Zero
                     UnsafeNativeMethods.SendMessage(Me.Handle, BM_SETIMAGE, New IntPtr(1), IntPtr.Zero)
+                End If
+                If oldIcon <> IntPtr.Zero Then
+                    UnsafeNativeMethods.DestroyIcon(oldIcon)
                 End If
             End If
         End Set
@@ -138,4 +146,12 @@ Public Class CommandLink
             Return _isCommandLink
         End Get
     End Property
+
+    Protected Overrides Sub Dispose(disposing As Boolean)
+        MyBase.Dispose(disposing)
+        If _hIcon <> IntPtr.Zero Then
+            UnsafeNativeMethods.DestroyIcon(_hIcon)
+            _hIcon = IntPtr.Zero
+        End If
+    End Sub
 End Class

@@ -50,6 +50,10 @@ Namespace Utility.Win32
             Public Shared Function RegisterWindowMessage(ByVal lpString As String) As Integer
             End Function
 
+            <DllImport("user32.dll")>
+            Public Shared Function DestroyIcon(ByVal hIcon As IntPtr) As Boolean
+            End Function
+
             <DllImport("user32.dll", SetLastError:=True)>
             Public Shared Function MoveWindow(ByVal hWnd As IntPtr, ByVal x As Integer, ByVal y As Integer, ByVal nWidth As Integer, ByVal nHeight As Integer, ByVal bRepaint As Boolean) As Boolean
             End Function
