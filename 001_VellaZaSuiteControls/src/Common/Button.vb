@@ -15,11 +15,13 @@ Public Class Button
         If image IsNot Nothing Then
             ' wParam 1 marks the handle as an icon, so the bitmap is first converted to an icon
             ' handle.
-            VellaZa.Suite.Controls.Utility.Win32.User32.UnsafeNativeMethods.SendMessage(button.Handle, BM_SETIMAGE, New IntPtr(1), New IntPtr(image.GetHicon().ToInt32()))
+            Dim previousIcon As IntPtr = VellaZa.Suite.Controls.Utility.Win32.User32.UnsafeNativeMethods.SendMessage(button.Handle, BM_SETIMAGE, New IntPtr(1), New IntPtr(image.GetHicon().ToInt32()))
+            If previousIcon <> IntPtr.Zero Then VellaZa.Suite.Controls.Utility.Win32.User32.UnsafeNativeMethods.DestroyIcon(previousIcon)
             Return
         End If
         ' A missing image sends a zero handle, which clears the button's image.
-        VellaZa.Suite.Controls.Utility.Win32.User32.UnsafeNativeMethods.SendMessage(button.Handle, BM_SETIMAGE, New IntPtr(1), IntPtr.Zero)
+        Dim clearedIcon As IntPtr = VellaZa.Suite.Controls.Utility.Win32.User32.UnsafeNativeMethods.SendMessage(button.Handle, BM_SETIMAGE, New IntPtr(1), IntPtr.Zero)
+        If clearedIcon <> IntPtr.Zero Then VellaZa.Suite.Controls.Utility.Win32.User32.UnsafeNativeMethods.DestroyIcon(clearedIcon)
     End Sub
 
 End Class
