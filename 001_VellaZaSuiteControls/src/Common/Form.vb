@@ -19,30 +19,31 @@ Namespace Common
             End If
             Dim newLeft As Integer = form.Left
             Dim newTop As Integer = form.Top
-            ' Only the width and height of the working area are used, so the clamp treats the
-            ' allowed range as 0 to Width and 0 to Height.
-            Dim maxWidth As Integer = System.Windows.Forms.Screen.GetWorkingArea(CType(form, System.Windows.Forms.Control)).Width
-            Dim maxHeight As Integer = System.Windows.Forms.Screen.GetWorkingArea(CType(form, System.Windows.Forms.Control)).Height
+            ' The edges of the working area are used, so the clamp treats the allowed range as
+            ' Left to Right and Top to Bottom of that area.
+            Dim workArea As System.Drawing.Rectangle = System.Windows.Forms.Screen.GetWorkingArea(CType(form, System.Windows.Forms.Control))
+            Dim maxRight As Integer = workArea.Right
+            Dim maxBottom As Integer = workArea.Bottom
 
             ' The left and top clamps come first. The right and bottom checks below test the
             ' original position and overwrite these results.
-            If form.Left < 0 Then
-                newLeft = 0
+            If form.Left < workArea.Left Then
+                newLeft = workArea.Left
             End If
 
-            If form.Top < 0 Then
-                newTop = 0
+            If form.Top < workArea.Top Then
+                newTop = workArea.Top
             End If
 
             ' Example: working width 1920, Left 1800 and Width 400 give newLeft 1520. A form wider
             ' than the area ends with a negative Left (Width 2000 gives -80), because this check
-            ' wins over the clamp to 0.
-            If form.Left + form.Width > maxWidth Then
-                newLeft = maxWidth - form.Width
+            ' wins over the clamp to the left edge.
+            If form.Left + form.Width > maxRight Then
+                newLeft = maxRight - form.Width
             End If
 
-            If form.Top + form.Height > maxHeight Then
-                newTop = maxHeight - form.Height
+            If form.Top + form.Height > maxBottom Then
+                newTop = maxBottom - form.Height
             End If
 
             ' The form is moved only when a coordinate changed, so a form already in range gets no
@@ -68,23 +69,24 @@ Namespace Common
             ' This uses the full bounds of the screen containing the top-left corner, taskbar
             ' included, so the result may overlap the taskbar or docked bars. Clamping otherwise
             ' follows EnsureFormOnScreenWorkingArea.
-            Dim maxWidth As Integer = System.Windows.Forms.Screen.GetBounds(form.Location).Width
-            Dim maxHeight As Integer = System.Windows.Forms.Screen.GetBounds(form.Location).Height
+            Dim screenBounds As System.Drawing.Rectangle = System.Windows.Forms.Screen.GetBounds(form.Location)
+            Dim maxRight As Integer = screenBounds.Right
+            Dim maxBottom As Integer = screenBounds.Bottom
 
-            If form.Left < 0 Then
-                newLeft = 0
+            If form.Left < screenBounds.Left Then
+                newLeft = screenBounds.Left
             End If
 
-            If form.Top < 0 Then
-                newTop = 0
+            If form.Top < screenBounds.Top Then
+                newTop = screenBounds.Top
             End If
 
-            If form.Left + form.Width > maxWidth Then
-                newLeft = maxWidth - form.Width
+            If form.Left + form.Width > maxRight Then
+                newLeft = maxRight - form.Width
             End If
 
-            If form.Top + form.Height > maxHeight Then
-                newTop = maxHeight - form.Height
+            If form.Top + form.Height > maxBottom Then
+                newTop = maxBottom - form.Height
             End If
 
             If (newLeft <> form.Left) Or (newTop <> form.Top) Then
@@ -200,19 +202,15 @@ Namespace Common
         ''' <param name="copyToClipboard">Whether to copy the screenshot to the clipboard.</param>
         ''' <returns>The screenshot.</returns>
         Public Shared Function GetControlAsImage(ByVal control As System.Windows.Forms.Form, Optional ByVal copyToClipboard As Boolean = False) As Image
-            ' For a form, Bounds is in screen coordinates, but PointToScreen treats it as a client
-            ' point. Example: a form at (100, 100) with its client area at (108, 131) on screen
-            ' gives p = (208, 231), and subtracting Location below yields (108, 131). The copy
-            ' therefore starts at the client area's top-left corner and spans the full window
-            ' size.
+            ' For a form, Bounds is in screen coordinates, so the copy starts at the window's
+            ' top-left corner and spans the full window size.
             Dim r As Rectangle = control.Bounds
-            Dim p As Point = control.PointToScreen(r.Location)
             Dim bm As New Bitmap(r.Width, r.Height)
 
             Using g As Graphics = Graphics.FromImage(bm)
                 ' CopyFromScreen copies the pixels currently on screen, so the form must be
                 ' visible, and anything overlapping it is captured too.
-                g.CopyFromScreen(New Point(p.X - control.Location.X, p.Y - control.Location.Y), Point.Empty, r.Size)
+                g.CopyFromScreen(r.Location, Point.Empty, r.Size)
             End Using
 
             ' Clipboard errors are swallowed, such as a call from a non-STA thread or a clipboard
@@ -777,6 +775,10 @@ Namespace Common
             ''' APPBARDATA structure used as class level variable to hold incoming data from most of the Win32 API calls.
             ''' </summary>
             Private abd As New Utility.Win32.Structures.APPBARDATA
+            ''' <summary>
+            ''' Guards access to abd between SetPosition and DoResize.
+            ''' </summary>
+            Private ReadOnly _abdLock As New Object
 
 
             ''' <summary>
@@ -787,6 +789,7 @@ Namespace Common
                 ' Reading Handle creates the window handle if needed, and the size is copied once
                 ' here. Registration runs in the constructor; a failed ABM_NEW only leaves
                 ' IsRegistered False and throws nothing.
+                Me._form = form
                 Me._handle = form.Handle
                 Me._size = form.Size
                 Register()
@@ -871,10 +874,11 @@ Namespace Common
                     Return Me._dock
                 End Get
                 Set(ByVal value As DockEdges)
-                    ' Registration happens only in the constructors. After Dock is set to None,
-                    ' assigning an edge again sends position messages without a new ABM_NEW.
+                    ' Registration happens in the constructors. After Dock is set to None,
+                    ' assigning an edge again registers the bar before sending position messages.
                     Me._dock = value
                     If Me._dock <> DockEdges.None Then
+                        Register()
                         SetPosition()
                     Else
                         Unregister()
@@ -963,62 +967,64 @@ Namespace Common
 
                 ' SetPosition fills the field, not a local, so DoResize later reads the final
                 ' rectangle.
-                abd.cbSize = System.Runtime.InteropServices.Marshal.SizeOf(abd)
+                SyncLock Me._abdLock
+                    abd.cbSize = System.Runtime.InteropServices.Marshal.SizeOf(abd)
 
-                abd.hWnd = Me._handle
-                abd.uEdge = CType(Me._dock, Utility.Win32.Constants.ABEdge)
+                    abd.hWnd = Me._handle
+                    abd.uEdge = CType(Me._dock, Utility.Win32.Constants.ABEdge)
 
-                ' The proposed rectangle spans the primary monitor along the docked edge, with its
-                ' thickness taken from Size. Example: on 1920 by 1080, a Left dock of width 200
-                ' gives (0, 0)-(200, 1080), and a Right dock gives (1720, 0)-(1920, 1080).
-                If abd.uEdge = Utility.Win32.Constants.ABEdge.ABE_LEFT OrElse abd.uEdge = Utility.Win32.Constants.ABEdge.ABE_RIGHT Then
-                    abd.rc.top = 0
-                    abd.rc.bottom = SystemInformation.PrimaryMonitorSize.Height
-
-                    If abd.uEdge = Utility.Win32.Constants.ABEdge.ABE_LEFT Then
-                        abd.rc.left = 0
-                        abd.rc.right = Me.Size.Width
-                    Else
-                        abd.rc.right = SystemInformation.PrimaryMonitorSize.Width
-                        abd.rc.left = abd.rc.right - Me.Size.Width
-                    End If
-                Else
-                    ' Example: a Top dock of height 150 gives (0, 0)-(1920, 150), and a Bottom
-                    ' dock gives (0, 930)-(1920, 1080).
-                    abd.rc.left = 0
-                    abd.rc.right = SystemInformation.PrimaryMonitorSize.Width
-
-                    If abd.uEdge = Utility.Win32.Constants.ABEdge.ABE_TOP Then
+                    ' The proposed rectangle spans the primary monitor along the docked edge, with its
+                    ' thickness taken from Size. Example: on 1920 by 1080, a Left dock of width 200
+                    ' gives (0, 0)-(200, 1080), and a Right dock gives (1720, 0)-(1920, 1080).
+                    If abd.uEdge = Utility.Win32.Constants.ABEdge.ABE_LEFT OrElse abd.uEdge = Utility.Win32.Constants.ABEdge.ABE_RIGHT Then
                         abd.rc.top = 0
-                        abd.rc.bottom = Me.Size.Height
-                    Else
                         abd.rc.bottom = SystemInformation.PrimaryMonitorSize.Height
-                        abd.rc.top = abd.rc.bottom - Me.Size.Height
+
+                        If abd.uEdge = Utility.Win32.Constants.ABEdge.ABE_LEFT Then
+                            abd.rc.left = 0
+                            abd.rc.right = Me.Size.Width
+                        Else
+                            abd.rc.right = SystemInformation.PrimaryMonitorSize.Width
+                            abd.rc.left = abd.rc.right - Me.Size.Width
+                        End If
+                    Else
+                        ' Example: a Top dock of height 150 gives (0, 0)-(1920, 150), and a Bottom
+                        ' dock gives (0, 930)-(1920, 1080).
+                        abd.rc.left = 0
+                        abd.rc.right = SystemInformation.PrimaryMonitorSize.Width
+
+                        If abd.uEdge = Utility.Win32.Constants.ABEdge.ABE_TOP Then
+                            abd.rc.top = 0
+                            abd.rc.bottom = Me.Size.Height
+                        Else
+                            abd.rc.bottom = SystemInformation.PrimaryMonitorSize.Height
+                            abd.rc.top = abd.rc.bottom - Me.Size.Height
+                        End If
                     End If
-                End If
 
-                ' ABM_QUERYPOS lets the shell shrink or move the rectangle so it does not overlap
-                ' the taskbar or other appbars.
-                Utility.Shell32.Shell32.UnsafeNativeMethods.SHAppBarMessage(Utility.Win32.Constants.ABMsg.ABM_QUERYPOS,
-                                                                            abd)
+                    ' ABM_QUERYPOS lets the shell shrink or move the rectangle so it does not overlap
+                    ' the taskbar or other appbars.
+                    Utility.Shell32.Shell32.UnsafeNativeMethods.SHAppBarMessage(Utility.Win32.Constants.ABMsg.ABM_QUERYPOS,
+                                                                                abd)
 
-                ' The shell may have moved the docked edge, so the thickness is rebuilt from that
-                ' edge. Example: a Top dock of height 150 whose top was moved to 40 by another bar
-                ' gets bottom 190.
-                Select Case abd.uEdge
-                    Case Utility.Win32.Constants.ABEdge.ABE_BOTTOM
-                        abd.rc.top = abd.rc.bottom - Me.Size.Height
-                    Case Utility.Win32.Constants.ABEdge.ABE_LEFT
-                        abd.rc.right = abd.rc.left + Me.Size.Width
-                    Case Utility.Win32.Constants.ABEdge.ABE_RIGHT
-                        abd.rc.left = abd.rc.right - Me.Size.Width
-                    Case Utility.Win32.Constants.ABEdge.ABE_TOP
-                        abd.rc.bottom = abd.rc.top + Me.Size.Height
-                End Select
+                    ' The shell may have moved the docked edge, so the thickness is rebuilt from that
+                    ' edge. Example: a Top dock of height 150 whose top was moved to 40 by another bar
+                    ' gets bottom 190.
+                    Select Case abd.uEdge
+                        Case Utility.Win32.Constants.ABEdge.ABE_BOTTOM
+                            abd.rc.top = abd.rc.bottom - Me.Size.Height
+                        Case Utility.Win32.Constants.ABEdge.ABE_LEFT
+                            abd.rc.right = abd.rc.left + Me.Size.Width
+                        Case Utility.Win32.Constants.ABEdge.ABE_RIGHT
+                            abd.rc.left = abd.rc.right - Me.Size.Width
+                        Case Utility.Win32.Constants.ABEdge.ABE_TOP
+                            abd.rc.bottom = abd.rc.top + Me.Size.Height
+                    End Select
 
-                ' ABM_SETPOS reserves the rectangle and shrinks the working area. The shell may
-                ' adjust abd.rc once more, and DoResize uses the result.
-                Utility.Shell32.Shell32.UnsafeNativeMethods.SHAppBarMessage(Utility.Win32.Constants.ABMsg.ABM_SETPOS, abd)
+                    ' ABM_SETPOS reserves the rectangle and shrinks the working area. The shell may
+                    ' adjust abd.rc once more, and DoResize uses the result.
+                    Utility.Shell32.Shell32.UnsafeNativeMethods.SHAppBarMessage(Utility.Win32.Constants.ABMsg.ABM_SETPOS, abd)
+                End SyncLock
 
                 ' Each call starts its own timer, and without a SynchronizingObject Elapsed runs
                 ' on a thread-pool thread. DoResize reads the field when it fires, so two quick
@@ -1041,10 +1047,15 @@ Namespace Common
                 ' AutoReset defaults to True, so disabling here limits each timer to a single
                 ' move.
                 CType(sender, Timers.Timer).Enabled = False
+                CType(sender, Timers.Timer).Dispose()
+                Dim bar As Utility.Win32.Structures.APPBARDATA
+                SyncLock Me._abdLock
+                    bar = abd
+                End SyncLock
                 ' Width and height come from the rectangle edges: (1720, 0)-(1920, 1080) gives
                 ' MoveWindow(1720, 0, 200, 1080).
-                Utility.Win32.User32.UnsafeNativeMethods.MoveWindow(abd.hWnd, abd.rc.left, abd.rc.top, abd.rc.right - abd.rc.left,
-                                                                    abd.rc.bottom - abd.rc.top, True)
+                Utility.Win32.User32.UnsafeNativeMethods.MoveWindow(bar.hWnd, bar.rc.left, bar.rc.top, bar.rc.right - bar.rc.left,
+                                                                    bar.rc.bottom - bar.rc.top, True)
             End Sub
 
 
