@@ -66,12 +66,12 @@ Namespace Common
         ''' <param name="fontName">The name of the font to use.</param>
         Sub New(ByVal fontName As String)
             ' Any failure creating the fonts is swallowed and leaves them Nothing, so Validate
-            ' then reports CanUse as False. The fonts are always Segoe UI at 24, 10 and 8 points.
+            ' then reports CanUse as False. The fonts use fontName at 24, 10 and 8 points.
             Try
 
-                Me._headerFont = New Font("Segoe UI", 24)
-                Me._bodyFont = New Font("Segoe UI", 10)
-                Me._footerFont = New Font("Segoe UI", 8)
+                Me._headerFont = New Font(fontName, 24)
+                Me._bodyFont = New Font(fontName, 10)
+                Me._footerFont = New Font(fontName, 8)
 
             Catch ex As Exception
             End Try
