@@ -76,7 +76,7 @@ Namespace Common
             Dim contents As String = richTextBox.Text
             Dim lastCrIndex As Integer = contents.LastIndexOf(vbLf, StringComparison.OrdinalIgnoreCase)
             Dim lastLineStartIndex As Integer = contents.Length - lastCrIndex
-            If lastLineStartIndex > 5 Then
+            If lastCrIndex >= 0 AndAlso lastLineStartIndex > 5 Then
                 richTextBox.SelectionStart = lastCrIndex
                 richTextBox.SelectionLength = lastLineStartIndex
                 richTextBox.SelectedText = ""
