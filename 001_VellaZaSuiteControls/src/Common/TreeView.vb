@@ -15,7 +15,7 @@ Namespace Common
             End If
         End Sub
 
-        Private Declare Function SendMessage Lib "user32.dll" Alias "SendMessageW" (hwnd As IntPtr, wMsg As Integer, wParam As Integer, ByRef lParam As Integer) As Integer
+        Private Declare Function SendMessage Lib "user32.dll" Alias "SendMessageW" (hwnd As IntPtr, wMsg As Integer, wParam As Integer, ByVal lParam As Integer) As Integer
 
         ''' <summary>
         ''' Values are sent unchanged as the message id. First is only the base of the tree view
