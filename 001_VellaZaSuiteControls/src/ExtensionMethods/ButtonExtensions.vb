@@ -55,7 +55,11 @@ Public Module ButtonExtensions
         End If
         ' The bitmap becomes an icon handle, hence the icon image type in wParam, and a null image
         ' sends a zero handle. Reading Handle creates the button's window if it has none yet.
-        User32.UnsafeNativeMethods.SendMessage(button.Handle, BM_SETIMAGE, New IntPtr(CInt(ImageType.Icon)), If(image Is Nothing, IntPtr.Zero, New IntPtr(image.GetHicon().ToInt32())))
+        ' The handle of the image being replaced is returned and destroyed.
+        Dim previous As IntPtr = User32.UnsafeNativeMethods.SendMessage(button.Handle, BM_SETIMAGE, New IntPtr(CInt(ImageType.Icon)), If(image Is Nothing, IntPtr.Zero, New IntPtr(image.GetHicon().ToInt32())))
+        If previous <> IntPtr.Zero Then
+            User32.UnsafeNativeMethods.DestroyIcon(previous)
+        End If
     End Sub
 
 #End Region
