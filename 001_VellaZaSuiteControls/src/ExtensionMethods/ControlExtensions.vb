@@ -79,7 +79,8 @@ Public Module ControlExtensions
             fullpath &= String.Format("{0}.", name)
         Next
         ' This drops the trailing dot. When no control in the chain has a name, the string is
-        ' empty and Substring(0, -1) throws ArgumentOutOfRangeException.
+        ' empty and is returned as it is.
+        If fullpath.Length = 0 Then Return fullpath
         Return fullpath.Substring(0, fullpath.Length - 1)
     End Function
 
