@@ -85,8 +85,8 @@ Namespace ExtensionMethods
             ' x=0 and y=0.
             Select Case position
                 Case FormPosition.TopCenter
-                    ' Coordinates come only from the working area's width and height; its Left/Top
-                    ' origin is not added.
+                    ' Coordinates come from the working area's width and height; its Left/Top
+                    ' origin is added when Location is assigned.
                     x = (Screen.FromHandle(form.Handle).WorkingArea.Width \ 2) - (form.Width \ 2)
                     GoTo case_1
 
@@ -138,7 +138,7 @@ case_1:             'Top-left corner
 
                     End If
 
-                    form.Location = New Point(x, y)
+                    form.Location = New Point(x + Screen.FromHandle(form.Handle).WorkingArea.Left, y + Screen.FromHandle(form.Handle).WorkingArea.Top)
 
                 Case Else
                     ' Reached only for values outside the defined FormPosition members.
@@ -277,8 +277,8 @@ case_1:             'Top-left corner
             Dim referenceWidth As Integer = If(ignoreWorkingArea = False, screen.WorkingArea.Width, screen.Bounds.Width)
             Dim referenceHeight As Integer = If(ignoreWorkingArea = False, screen.WorkingArea.Height, screen.Bounds.Height)
 
-            Dim x As Integer = CInt((referenceWidth / 2) - (form.Width / 2))
-            Dim y As Integer = CInt((referenceHeight / 2) - (form.Height / 2))
+            Dim x As Integer = CInt((referenceWidth / 2) - (form.Width / 2)) + If(ignoreWorkingArea = False, screen.WorkingArea.Left, screen.Bounds.Left)
+            Dim y As Integer = CInt((referenceHeight / 2) - (form.Height / 2)) + If(ignoreWorkingArea = False, screen.WorkingArea.Top, screen.Bounds.Top)
 
             form.Location = New Point(x, y)
 
@@ -425,12 +425,15 @@ case_1:             'Top-left corner
             If form Is Nothing OrElse form.IsDisposed Then Throw New InvalidOperationException($"{NameOf(form)} is either null or disposed.")
             ' A zero or negative delay closes through UiThread_Perform straight away.
             If closeDelay > 0 Then
-                FormExtensions.closeAsync_Form = form
-                ' Only one delayed close can be pending. A new call overwrites the stored form and
-                ' assigns a new timer. Reassigning a WithEvents field detaches the old timer's
-                ' handler, so an earlier pending request never closes its form.
-                tmrClose = New Timers.Timer(closeDelay)
-                tmrClose.Start()
+                SyncLock closeAsync_Lock
+                    FormExtensions.closeAsync_Form = form
+                    ' Only one delayed close can be pending. A new call overwrites the stored form and
+                    ' assigns a new timer. Reassigning a WithEvents field detaches the old timer's
+                    ' handler, so an earlier pending request never closes its form.
+                    If tmrClose IsNot Nothing Then tmrClose.Dispose()
+                    tmrClose = New Timers.Timer(closeDelay)
+                    tmrClose.Start()
+                End SyncLock
             Else
                 UiThread_Perform(form, UiThreadActions.Close)
             End If
@@ -439,17 +442,24 @@ case_1:             'Top-left corner
 
         Private WithEvents tmrClose As Timers.Timer
         Private closeAsync_Form As Form
+        Private ReadOnly closeAsync_Lock As New Object
 
         Private Sub tmrClose_Elapsed(sender As Object, e As Timers.ElapsedEventArgs) Handles tmrClose.Elapsed
 
             ' Timers.Timer repeats by default. Disabling it first makes the close happen only once
             ' per request.
-            tmrClose.Enabled = False
+            Dim target As Form = Nothing
+            SyncLock closeAsync_Lock
+                Dim timer As Timers.Timer = DirectCast(sender, Timers.Timer)
+                timer.Enabled = False
+                timer.Dispose()
+                If timer Is tmrClose Then target = closeAsync_Form
+            End SyncLock
 
             ' The form may have been closed or disposed during the delay, so this is checked
             ' again. Elapsed runs on a thread-pool thread, so UiThread_Perform has to marshal the
             ' close.
-            If closeAsync_Form IsNot Nothing AndAlso Not closeAsync_Form.IsDisposed Then UiThread_Perform(closeAsync_Form, UiThreadActions.Close)
+            If target IsNot Nothing AndAlso Not target.IsDisposed Then UiThread_Perform(target, UiThreadActions.Close)
 
         End Sub
 
