@@ -47,8 +47,8 @@ Namespace ExtensionMethods
         Public Function GetLastLine(textBox As System.Windows.Forms.TextBox,
             Optional ignoreMode As IgnoreTrailingEmptyLineModes = IgnoreTrailingEmptyLineModes.IgnoreSingleTrailingEmptyLine) As String
 
-            ' The line count from the control is used to index Lines, so the two must agree.
-            Dim lineCount As Integer = User32.UnsafeNativeMethods.SendMessageAsInteger(textBox.Handle, EM_GETLINECOUNT, IntPtr.Zero, IntPtr.Zero)
+            ' The line count is taken from Lines, which it is used to index, so the two agree.
+            Dim lineCount As Integer = textBox.Lines.Length
 
             ' An empty Lines array returns an empty string.
             If lineCount < 1 OrElse textBox.Lines.Length = 0 Then Return String.Empty
