@@ -23,7 +23,7 @@ Partial Public Class FileListView
             Throw New ArgumentException("Path is null (Nothing in Visual Basic) or empty.", "path")
         End If
         If searchOptions Is Nothing Then
-            Throw New ArgumentNullException("searchOptions is null (Nothing in Visual Basic) or empty.", "searchOptions")
+            Throw New ArgumentNullException("searchOptions", "searchOptions is null (Nothing in Visual Basic) or empty.")
         End If
 
         ' A path that does not exist yields nothing rather than throwing.
@@ -64,7 +64,7 @@ Partial Public Class FileListView
                 ' FindFirstFile already returns the first entry, so it is examined here before the
                 ' FindNextFile loop.
                 If searchOptions.SearchOption = SearchOption.AllDirectories AndAlso Not (operationState.cFileName = ".") AndAlso Not (operationState.cFileName = "..") AndAlso (operationState.dwFileAttributes And FileAttributes.Directory) = FileAttributes.Directory AndAlso Not searchOptions.IsSystemDirectory(operationState.cFileName) Then
-                    Dim searchPath As String = System.IO.Path.Combine(path, operationState.cFileName)
+                    Dim searchPath As String = System.IO.Path.Combine(workingDirectory, operationState.cFileName)
                     pending.Push(searchPath)
                 End If
 
