@@ -30,8 +30,8 @@ Partial Public Class FlexiPanel
     Private _bitmapWidth As Integer             ' buffered background image width
     Private _bitmapHeight As Integer            ' buffered background image height
     ''' <summary>
-    ''' Starts True so the first Recalculate builds the brush. Size, mode, blend, brush and
-    ''' angle changes and EndUpdate set it; only a rebuild clears it.
+    ''' Starts True so the first Recalculate builds the brush. Size, mode, blend, brush,
+    ''' angle and highlight colour changes and EndUpdate set it; only a rebuild clears it.
     ''' </summary>
     Private _backgroundBrushModified As Boolean = True
     ''' <summary>
@@ -331,6 +331,7 @@ Partial Public Class FlexiPanel
                 End If
                 Continue For
             End If
+            currentButton._button.Visible = True
             x -= currentButton.Button.Width + 6
             currentButton._button.Left = x
             ' isAdded is shared across iterations. Clearing it ensures only the button created
@@ -477,7 +478,7 @@ Partial Public Class FlexiPanel
                     y = (Me.Height \ 2 - itm.Height \ 2) - itm.Padding.Height
                 Case Alignments.MiddleRight
                     x = (Me.Width - itm.Width) - itm.Padding.Width
-                    y = (Me.Height \ 2 - itm.Height \ 2)
+                    y = (Me.Height \ 2 - itm.Height \ 2) - itm.Padding.Height
 
                 Case Alignments.BottomLeft
                     x = 0 + itm.Padding.Width
@@ -717,6 +718,7 @@ Partial Public Class FlexiPanel
             ' An empty colour turns the highlight off, and alpha sets its strength. The
             ' presets use white at alpha 215, 92 and 210.
             Me._highlightColor = value
+            Me._backgroundBrushModified = True
             If Not Me._freeze Then
                 Recalculate()
                 Redraw()
@@ -1603,8 +1605,9 @@ Partial Public Class FlexiPanel
 
         Public Function Remove(ByVal item As TextItem) As Boolean Implements ICollection(Of TextItem).Remove
             item._flexiPanel = Nothing
-            Me._innerList.Remove(item)
+            Dim removed As Boolean = Me._innerList.Remove(item)
             RaiseEvent CollectionChanged(Me, New NotifyCollectionChangedEventArgs(NotifyCollectionChangedAction.Remove, item))
+            Return removed
         End Function
 
         Public Function IndexOf(ByVal item As TextItem) As Integer Implements IList(Of TextItem).IndexOf
@@ -1750,8 +1753,9 @@ Partial Public Class FlexiPanel
 
         Public Function Remove(ByVal item As ImageItem) As Boolean Implements ICollection(Of ImageItem).Remove
             item._flexiPanel = Nothing
-            list.Remove(item)
+            Dim removed As Boolean = list.Remove(item)
             RaiseEvent CollectionChanged(Me, New NotifyCollectionChangedEventArgs(NotifyCollectionChangedAction.Remove, item))
+            Return removed
         End Function
 
         Public Function IndexOf(ByVal item As ImageItem) As Integer Implements IList(Of ImageItem).IndexOf
@@ -1887,8 +1891,9 @@ Partial Public Class FlexiPanel
 
         Public Function Remove(ByVal item As BorderItem) As Boolean Implements ICollection(Of BorderItem).Remove
             item._flexiPanel = Nothing
-            list.Remove(item)
+            Dim removed As Boolean = list.Remove(item)
             RaiseEvent CollectionChanged(Me, New NotifyCollectionChangedEventArgs(NotifyCollectionChangedAction.Remove, item))
+            Return removed
         End Function
 
         Public Function IndexOf(ByVal item As BorderItem) As Integer Implements IList(Of BorderItem).IndexOf
@@ -1994,6 +1999,7 @@ Partial Public Class FlexiPanel
 
         Public Sub Clear() Implements ICollection(Of ButtonItem).Clear
             For Each itm In list
+                ReleaseButton(itm)
                 itm._flexiPanel = Nothing
             Next
             list.Clear()
@@ -2022,8 +2028,12 @@ Partial Public Class FlexiPanel
 
         Public Function Remove(ByVal item As ButtonItem) As Boolean Implements ICollection(Of ButtonItem).Remove
             item._flexiPanel = Nothing
-            list.Remove(item)
+            Dim removed As Boolean = list.Remove(item)
+            If removed Then
+                ReleaseButton(item)
+            End If
             RaiseEvent CollectionChanged(Me, New NotifyCollectionChangedEventArgs(NotifyCollectionChangedAction.Remove, item))
+            Return removed
         End Function
 
         Public Function IndexOf(ByVal item As ButtonItem) As Integer Implements IList(Of ButtonItem).IndexOf
@@ -2052,9 +2062,21 @@ Partial Public Class FlexiPanel
 
         Public Sub RemoveAt(ByVal index As Integer) Implements IList(Of ButtonItem).RemoveAt
             Dim itm As ButtonItem = list(index)
-            itm._flexiPanel = Me.owner
+            itm._flexiPanel = Nothing
+            ReleaseButton(itm)
             list.RemoveAt(index)
             RaiseEvent CollectionChanged(Me, New NotifyCollectionChangedEventArgs(NotifyCollectionChangedAction.Remove, itm))
+        End Sub
+
+        Private Sub ReleaseButton(ByVal itm As ButtonItem)
+            If itm._button IsNot Nothing Then
+                If itm._isEventsHooked AndAlso Me.owner IsNot Nothing Then
+                    RemoveHandler itm._button.Click, AddressOf Me.owner.ButtonClicked
+                End If
+                itm._isEventsHooked = False
+                itm._button.Dispose()
+                itm._button = Nothing
+            End If
         End Sub
 
         Public Sub Add(ByVal text As String, key As String)
@@ -3010,12 +3032,12 @@ Partial Public Class FlexiPanel
 
                 ' Display the custom form with the current instance.
                 Using f As New FlexiPanelItemForm(value, Me._editorService)
-                    ' Only OK returns a new collection. Any other result falls through and
-                    ' returns the original value.
+                    ' Only OK returns a new text or image collection. Anything else falls
+                    ' through and returns the original value.
                     If Me._editorService.ShowDialog(f) = DialogResult.OK Then
                         If TypeOf value Is FlexiPanelTextItemCollection Then
                             Return f.TextItemCollection
-                        Else
+                        ElseIf TypeOf value Is FlexiPanelImageItemCollection Then
                             Return f.ImageItemCollection
                         End If
                     End If
