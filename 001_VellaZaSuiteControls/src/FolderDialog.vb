@@ -56,13 +56,21 @@ Public Class FolderDialog
         ' instance, so settings made beforehand apply.
         folderDialogForm = New Forms.FolderDialogForm(Me)
         folderDialogForm.tvwItems.Options = folderOptions
-        Return folderDialogForm.ShowDialog(parent)
+        Try
+            Return folderDialogForm.ShowDialog(parent)
+        Finally
+            folderDialogForm.Dispose()
+        End Try
     End Function
 
     Public Shadows Function ShowDialog(ByVal parent As System.Windows.Forms.IWin32Window) As System.Windows.Forms.DialogResult
         folderDialogForm = New Forms.FolderDialogForm(Me)
         folderDialogForm.tvwItems.Options = Options
-        Return folderDialogForm.ShowDialog(parent)
+        Try
+            Return folderDialogForm.ShowDialog(parent)
+        Finally
+            folderDialogForm.Dispose()
+        End Try
     End Function
 
     ''' <summary>
