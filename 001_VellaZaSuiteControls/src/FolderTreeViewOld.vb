@@ -442,6 +442,7 @@ Public Class FolderTreeViewOld
                 node.Nodes.Add(childNode)
             Next
         End If
+        node._isPopulated = True
     End Sub
 
     Public Function GetImage(imageKey As String) As Image
