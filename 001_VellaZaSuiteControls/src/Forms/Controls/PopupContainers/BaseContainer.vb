@@ -113,6 +113,9 @@ Public Partial Class BaseContainer
         ' The brush must exist before the first paint. It is built at the designer size, for
         ' example 249x171.
         CreateLinearGradientBrush()
+        AddHandler Disposed, Sub(s, ev)
+                                 If LinearGradientBrush IsNot Nothing Then LinearGradientBrush.Dispose()
+                             End Sub
     End Sub
 #End Region
 
@@ -148,7 +151,7 @@ Public Partial Class BaseContainer
     Private Sub CreateLinearGradientBrush()
         If LinearGradientBrush IsNot Nothing Then LinearGradientBrush.Dispose()
         ControlBounds = New Rectangle(0, 0, Width, Height)
-        LinearGradientBrush = New LinearGradientBrush(ControlBounds, _startColor, _endColor, _gradientDirection)
+        LinearGradientBrush = New LinearGradientBrush(New Rectangle(0, 0, Math.Max(Width, 1), Math.Max(Height, 1)), _startColor, _endColor, _gradientDirection)
     End Sub
 
     Private Sub Closing(ByVal sender As Object, ByVal e As EventArgs)
