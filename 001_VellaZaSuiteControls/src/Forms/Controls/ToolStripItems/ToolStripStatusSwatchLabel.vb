@@ -15,7 +15,7 @@ Public Class ToolStripStatusSwatchLabel
 #End Region
 
 #Region "Properties"
-    <Category(""), Description(""), Browsable(True), DefaultValue(GetType(SystemColors), "Control")>
+    <Category(""), Description(""), Browsable(True), DefaultValue(GetType(Color), "Control")>
     Public Overrides Property BackColor As Color
         Get
             Return _backColor
@@ -24,6 +24,7 @@ Public Class ToolStripStatusSwatchLabel
             ' The base value is also set, so the ToolStrip sees the same colour.
             MyBase.BackColor = value
             _backColor = value
+            If _backBrush IsNot Nothing AndAlso _backBrush IsNot SystemBrushes.Control Then _backBrush.Dispose()
             _backBrush = New SolidBrush(_backColor)
             Invalidate()
         End Set
