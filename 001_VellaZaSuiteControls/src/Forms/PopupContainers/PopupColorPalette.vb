@@ -191,7 +191,11 @@ Friend Class PopupColorPalette
         ' Owning the dialog by the label's form keeps it modal to that form; any result other than
         ' OK leaves the colour untouched.
         If picker.ShowDialog(ParentSimpleLabel.FindForm) = DialogResult.OK Then
+            Dim oldColor As Color = ParentSimpleLabel.SwatchColor
             ParentSimpleLabel.SwatchColor = picker.Color
+            AddRecentlyUsedColor(ParentSimpleLabel.SwatchColor)
+            ParentSimpleLabel.RaiseEvent_SwatchColorChanged(ParentSimpleLabel.SwatchColor, oldColor)
+            Me.Close()
         End If
     End Sub
 
@@ -202,7 +206,7 @@ Friend Class PopupColorPalette
 
     ''' <summary>
     ''' Moves a color that is already in the Most Recently used list of color
-    ''' swatches to the 1st element (item zero); a new color is added at the end.
+    ''' swatches to the 1st element (item zero); a new color is inserted there too.
     ''' </summary>
     Friend Sub AddRecentlyUsedColor(ByVal color As Color)
         ' If a match is found, then move it to the top of the List
@@ -212,15 +216,15 @@ Friend Class PopupColorPalette
             If MRU(indexOfColor).Equals(color) Then
                 MRU.RemoveAt(indexOfColor)
                 ' Example: [Red, Blue, Green] with Green picked becomes [Green, Red, Blue]; a new
-                ' Black instead gives [Green, Red, Blue, Black].
+                ' Black instead gives [Black, Green, Red, Blue].
                 MRU.Insert(index:=0, item:=color)
                 ' A match leaves the count unchanged, so a repeated colour never grows the list.
                 Return
             End If
         Next indexOfColor
 
-        ' No duplicate item was found, so add the color to the List.
-        MRU.Add(item:=color)
+        ' No duplicate item was found, so insert the color at the top of the List.
+        MRU.Insert(index:=0, item:=color)
 
     End Sub ' AddRecentlyUsedColor
 
