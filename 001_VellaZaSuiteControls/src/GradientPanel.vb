@@ -99,7 +99,7 @@ Partial Public Class GradientPanel
       ' it in a rectangle two pixels further left, giving the raised look.
       TextRenderer.DrawText(e.Graphics, Me.TextString, Font, New Rectangle(1, 0, Me.Width, Me.Height - 2), If(Me._text3D, Me._textShadowColor, Me._textColor), TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter Or TextFormatFlags.WordBreak)
       If Me._text3D Then
-        TextRenderer.DrawText(e.Graphics, Me.TextString, Font, New Rectangle(-1, -2, Me.Width, Me.Height + 2), Me._textColor)
+        TextRenderer.DrawText(e.Graphics, Me.TextString, Font, New Rectangle(-1, -2, Me.Width, Me.Height + 2), Me._textColor, TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter Or TextFormatFlags.WordBreak)
       End If
     End If
 
@@ -189,17 +189,23 @@ Partial Public Class GradientPanel
     ' The overlay tints everything painted so far but is drawn before the borders, so borders
     ' keep their own color. It must stay within 0 to 255 for Color.FromArgb.
     If Me._overlayAlpha > 0 Then
-      e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(Me._overlayAlpha, Me._overlayColour)), 0, 0, Me.Width, Me.Height)
+      Using overlayBrush As New SolidBrush(Color.FromArgb(Me._overlayAlpha, Me._overlayColour))
+        e.Graphics.FillRectangle(overlayBrush, 0, 0, Me.Width, Me.Height)
+      End Using
     End If
 
     Select Case Me._borderStyle
       Case BorderFlags.SingleSolid
         ' Width - 1 and Height - 1 keep the right and bottom lines inside the panel.
-        e.Graphics.DrawRectangle(New Pen(Me._borderColor), 0, 0, Me.Width - 1, Me.Height - 1)
+        Using solidPen As New Pen(Me._borderColor)
+          e.Graphics.DrawRectangle(solidPen, 0, 0, Me.Width - 1, Me.Height - 1)
+        End Using
       Case BorderFlags.DoubleSolid
         ' DoubleSolid draws BorderHighlight outside and BorderLowlight one pixel inside it.
-        e.Graphics.DrawRectangle(New Pen(Me._borderHighlight), 0, 0, Me.Width - 1, Me.Height - 1)
-        e.Graphics.DrawRectangle(New Pen(Me._borderLowlight), 1, 1, Me.Width - 3, Me.Height - 3)
+        Using outerPen As New Pen(Me._borderHighlight), innerPen As New Pen(Me._borderLowlight)
+          e.Graphics.DrawRectangle(outerPen, 0, 0, Me.Width - 1, Me.Height - 1)
+          e.Graphics.DrawRectangle(innerPen, 1, 1, Me.Width - 3, Me.Height - 3)
+        End Using
       Case BorderFlags.SingleDash
         ControlPaint.DrawBorder(e.Graphics, New Rectangle(0, 0, Me.Width, Me.Height), Me._borderColor, ButtonBorderStyle.Dashed)
       Case BorderFlags.SingleDotted
@@ -207,10 +213,12 @@ Partial Public Class GradientPanel
       Case BorderFlags.Single3D
         ' Single3D draws the top and left edges in BorderHighlight and the right and bottom
         ' edges in BorderLowlight.
-        e.Graphics.DrawLine(New Pen(Me._borderHighlight), 0, 0, Me.Width - 1, 0)
-        e.Graphics.DrawLine(New Pen(Me._borderLowlight), Me.Width - 1, 0, Me.Width - 1, Me.Height - 2)
-        e.Graphics.DrawLine(New Pen(Me._borderLowlight), 0, Me.Height - 1, Me.Width - 1, Me.Height - 1)
-        e.Graphics.DrawLine(New Pen(Me._borderHighlight), 0, 0, 0, Me.Height - 2)
+        Using highPen As New Pen(Me._borderHighlight), lowPen As New Pen(Me._borderLowlight)
+          e.Graphics.DrawLine(highPen, 0, 0, Me.Width - 1, 0)
+          e.Graphics.DrawLine(lowPen, Me.Width - 1, 0, Me.Width - 1, Me.Height - 2)
+          e.Graphics.DrawLine(lowPen, 0, Me.Height - 1, Me.Width - 1, Me.Height - 1)
+          e.Graphics.DrawLine(highPen, 0, 0, 0, Me.Height - 2)
+        End Using
     End Select
 
     Dim BotHeight As Integer = 2
@@ -742,7 +750,7 @@ Partial Public Class GradientPanel
 #Region "-- MiddleColor --"
   Private _middleColor As Color = SystemColors.ScrollBar
   <Category(""), _
- DefaultValue(GetType(SystemColors), "ScrollBar"), _
+ DefaultValue(GetType(Color), "ScrollBar"), _
  Description(""), _
  Browsable(True)>
   Public Property MiddleColor() As Color
@@ -1110,7 +1118,7 @@ Partial Public Class GradientPanel
 #Region "-- TitleColor --"
   Private _titleColor As Color = SystemColors.ControlText
   <Category(""), _
-   DefaultValue(GetType(SystemColors), "ControlText"), _
+   DefaultValue(GetType(Color), "ControlText"), _
    Description(""), _
    Browsable(True)>
   Public Property TitleColor() As Color
@@ -1296,6 +1304,9 @@ Partial Public Class GradientPanel
       If Me._watermark IsNot Nothing Then
         ' The tiling brush is built once per assignment, not on every paint. When Watermark is
         ' set to Nothing, the old brush is not used, because OnPaint checks the image first.
+        If Me._watermarkTiled IsNot Nothing Then
+          Me._watermarkTiled.Dispose()
+        End If
         Me._watermarkTiled = New TextureBrush(Value, WrapMode.Tile)
       End If
       Me.Invalidate()
@@ -1342,7 +1353,7 @@ Partial Public Class GradientPanel
 #Region "-- BorderHighlight --"
   Private _borderHighlight As Color = SystemColors.ControlDark
   <Category(""), _
-   DefaultValue(GetType(SystemColors), "ControlDark"), _
+   DefaultValue(GetType(Color), "ControlDark"), _
    Description(""), _
    Browsable(True)>
   Public Property BorderHighlight() As Color
@@ -1351,7 +1362,7 @@ Partial Public Class GradientPanel
     End Get
     Set(ByVal Value As Color)
       Me._borderHighlight = Value
-      If Me._borderStyle = BorderFlags.Single3D Then
+      If Me._borderStyle = BorderFlags.Single3D OrElse Me._borderStyle = BorderFlags.DoubleSolid Then
         Me.Invalidate()
       End If
     End Set
@@ -1361,7 +1372,7 @@ Partial Public Class GradientPanel
 #Region "-- BorderLowlight --"
   Private _borderLowlight As Color = SystemColors.ControlLightLight
   <Category(""), _
-   DefaultValue(GetType(SystemColors), "ControlLightLight"), _
+   DefaultValue(GetType(Color), "ControlLightLight"), _
    Description(""), _
    Browsable(True)>
   Public Property BorderLowlight() As Color
@@ -1370,7 +1381,7 @@ Partial Public Class GradientPanel
     End Get
     Set(ByVal Value As Color)
       Me._borderLowlight = Value
-      If Me._borderStyle = BorderFlags.Single3D Then
+      If Me._borderStyle = BorderFlags.Single3D OrElse Me._borderStyle = BorderFlags.DoubleSolid Then
         Me.Invalidate()
       End If
     End Set
