@@ -142,6 +142,9 @@ Public Class HotKey : Inherits Component
         End Get
         Set(ByVal value As Form)
 
+            ' the hotkeys are held by the current form's window, so release them before it changes
+            If Me._parentForm IsNot Nothing AndAlso Me._parentForm IsNot value Then Me.Unregister()
+
             Me._parentForm = value
 
             ' if in designtime, don't attempt any native window work
@@ -211,6 +214,9 @@ Public Class HotKey : Inherits Component
                                                 "KeyCombination hotkey defined.")
         End If
 
+        ' release keys held from an earlier Register so each combination is registered once
+        Me.Unregister()
+
         ' Ids start at 1 and follow the order of the Keys list, so three keys get ids 1, 2 and 3.
         ' Each key gets its id even when RegisterHotKey returns False.
         Dim keyId As Integer = 1
@@ -269,6 +275,8 @@ Public Class HotKey : Inherits Component
     Friend Sub Event_Pressed(ByVal keyId As Integer)
         ' the native window hook has called this, and we've gauranteed
         ' this is a hotkey.
+
+        If Not Me._enabled Then Return
 
         For Each key As KeyCombination In Me._keys
 
