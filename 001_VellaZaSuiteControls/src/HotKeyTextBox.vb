@@ -411,7 +411,7 @@ Partial Public Class HotKeyTextBox
 
     ''' <inheritdoc />
     <Category(""),
-     DefaultValue(GetType(SystemColors), "Window"),
+     DefaultValue(GetType(Color), "Window"),
      Description(""),
      Browsable(True)>
     Public Overrides Property BackColor As Color
@@ -449,6 +449,10 @@ Partial Public Class HotKeyTextBox
         End Get
         Set(ByVal value As Boolean)
             Me._allowWindowsKey = value
+            If Not value Then Me.arrowRectangle = Rectangle.Empty
+            ' RecreateBuffer returns before its Invalidate when there is no text and no arrow.
+            Me.RecreateBuffer()
+            Me.Invalidate()
         End Set
     End Property
 
@@ -723,6 +727,7 @@ Partial Public Class HotKeyTextBox
     Private Sub RecreateBuffer()
         'create backbuffer
         If Me.backBuffer Is Nothing OrElse Me.backBuffer.Width <> Width OrElse Me.backBuffer.Height <> Height Then
+            If Me.backBuffer IsNot Nothing Then Me.backBuffer.Dispose()
             Me.backBuffer = New Bitmap(Width, Height, Imaging.PixelFormat.Format32bppPArgb)
         End If
 
@@ -748,8 +753,8 @@ Partial Public Class HotKeyTextBox
             'draw dropdown arrow
             If Me._allowWindowsKey = True Then
                 ' The arrow fills the right 19 pixels at full height. At width 188 it spans x 169
-                ' to 187. arrowRectangle is updated only here, so it stays empty until the arrow
-                ' is first drawn and mouse hits miss it.
+                ' to 187. arrowRectangle is set here and cleared when AllowWindowsKey turns off, so
+                ' it stays empty until the arrow is first drawn and mouse hits miss it.
                 Me.arrowRectangle = New Rectangle(ClientRectangle.X + ClientRectangle.Width - ARROW_WIDTH, ClientRectangle.Y, ARROW_WIDTH, ClientRectangle.Height)
                 ' Without visual styles the renderer throws, so the classic button is drawn.
                 If ComboBoxRenderer.IsSupported Then ComboBoxRenderer.DrawDropDownButton(g, arrowRectangle, visualState) Else ControlPaint.DrawComboButton(g, arrowRectangle, If(visualState = ComboBoxState.Pressed, ButtonState.Pushed, ButtonState.Normal))
