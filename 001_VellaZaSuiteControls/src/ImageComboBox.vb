@@ -65,13 +65,18 @@ Public Class ImageComboBox
         Dim backBrush As LinearGradientBrush = New LinearGradientBrush(r, FirstColor, BackColor, LinearGradientMode.Horizontal)
 
         e.Graphics.FillRectangle(backBrush, r)
+        backBrush.Dispose()
 
-        e.Graphics.DrawLine(New Pen(Color.FromArgb(64, Color.Gainsboro)), r.X, r.Y, r.Width, r.Y)
+        Using topPen As New Pen(Color.FromArgb(64, Color.Gainsboro))
+            e.Graphics.DrawLine(topPen, r.X, r.Y, r.Width, r.Y)
+        End Using
 
         ' The highlight border is only drawn inside the open list, not in the closed edit area.
         If Not item.IsSeperator AndAlso (e.State And DrawItemState.Selected) = DrawItemState.Selected AndAlso (e.State And DrawItemState.ComboBoxEdit) <> DrawItemState.ComboBoxEdit Then
-            e.Graphics.DrawLine(New Pen(Color.FromArgb(100, SystemColors.Highlight)), r.X, r.Y, r.Width, r.Y)
-            e.Graphics.DrawLine(New Pen(Color.FromArgb(100, SystemColors.Highlight)), r.X, r.Y + r.Height - 1, r.Width, r.Y + r.Height - 1)
+            Using highlightPen As New Pen(Color.FromArgb(100, SystemColors.Highlight))
+                e.Graphics.DrawLine(highlightPen, r.X, r.Y, r.Width, r.Y)
+                e.Graphics.DrawLine(highlightPen, r.X, r.Y + r.Height - 1, r.Width, r.Y + r.Height - 1)
+            End Using
 
 
         End If
