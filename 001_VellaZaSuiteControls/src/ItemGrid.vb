@@ -32,13 +32,14 @@ Partial Public Class ItemGrid
     <Category("")>
     <Description("")>
     <Browsable(True)>
-    <DefaultValue(GetType(SystemColors), NameOf(SystemColors.ScrollBar))>
+    <DefaultValue(GetType(Color), NameOf(SystemColors.ScrollBar))>
     Public Property GridColor As Color
         Get
             Return Me._gridColor
         End Get
         Set(ByVal value As Color)
             Me._gridColor = value
+            If Not Me._gridColorPen Is Nothing AndAlso Not Me._gridColorPen Is SystemPens.ScrollBar Then Me._gridColorPen.Dispose()
             Me._gridColorPen = New Pen(Me._gridColor)
 
             Me.RecreateBuffer()
@@ -160,13 +161,14 @@ Partial Public Class ItemGrid
     Private Sub RecreateBuffer()
         ' Integer division: 289 pixels over 4 columns gives 72-pixel cells, with the 1-pixel
         ' remainder past the last line.
-        Dim colSpace As Integer = Me.backBufferWidth \ Me._columnCount
-        Dim rowSpace As Integer = Me.backBufferHeight \ Me._rowCount
         If Me.backBuffer Is Nothing OrElse Me.backBufferWidth <> Me.Width OrElse Me.backBufferHeight <> Me.Height Then
             Me.backBufferWidth = Me.Width
             Me.backBufferHeight = Me.Height
+            If Not Me.backBuffer Is Nothing Then Me.backBuffer.Dispose()
             Me.backBuffer = New Bitmap(Me.backBufferWidth, Me.backBufferHeight, Imaging.PixelFormat.Format32bppPArgb)
         End If
+        Dim colSpace As Integer = Me.backBufferWidth \ Me._columnCount
+        Dim rowSpace As Integer = Me.backBufferHeight \ Me._rowCount
 
         Using g As Graphics = Graphics.FromImage(Me.backBuffer)
             g.Clear(Me.BackColor)
