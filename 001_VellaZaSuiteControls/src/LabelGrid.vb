@@ -45,7 +45,9 @@ Public Class LabelGrid
             Return _items
         End Get
         Set(value As ObservableCollection(Of Item))
+            If _items IsNot Nothing Then RemoveHandler _items.CollectionChanged, AddressOf Items_CollectionChanged
             _items = value
+            If _items IsNot Nothing Then AddHandler _items.CollectionChanged, AddressOf Items_CollectionChanged
         End Set
     End Property
 
