@@ -17,6 +17,9 @@ Partial Public Class ListPage
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If
+            If disposing Then
+                ImageList.Dispose()
+            End If
         Finally
             MyBase.Dispose(disposing)
         End Try
