@@ -30,8 +30,9 @@ Public Class ListPageItemCollectionEditor
     Public Overrides Function EditValue(ByVal context As System.ComponentModel.ITypeDescriptorContext, ByVal provider As System.IServiceProvider, ByVal value As Object) As Object
         Dim val As Object = MyBase.EditValue(context, provider, value)
         ' The tree is rebuilt after the dialog closes so edits show at once. This only works when
-        ' the edited property belongs to a ListPage, since context.Instance is cast to one.
-        DirectCast(context.Instance, ListPage).BuildPages()
+        ' the edited property belongs to a single ListPage; otherwise the rebuild is skipped.
+        Dim lp As ListPage = If(context Is Nothing, Nothing, TryCast(context.Instance, ListPage))
+        If lp IsNot Nothing Then lp.BuildPages()
         Return val
     End Function
 
