@@ -36,9 +36,9 @@ Public Class ListPageItemConverter
         If destinationType Is GetType(InstanceDescriptor) AndAlso TypeOf value Is ListPageItem Then
             Dim ci As ConstructorInfo = GetType(ListPageItem).GetConstructor(New Type(0) {GetType(String)})
             If ci IsNot Nothing Then
-                ' This descriptor is complete by default, so only Text is written and other
-                ' properties such as Image are not emitted.
-                Return New InstanceDescriptor(ci, New Object(0) {item.Text})
+                ' This descriptor is marked incomplete, so Text is passed to the constructor and
+                ' other properties such as Image are written separately.
+                Return New InstanceDescriptor(ci, New Object(0) {item.Text}, False)
             End If
         End If
 
