@@ -164,9 +164,9 @@ Public Class Magnifier
 			Return _updateInterval
 		End Get
 		Set(ByVal value As Integer)
-			' Negative intervals fall back to the 16 ms default; other values go straight to the
+			' Intervals below 1 fall back to the 16 ms default; other values go straight to the
 			' timer.
-			If value < 0 Then
+			If value <= 0 Then
 				value = 16
 			End If
 			_updateInterval = value
@@ -296,6 +296,11 @@ Public Class Magnifier
 				_isLayered = False
 			End If
 
+			If Not _magnificationHwnd.Equals(IntPtr.Zero) Then
+				UnsafeNativeMethods.DestroyWindow(_magnificationHwnd)
+				_magnificationHwnd = IntPtr.Zero
+			End If
+
 			_isInitialized = False
 
 			Return UnsafeNativeMethods.MagUninitialize()
@@ -326,7 +331,7 @@ Public Class Magnifier
 		' the magnifier is enabled again.
 		If _excludeForms.Count > 0 Then
 			User32.UnsafeNativeMethods.SetWindowLong(_excludeForms.Item(0), SetWindowLongOffsets.GWL_EXSTYLE, _
-			User32.UnsafeNativeMethods.GetWindowLong(Me._form.Handle, SetWindowLongOffsets.GWL_EXSTYLE) Or WindowExStyle.WS_EX_LAYERED)
+			User32.UnsafeNativeMethods.GetWindowLong(_excludeForms.Item(0), SetWindowLongOffsets.GWL_EXSTYLE) Or WindowExStyle.WS_EX_LAYERED)
 
 			User32.UnsafeNativeMethods.SetLayeredWindowAttributes(_excludeForms.Item(0), 0, 90, LayeredWindowAttributes.LWA_ALPHA)
 			Utility.Win32.Magnification.UnsafeNativeMethods.MagSetWindowFilterList(_magnificationHwnd, Utility.Win32.Magnification.MagFilterModes.MW_FILTERMODE_EXCLUDE, _
@@ -389,7 +394,7 @@ Public Class Magnifier
 		If sourceRect.top > (scrn.Bounds.Bottom - lensHeight) Then
 			' The clamp keeps the lens inside the screen: on a 1080-pixel-high screen with a
 			' 70-pixel lens, top is at most 1010.
-			sourceRect.top = scrn.Bounds.Height - lensHeight
+			sourceRect.top = scrn.Bounds.Bottom - lensHeight
 		End If
 
 		sourceRect.bottom = sourceRect.top + lensHeight
@@ -493,6 +498,9 @@ Public Class Magnifier
 		End Function
 		<DllImport("Magnification.dll", CallingConvention:=CallingConvention.StdCall)>
 		Friend Shared Function MagSetWindowSource(ByVal hwnd As IntPtr, ByVal pTransform As RECT) As Boolean
+		End Function
+		<DllImport("user32.dll", SetLastError:=True)>
+		Friend Shared Function DestroyWindow(ByVal hWnd As IntPtr) As Boolean
 		End Function
 	End Class
 
