@@ -30,7 +30,7 @@ Public Class MetroButton
         Set(ByVal value As Boolean)
             ' RecreateImages runs because a label builds fewer state images.
             _isLabel = value
-            Cursor = Cursors.Default
+            Cursor = If(value, Cursors.Default, Cursors.Hand)
 
             RecreateImages()
             Invalidate()
@@ -74,7 +74,7 @@ Public Class MetroButton
     ''' match the initial field values so the designer skips unchanged values.
     ''' </summary>
     Private _imageNormalBrightness As Single = 0.0F
-    <Browsable(True), Category(""), Description(""), DefaultValue(GetType(Single), "0.0F")> _
+    <Browsable(True), Category(""), Description(""), DefaultValue(GetType(Single), "0.0")> _
     Public Property ImageNormalBrightness() As Single
         Get
             Return _imageNormalBrightness
@@ -86,7 +86,7 @@ Public Class MetroButton
     End Property
 
     Private _imageNormalContrast As Single = 0.5F
-    <Browsable(True), Category(""), Description(""), DefaultValue(GetType(Single), "0.5F")> _
+    <Browsable(True), Category(""), Description(""), DefaultValue(GetType(Single), "0.5")> _
     Public Property ImageNormalContrast() As Single
         Get
             Return _imageNormalContrast
@@ -98,7 +98,7 @@ Public Class MetroButton
     End Property
 
     Private _imageHotBrightness As Single = 0.0F
-    <Browsable(True), Category(""), Description(""), DefaultValue(GetType(Single), "0.0F")> _
+    <Browsable(True), Category(""), Description(""), DefaultValue(GetType(Single), "0.0")> _
     Public Property ImageHotBrightness() As Single
         Get
             Return _imageHotBrightness
@@ -110,7 +110,7 @@ Public Class MetroButton
     End Property
 
     Private _imageHotContrast As Single = 0.0F
-    <Browsable(True), Category(""), Description(""), DefaultValue(GetType(Single), "0.0F")> _
+    <Browsable(True), Category(""), Description(""), DefaultValue(GetType(Single), "0.0")> _
     Public Property ImageHotContrast() As Single
         Get
             Return _imageHotContrast
@@ -122,7 +122,7 @@ Public Class MetroButton
     End Property
 
     Private _imageDisabledBrightness As Single = 0.0F
-    <Browsable(True), Category(""), Description(""), DefaultValue(GetType(Single), "0.0F")> _
+    <Browsable(True), Category(""), Description(""), DefaultValue(GetType(Single), "0.0")> _
     Public Property ImageDisabledBrightness() As Single
         Get
             Return _imageDisabledBrightness
@@ -134,7 +134,7 @@ Public Class MetroButton
     End Property
 
     Private _imageDisabledContrast As Single = 0.85F
-    <Browsable(True), Category(""), Description(""), DefaultValue(GetType(Single), "0.85F")> _
+    <Browsable(True), Category(""), Description(""), DefaultValue(GetType(Single), "0.85")> _
     Public Property ImageDisabledContrast() As Single
         Get
             Return _imageDisabledContrast
@@ -198,17 +198,20 @@ Public Class MetroButton
     ''' <summary>
     ''' Every appearance change rebuilds from _image and resets to the normal image, whatever the
     ''' hover or enabled state, until the next mouse enter, mouse leave or enabled change. A label
-    ''' builds only the normal image, since its mouse handlers never switch images.
+    ''' builds no hot image, since its mouse handlers never switch images.
     ''' </summary>
     Private Sub RecreateImages()
         If _currentImage IsNot Nothing Then _currentImage.Dispose()
         If _imageNormal IsNot Nothing Then _imageNormal.Dispose()
         If _imageHot IsNot Nothing Then _imageHot.Dispose()
+        If _imageDisabled IsNot Nothing Then _imageDisabled.Dispose()
         If _image IsNot Nothing Then
             _imageNormal = BrightnessImage(_image, _imageNormalContrast, _imageNormalBrightness)
+            _imageDisabled = BrightnessImage(_image, _imageDisabledContrast, _imageDisabledBrightness)
             If Not _isLabel Then
                 _imageHot = BrightnessImage(_image, _imageHotContrast, _imageHotBrightness)
-                _imageDisabled = BrightnessImage(_image, _imageDisabledContrast, _imageDisabledBrightness)
+            Else
+                _imageHot = Nothing
             End If
             _currentImage = _imageNormal
         Else
@@ -250,6 +253,8 @@ Public Class MetroButton
         imageAttributes.SetColorMatrix(colorMatrix)
         graphics.DrawImage(image, bounds, 0, 0, image.Width, image.Height, _
             GraphicsUnit.Pixel, imageAttributes)
+        graphics.Dispose()
+        imageAttributes.Dispose()
 
         Return bitmap
     End Function
