@@ -54,6 +54,7 @@ Partial Public Class PictureBoxEx
             ImageAnimator.StopAnimate(_image, AddressOf OnFrameChanged)
             _isAnimating = False
         End If
+        If _imageHot IsNot Nothing Then _imageHot.Dispose()
     End Sub
 #End Region
 
@@ -264,6 +265,7 @@ Partial Public Class PictureBoxEx
                     ' An image that throws is reported as not animatable, and its animation is
                     ' stopped.
                     If _isAnimating Then ImageAnimator.StopAnimate(_image, AddressOf OnFrameChanged)
+                    _isAnimating = False
                     Return False
                 End Try
             End If
@@ -299,8 +301,9 @@ Partial Public Class PictureBoxEx
             End If
 
             _image = value
-            ' The hot copy was built from the previous image. It is cleared here so that ImageMode
-            ' can rebuild it for the new one.
+            ' The hot copy was built from the previous image. It is disposed and cleared here so
+            ' that ImageMode can rebuild it for the new one.
+            If _imageHot IsNot Nothing Then _imageHot.Dispose()
             _imageHot = Nothing
             _totalFrames = 0
             ' PlayIfAnimation may clear Image again by re-entering this setter if the new image
@@ -361,11 +364,12 @@ Partial Public Class PictureBoxEx
                         ' altered.
                         _imageHot = New Bitmap(_image)
 
-                        Using g As Graphics = Graphics.FromImage(_imageHot)
+                        Using g As Graphics = Graphics.FromImage(_imageHot),
+                              atts As ImageAttributes = GetSaturationImageAttributes(2.5F)
                             ' The source is drawn over the copy through the saturation matrix,
                             ' pixel for pixel at the same size.
                             g.DrawImage(_image, New Rectangle(0, 0, _image.Width, _image.Height), 0, 0, _image.Width,
-                                        _image.Height, GraphicsUnit.Pixel, GetSaturationImageAttributes(2.5F))
+                                        _image.Height, GraphicsUnit.Pixel, atts)
                         End Using
 
                 End Select
@@ -412,13 +416,16 @@ Partial Public Class PictureBoxEx
             Return _imagePadding
         End Get
         Set(value As Padding)
+            Dim wasPadded As Boolean = _imagePadding.IsNotEmpty
             _imagePadding = value
             ' Only the right and bottom padding extend the scroll margin; the top and left padding
-            ' are applied as an offset in OnPaint. An empty padding leaves AutoScrollMargin as it
-            ' was.
+            ' are applied as an offset in OnPaint. An empty padding clears the margin that an
+            ' earlier padding set.
             If _imagePadding.IsNotEmpty Then
                 AutoScrollMargin = System.Drawing.Size.Empty
                 AutoScrollMargin = New Size(ImagePadding.Right, _imagePadding.Bottom)
+            ElseIf wasPadded Then
+                AutoScrollMargin = System.Drawing.Size.Empty
             End If
             Invalidate()
         End Set
@@ -532,11 +539,12 @@ Partial Public Class PictureBoxEx
             If _borderStyle <> BorderStyleFlags.Border2DNone Then
                 Select Case _borderStyle
                     Case BorderStyleFlags.Border2DDashed, BorderStyleFlags.Border2DDotted, BorderStyleFlags.Border2DInset, BorderStyleFlags.Border2DOutset, BorderStyleFlags.Border2DSolid
-                        ControlPaint.DrawBorder(e.Graphics, e.ClipRectangle, _border2DColor, CType(_borderStyle, ButtonBorderStyle))
+                        ControlPaint.DrawBorder(e.Graphics, ClientRectangle, _border2DColor, CType(_borderStyle, ButtonBorderStyle))
                     Case Else
-                        ControlPaint.DrawBorder3D(e.Graphics, e.ClipRectangle, CType(_borderStyle, Border3DStyle))
+                        ControlPaint.DrawBorder3D(e.Graphics, ClientRectangle, CType(_borderStyle, Border3DStyle))
                 End Select
             End If
+            MyBase.OnPaint(e)
             Return
         End If
 
@@ -562,59 +570,63 @@ Partial Public Class PictureBoxEx
         e.Graphics.Transform = transform
         ' Positions default to 0,0 at the image's own size, so TopLeft needs no case below.
         Dim iX As Integer, iY As Integer, iWidth As Integer = _image.Width, iHeight As Integer = _image.Height
+        ' The offsets below are in image units, because the zoom transform scales them when drawn.
+        Dim viewWidth As Double = Width / _zoom, viewHeight As Double = Height / _zoom
+        Dim vScrollWidth As Double = SystemInformation.VerticalScrollBarWidth / _zoom
+        Dim hScrollHeight As Double = SystemInformation.HorizontalScrollBarHeight / _zoom
 
         Select Case _imagePosition
             Case ImagePositionFlags.TopCentre
                 ' The image is centred only when it is narrower than the control. Otherwise it
                 ' stays at 0 so that its left edge can be reached by scrolling. For example, a
                 ' 100-wide image in a 300-wide control gets iX 100.
-                If _image.Width < Width Then iX = CInt(Width / 2.0 - _image.Width / 2.0)
+                If _image.Width < viewWidth Then iX = CInt(viewWidth / 2.0 - _image.Width / 2.0)
 
             Case ImagePositionFlags.TopRight
-                iX = Width - _image.Width
+                iX = CInt(viewWidth - _image.Width)
                 If VScroll Then
                     ' The scroll bar width is taken off so that a right-aligned image is not
                     ' hidden under the vertical scroll bar.
-                    iX -= SystemInformation.VerticalScrollBarWidth
+                    iX -= CInt(vScrollWidth)
                 End If
 
             Case ImagePositionFlags.MiddleLeft
-                If _image.Height < Height Then iY = CInt(Height / 2.0 - _image.Height / 2.0)
+                If _image.Height < viewHeight Then iY = CInt(viewHeight / 2.0 - _image.Height / 2.0)
 
             Case ImagePositionFlags.MiddleCentre
-                If _image.Width < Width Then iX = CInt(Width / 2.0 - _image.Width / 2.0)
-                If _image.Height < Height Then iY = CInt(Height / 2.0 - _image.Height / 2.0)
+                If _image.Width < viewWidth Then iX = CInt(viewWidth / 2.0 - _image.Width / 2.0)
+                If _image.Height < viewHeight Then iY = CInt(viewHeight / 2.0 - _image.Height / 2.0)
 
             Case ImagePositionFlags.MiddleRight
-                iX = Width - _image.Width
+                iX = CInt(viewWidth - _image.Width)
                 If VScroll Then
-                    iX -= SystemInformation.VerticalScrollBarWidth
+                    iX -= CInt(vScrollWidth)
                 End If
-                If _image.Height < Height Then iY = CInt(Height / 2.0 - _image.Height / 2.0)
+                If _image.Height < viewHeight Then iY = CInt(viewHeight / 2.0 - _image.Height / 2.0)
 
             Case ImagePositionFlags.BottomLeft
-                iY = Height - _image.Height
+                iY = CInt(viewHeight - _image.Height)
                 If HScroll Then
                     ' The scroll bar height is taken off so that a bottom-aligned image is not
                     ' hidden under the horizontal scroll bar.
-                    iY -= SystemInformation.HorizontalScrollBarHeight
+                    iY -= CInt(hScrollHeight)
                 End If
 
             Case ImagePositionFlags.BottomCentre
-                If _image.Width < Width Then iX = CInt(Width / 2.0 - _image.Width / 2.0)
-                iY = Height - _image.Height
+                If _image.Width < viewWidth Then iX = CInt(viewWidth / 2.0 - _image.Width / 2.0)
+                iY = CInt(viewHeight - _image.Height)
                 If HScroll Then
-                    iY -= SystemInformation.HorizontalScrollBarHeight
+                    iY -= CInt(hScrollHeight)
                 End If
 
             Case ImagePositionFlags.BottomRight
-                iX = Width - _image.Width
+                iX = CInt(viewWidth - _image.Width)
                 If VScroll Then
-                    iX -= SystemInformation.VerticalScrollBarWidth
+                    iX -= CInt(vScrollWidth)
                 End If
-                iY = Height - _image.Height
+                iY = CInt(viewHeight - _image.Height)
                 If HScroll Then
-                    iY -= SystemInformation.HorizontalScrollBarHeight
+                    iY -= CInt(hScrollHeight)
                 End If
 
             Case ImagePositionFlags.FitToView
@@ -648,17 +660,25 @@ Partial Public Class PictureBoxEx
                                      _imageHot.Width, _imageHot.Height, GraphicsUnit.Pixel)
 
             Case ImageModes.Cold
-                ControlPaint.DrawImageDisabled(e.Graphics, _image, iX, iY, BackColor)
+                ' DrawImageDisabled draws at the image's own size, so the graphics is scaled to
+                ' the computed size for the call.
+                Dim coldState As GraphicsState = e.Graphics.Save()
+                e.Graphics.TranslateTransform(iX, iY)
+                e.Graphics.ScaleTransform(CSng(iWidth / _image.Width), CSng(iHeight / _image.Height))
+                ControlPaint.DrawImageDisabled(e.Graphics, _image, 0, 0, BackColor)
+                e.Graphics.Restore(coldState)
         End Select
 
         ' Draw border of control
+        ' The border follows the control edges, so the zoom and scroll transform is removed first.
+        e.Graphics.ResetTransform()
         If _borderStyle <> BorderStyleFlags.Border2DNone Then
             ' The border is drawn after the image so that it sits on top.
             Select Case _borderStyle
                 Case BorderStyleFlags.Border2DDashed, BorderStyleFlags.Border2DDotted, BorderStyleFlags.Border2DInset, BorderStyleFlags.Border2DOutset, BorderStyleFlags.Border2DSolid
-                    ControlPaint.DrawBorder(e.Graphics, e.ClipRectangle, _border2DColor, CType(_borderStyle, ButtonBorderStyle))
+                    ControlPaint.DrawBorder(e.Graphics, ClientRectangle, _border2DColor, CType(_borderStyle, ButtonBorderStyle))
                 Case Else
-                    ControlPaint.DrawBorder3D(e.Graphics, e.ClipRectangle, CType(_borderStyle, Border3DStyle))
+                    ControlPaint.DrawBorder3D(e.Graphics, ClientRectangle, CType(_borderStyle, Border3DStyle))
             End Select
         End If
 
@@ -773,9 +793,9 @@ Partial Public Class PictureBoxEx
         ' the UI thread.
         Invalidate()
         ' This counter belongs to the control and advances once per callback. With _totalFrames 3,
-        ' the reported values run 1, 2, 3, 0, 1 and so on.
+        ' the reported values run 1, 2, 0, 1 and so on.
         _currentFrame += 1
-        If _currentFrame > _totalFrames Then _currentFrame = 0
+        If _currentFrame >= _totalFrames Then _currentFrame = 0
         RaiseEvent FrameChanged(Me, New FrameChangedEventArgs(_currentFrame, _totalFrames))
     End Sub
 
