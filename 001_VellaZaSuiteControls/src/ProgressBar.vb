@@ -50,22 +50,24 @@ Public Class ProgressBar
     Protected Overrides Sub OnPaint(e As PaintEventArgs)
         Me.InvokePaintBackground(Me, e)
         ' A zero value skips the fill, leaving only the background and border.
-        If CBool(_value) Then
+        If CBool(_value) AndAlso Maximum > Minimum Then
             Select Case _orientation
-                Case Orientations.LeftToRight
+                Case Orientations.LeftToRight, Orientations.RightToLeft
                     ' Example: Minimum 0, Maximum 100, Value 25 and Width 200 give 25 / 100 * 200
-                    ' = 50 pixels of fill. Minimum is not subtracted from Value.
-                    fillRect.Width = CInt(CDbl(Value * 1.0F / (Maximum - Minimum) * Width))
-                    ' A fill that rounds to zero pixels ends the paint here, so the border is not
-                    ' drawn either.
+                    ' = 50 pixels of fill. Minimum is subtracted from Value first.
+                    fillRect.Width = CInt(CDbl((Value - Minimum) * 1.0F / (Maximum - Minimum) * Width))
+                    If _orientation = Orientations.RightToLeft Then fillRect.X = Width - fillRect.Width
+                    ' A fill that rounds to zero pixels draws nothing, but the border is still
+                    ' drawn.
                     If Not CBool(fillRect.Width) Then
-                        Exit Sub
+                        Exit Select
                     End If
-                ' The vertical fill grows down from the top edge and keeps the full control width.
-                Case Orientations.TopToBottom
-                    fillRect.Height = CInt(CDbl(Value * 1.0F / (Maximum - Minimum) * Height))
+                ' The vertical fill grows from its starting edge and keeps the full control width.
+                Case Orientations.TopToBottom, Orientations.BottomToTop
+                    fillRect.Height = CInt(CDbl((Value - Minimum) * 1.0F / (Maximum - Minimum) * Height))
+                    If _orientation = Orientations.BottomToTop Then fillRect.Y = Height - fillRect.Height
                     If Not CBool(fillRect.Height) Then
-                        Exit Sub
+                        Exit Select
                     End If
             End Select
             ' The brush spans the whole client area, so a partial fill shows only the leading part
@@ -77,7 +79,7 @@ Public Class ProgressBar
             Case BorderStyle.FixedSingle
                 ' The pen is 1 pixel wide and DrawRectangle covers width + 1 pixels, so the 1 is
                 ' subtracted to keep the right and bottom edges visible.
-                e.Graphics.DrawRectangle(_borderPen, 0, 0, e.ClipRectangle.Width - 1, e.ClipRectangle.Height - 1)
+                e.Graphics.DrawRectangle(_borderPen, 0, 0, Width - 1, Height - 1)
         End Select
     End Sub
 
@@ -105,6 +107,7 @@ Public Class ProgressBar
         End Get
         Set(ByVal value As Color)
             _borderColor = value
+            _borderPen.Dispose()
             _borderPen = New Pen(_borderColor, 1)
             ' The colour only shows when a border is drawn, so no repaint is needed otherwise.
             If Not _borderStyle = BorderStyle.None Then Invalidate()
@@ -121,6 +124,7 @@ Public Class ProgressBar
         End Get
         Set(ByVal value As Orientations)
             _orientation = value
+            RecreateBrushes()
         End Set
     End Property
 
@@ -174,9 +178,14 @@ Public Class ProgressBar
     ''' runs top to bottom.
     ''' </summary>
     Private Sub RecreateBrushes()
+        ' The current brush is kept while the control is too small for any gradient.
+        If Width < 1 OrElse Height < 1 Then Exit Sub
         fillRect = New Rectangle(0, 0, Width, Height)
         Dim angle As Single = 0
         If _orientation = Orientations.TopToBottom Then angle = 90
+        If _orientation = Orientations.RightToLeft Then angle = 180
+        If _orientation = Orientations.BottomToTop Then angle = 270
+        If fillBrush IsNot Nothing Then fillBrush.Dispose()
         fillBrush = New LinearGradientBrush(fillRect, _startColor, _endColor, angle)
         Invalidate()
     End Sub
