@@ -35,6 +35,7 @@ Public Class Pulse
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         Try
+            If disposing Then tmrTimedOut.Dispose()
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If
@@ -59,7 +60,7 @@ Public Class Pulse
     ''' A System.Timers.Timer raises Elapsed on a thread-pool thread when no SynchronizingObject is
     ''' set, so TimedOut handlers can run off the UI thread.
     ''' </summary>
-    Private WithEvents tmrTimedOut As New System.Timers.Timer
+    Private WithEvents tmrTimedOut As New System.Timers.Timer(250)
 
 #Region " Public Properties "
     <Category("")> _
@@ -147,7 +148,9 @@ Public Class Pulse
             End SyncLock
         End If
 
-        _beatCollection.Add(New PulseBeat(True))
+        SyncLock _beatCollection
+            _beatCollection.Add(New PulseBeat(True))
+        End SyncLock
         ' Stopping before starting restarts the countdown, so the timeout is measured from the
         ' most recent beat.
         tmrTimedOut.Stop()
