@@ -18,7 +18,7 @@ Public Class RadioPanel
     ''' value as unchanged.
     ''' </summary>
     <Category("")>
-    <DefaultValue(GetType(SystemColors), "Control")>
+    <DefaultValue(GetType(Color), "Control")>
     <Description("")>
     <Browsable(True)>
     Public Property StartColor() As Color
@@ -31,7 +31,7 @@ Public Class RadioPanel
     End Property
 
     <Category("")>
-    <DefaultValue(GetType(SystemColors), "AppWorkspace")>
+    <DefaultValue(GetType(Color), "AppWorkspace")>
     <Description("")>
     <Browsable(True)>
     Public Property MiddleColor() As Color
@@ -44,7 +44,7 @@ Public Class RadioPanel
     End Property
 
     <Category("")>
-    <DefaultValue(GetType(SystemColors), "ControlLightLight")>
+    <DefaultValue(GetType(Color), "ControlLightLight")>
     <Description("")>
     <Browsable(True)>
     Public Property EndColor() As Color
