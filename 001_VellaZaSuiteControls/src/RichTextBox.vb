@@ -197,6 +197,13 @@ Public Class RichTextBox
         End If
     End Sub
 
+    Private Sub rtbRichTextBox_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles rtbRichTextBox.KeyDown
+        If _isReadOnly AndAlso e.KeyCode = Keys.Delete Then
+            e.SuppressKeyPress = True
+            e.Handled = True
+        End If
+    End Sub
+
     Private Sub rtbRichTextBox_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles rtbRichTextBox.MouseUp
         RaiseEvent RtbMouseUp(sender, e)
     End Sub
