@@ -89,7 +89,7 @@ Public Class ScrollLabel
 
 #Region " Properties "
     <Category("")> _
-        <DefaultValue(GetType(SystemColors), "Control")> _
+        <DefaultValue(GetType(Color), "Control")> _
         <Description("")> _
         <Browsable(True)> _
         Public Property StartFadeOutColor() As Color
@@ -104,7 +104,7 @@ Public Class ScrollLabel
     End Property
 
     <Category("")> _
-        <DefaultValue(GetType(SystemColors), "Control")> _
+        <DefaultValue(GetType(Color), "Control")> _
         <Description("")> _
         <Browsable(True)> _
         Public Property EndFadeOutColor() As Color
@@ -130,9 +130,9 @@ Public Class ScrollLabel
             Return _scrollDirection
         End Get
         Set(ByVal Value As Directions)
-            ' Only repaints. Positions, sizes and brushes for the new direction come from
-            ' SetupScroll.
+            ' Positions, sizes and brushes for the new direction come from SetupScroll.
             _scrollDirection = Value
+            SetupScroll()
             Invalidate()
         End Set
     End Property
@@ -254,13 +254,16 @@ Public Class ScrollLabel
         End Get
         ' Set the scroll text
         Set(ByVal Value As String)
+            Dim wasEmpty As Boolean = String.IsNullOrEmpty(_text)
             _text = Value
             ' Horizontal mode draws one line, so line breaks become spaces. Pairs are replaced
             ' first, so "a" + blank line + "b" becomes "a b" rather than "a  b". Value must not be
             ' Nothing, because Replace is called on it.
             textHorizontal = _text.Replace(vbNewLine + vbNewLine, " ").Replace(vbNewLine, " ")
-            ' Sizes are not measured again here. A new text is laid out from the sizes taken by
-            ' the last SetupScroll, which runs on Load, on Resize and from StartScrolling.
+            ' Sizes are measured again here, so a new text restarts from the edge. A text that
+            ' follows an empty one starts scrolling, unless the full-text viewer is open.
+            SetupScroll()
+            If wasEmpty AndAlso Not _textBoxVisible Then StartScrolling()
             Invalidate()
         End Set
     End Property
@@ -334,6 +337,7 @@ Public Class ScrollLabel
         If scrollingPausedDueToMouseHover AndAlso Not txtViewer.Visible Then
             ResumeScrolling()
         End If
+        scrollingPausedDueToMouseHover = False
     End Sub
 
     Private Sub ScrollLabel_MouseClick(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Me.MouseClick
@@ -378,6 +382,8 @@ Public Class ScrollLabel
     End Sub
 
     Private Sub SetupScroll()
+        If Me.BrushFadeStart IsNot Nothing Then Me.BrushFadeStart.Dispose()
+        If Me.BrushFadeEnd IsNot Nothing Then Me.BrushFadeEnd.Dispose()
         If _scrollDirection = Directions.Vertical Then
             Me.textHeightFade = CInt(Font.Size * _scrollMultiplier)
             Me.textPostionY = Me.Height + 10
@@ -389,13 +395,13 @@ Public Class ScrollLabel
             Me.textOnlyTotalHeight = Me.scrollTextSize.Height
             Me.textTotalHeight = Me.textOnlyTotalHeight + Me.Height + 10
             ' Brushes are rebuilt only for the current direction and size. After a change of
-            ' direction or colour, painting uses the old brushes until SetupScroll runs again.
+            ' colour, painting uses the old brushes until SetupScroll runs again.
             Me.BrushFadeStart = New LinearGradientBrush(New RectangleF(0, 0, Me.Width, Me.textHeightFade), _startFadeOutColor, Color.Transparent, LinearGradientMode.Vertical)
             Me.BrushFadeEnd = New LinearGradientBrush(New RectangleF(0, Me.Height - Me.textHeightFade - 1, Me.Width, Me.textHeightFade), Color.Transparent, _endFadeOutColor, LinearGradientMode.Vertical)
         ElseIf _scrollDirection = Directions.Horizontal Then
             Me.textWidthFade = CInt(Me.Font.Size * _scrollMultiplier)
             Me.textPositionX = Me.Width + 10
-            Me.textOnlyTotalWidth = TextRenderer.MeasureText(_text, Me.Font).Width
+            Me.textOnlyTotalWidth = TextRenderer.MeasureText(textHorizontal, Me.Font).Width
             Me.textTotalWidth = Me.textOnlyTotalWidth + Me.Width + 10
             Me.BrushFadeStart = New LinearGradientBrush(New RectangleF(0, 0, Me.textWidthFade, Me.Height), _startFadeOutColor, Color.Transparent, LinearGradientMode.Horizontal)
             Me.BrushFadeEnd = New LinearGradientBrush(New RectangleF(Me.Width - Me.textWidthFade - 1, 0, Me.textWidthFade, Me.Height), Color.Transparent, _endFadeOutColor, LinearGradientMode.Horizontal)
