@@ -115,7 +115,7 @@ Public Class Separator
     End Property
 
 
-    <Category("Appearance"), DefaultValue(GetType(SystemColors), "ControlText"), Description(""), Browsable(True)>
+    <Category("Appearance"), DefaultValue(GetType(Color), "ControlText"), Description(""), Browsable(True)>
     Public Overrides Property ForeColor() As Color
         Get
             Return _foreColor
@@ -127,13 +127,14 @@ Public Class Separator
         End Set
     End Property
 
-    <Category("Appearance"), Description(""), Browsable(True), DefaultValue(GetType(SystemColors), "ActiveBorder")>
+    <Category("Appearance"), Description(""), Browsable(True), DefaultValue(GetType(Color), "ActiveBorder")>
     Public Property DisabledForeColor() As Color
         Get
             Return _disabledForeColor
         End Get
         Set(ByVal Value As Color)
             _disabledForeColor = Value
+            _disabledForeColorPen = New System.Drawing.Pen(_disabledForeColor, 1)
             Me.Invalidate()
         End Set
     End Property
@@ -209,7 +210,7 @@ Public Class Separator
             If _textAlign = TextAlignments.Left Then
                 tPoint = Point.Empty
             ElseIf _textAlign = TextAlignments.Right Then
-                tPoint = New Point(_bitmapWidth - 100, 0)
+                tPoint = New Point(Me.Width - textSize.Width, 0)
             End If
 
             ' Hide skips drawing, but the text is still measured, so the line still starts where
@@ -258,15 +259,14 @@ Public Class Separator
             Case Styles.Raised
                 ControlPaint.DrawBorder3D(e.Graphics, xPos, yPos, lineWidth, 2, Border3DStyle.Raised, Border3DSide.Top)
             Case Styles.HeaderCustom
-                ' The right end follows the clip rectangle, which is the area being repainted, not
-                ' the control width.
-                e.Graphics.DrawLine(_separatorCustomColorPen, 3, textSize.Height + 1, e.ClipRectangle.Width, textSize.Height + 1)
+                ' The right end follows the control width, not the area being repainted.
+                e.Graphics.DrawLine(_separatorCustomColorPen, 3, textSize.Height + 1, Me.Width, textSize.Height + 1)
             Case Styles.HeaderSystem
-                e.Graphics.DrawLine(SystemPens.ActiveCaption, 3, textSize.Height + 1, e.ClipRectangle.Width, textSize.Height + 1)
+                e.Graphics.DrawLine(SystemPens.ActiveCaption, 3, textSize.Height + 1, Me.Width, textSize.Height + 1)
             Case Styles.HeaderEtched
-                ControlPaint.DrawBorder3D(e.Graphics, 3, textSize.Height + 1, e.ClipRectangle.Width, textSize.Height + 1, Border3DStyle.Etched, Border3DSide.Top)
+                ControlPaint.DrawBorder3D(e.Graphics, 3, textSize.Height + 1, Me.Width, textSize.Height + 1, Border3DStyle.Etched, Border3DSide.Top)
             Case Styles.HeaderFlat
-                ControlPaint.DrawBorder3D(e.Graphics, 3, textSize.Height + 1, e.ClipRectangle.Width, textSize.Height + 1, Border3DStyle.Flat, Border3DSide.Top)
+                ControlPaint.DrawBorder3D(e.Graphics, 3, textSize.Height + 1, Me.Width, textSize.Height + 1, Border3DStyle.Flat, Border3DSide.Top)
             Case Styles.GradientHorizontal
                 ' LinearGradientBrush needs a non-empty rectangle. Painting is skipped when the
                 ' repaint area is empty.
@@ -284,11 +284,11 @@ Public Class Separator
                     End Using
                 End If
             Case Styles.HeaderGradientVertical
-                If e.ClipRectangle.Width > 0 AndAlso e.ClipRectangle.Height > 0 Then
+                If e.ClipRectangle.Width > 0 AndAlso e.ClipRectangle.Height > 0 AndAlso Me.Width > 0 AndAlso Me.Height > textSize.Height Then
                     ' This gradient runs downward from the caption's bottom edge to the bottom of
-                    ' the repaint area.
-                    Using br As New LinearGradientBrush(New Rectangle(0, textSize.Height, e.ClipRectangle.Width, e.ClipRectangle.Height - textSize.Height + 1), _separatorCustomColor, Me.BackColor, LinearGradientMode.Vertical)
-                        e.Graphics.FillRectangle(br, 2, textSize.Height + 1, e.ClipRectangle.Width, e.ClipRectangle.Height - textSize.Height)
+                    ' the control.
+                    Using br As New LinearGradientBrush(New Rectangle(0, textSize.Height, Me.Width, Me.Height - textSize.Height + 1), _separatorCustomColor, Me.BackColor, LinearGradientMode.Vertical)
+                        e.Graphics.FillRectangle(br, 2, textSize.Height + 1, Me.Width, Me.Height - textSize.Height)
                     End Using
                 End If
         End Select
@@ -300,9 +300,9 @@ Public Class Separator
     ''' </summary>
     Private Sub DrawVerticalSeparator(ByVal e As PaintEventArgs, ByVal textSize As Size, ByVal xPos As Integer, ByVal yPos As Integer, ByVal lineHeight As Integer)
 
-        ' The length passed in from OnPaint is the control width, so it is replaced by the repaint
+        ' The length passed in from OnPaint is the control width, so it is replaced by the control
         ' height.
-        lineHeight = e.ClipRectangle.Height
+        lineHeight = Me.Height
 
         ' draw the separator
         Select Case Me._separatorStyle
