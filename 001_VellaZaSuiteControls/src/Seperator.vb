@@ -77,39 +77,41 @@ Public Class Seperator
         ' starts that line at x 48 and runs it to Width.
         Dim stringSize As SizeF = e.Graphics.MeasureString(_TextString, Font)
         e.Graphics.TextRenderingHint = TextRenderingHint.AntiAliasGridFit
+        Using darkPen As New Pen(_darkColor), lightPen As New Pen(_lightColor), xpPen As New Pen(SystemColors.ActiveBorder), textBrush As New SolidBrush(Color.Black), borderPen As New Pen(_borderColor)
         If _Alignment = AlignmentFlag.Horizontal Then
             ' Automatic matches no case, so a horizontal separator then shows only its text.
             Select Case _seperatorStyle
                 Case StyleFlag.Standard
                     ' Dark line at y 8 above light line at y 9 gives an etched look. The stub
                     ' stops at x 7, before text drawn at x 10.
-                    e.Graphics.DrawLine(New Pen(_darkColor), 0, 8, 7, 8)
-                    e.Graphics.DrawLine(New Pen(_lightColor), 0, 9, 7, 9)
+                    e.Graphics.DrawLine(darkPen, 0, 8, 7, 8)
+                    e.Graphics.DrawLine(lightPen, 0, 9, 7, 9)
 
-                    e.Graphics.DrawLine(New Pen(_darkColor), stringSize.Width + 8, 8, Width, 8)
-                    e.Graphics.DrawLine(New Pen(_lightColor), stringSize.Width + 8, 9, Width, 9)
+                    e.Graphics.DrawLine(darkPen, stringSize.Width + 8, 8, Width, 8)
+                    e.Graphics.DrawLine(lightPen, stringSize.Width + 8, 9, Width, 9)
                 Case StyleFlag.WindowsXP
-                    e.Graphics.DrawLine(New Pen(SystemColors.ActiveBorder), 0, 8, 7, 8)
+                    e.Graphics.DrawLine(xpPen, 0, 8, 7, 8)
 
-                    e.Graphics.DrawLine(New Pen(SystemColors.ActiveBorder), stringSize.Width + 8, 8, Width, 8)
+                    e.Graphics.DrawLine(xpPen, stringSize.Width + 8, 8, Width, 8)
             End Select
             ' Drawn after the lines so it sits on top, always in black whatever the style.
-            e.Graphics.DrawString(_TextString, Font, New SolidBrush(Color.Black), 10, 2)
+            e.Graphics.DrawString(_TextString, Font, textBrush, 10, 2)
         Else
             Select Case _seperatorStyle
                 Case StyleFlag.Standard
                     ' Vertical mode draws no text, only lines at x 0 and 1 spanning Height.
-                    e.Graphics.DrawLine(New Pen(_darkColor), 0, 0, 0, Height)
-                    e.Graphics.DrawLine(New Pen(_lightColor), 1, 0, 1, Height)
+                    e.Graphics.DrawLine(darkPen, 0, 0, 0, Height)
+                    e.Graphics.DrawLine(lightPen, 1, 0, 1, Height)
                 Case StyleFlag.WindowsXP
-                    e.Graphics.DrawLine(New Pen(SystemColors.ActiveBorder), 0, 0, 0, Height)
+                    e.Graphics.DrawLine(xpPen, 0, 0, 0, Height)
             End Select
         End If
 
         If BorderStyle = BorderStyle.FixedSingle Then
             ' Width - 1 and Height - 1 keep the right and bottom edges inside the control.
-            e.Graphics.DrawRectangle(New Pen(_borderColor), 0, 0, Width - 1, Height - 1)
+            e.Graphics.DrawRectangle(borderPen, 0, 0, Width - 1, Height - 1)
         End If
+        End Using
     End Sub
 #End Region
 #Region " Control Properties "
