@@ -70,6 +70,9 @@ Public Class Sequence
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If
+            If disposing Then
+                timer.Dispose()
+            End If
         Finally
             MyBase.Dispose(disposing)
         End Try
