@@ -114,7 +114,7 @@ Public Class SimpleGradientPanel
     End Property
 
     <Category("")>
-    <DefaultValue(GetType(SystemColors), "Control")>
+    <DefaultValue(GetType(Color), "Control")>
     <Description("")>
     <Browsable(True)>
     Public Property EndColor As Color
@@ -225,13 +225,13 @@ Public Class SimpleGradientPanel
         MyBase.OnPaint(e)
         e.Graphics.Clear(BackColor)
 
-        ' When neither gradient nor border is on, only the BackColor clear above shows.
-        If _displayGradient OrElse _borderStyle <> BorderStyle.None Then
+        ' When neither gradient, border nor image is on, only the BackColor clear above shows.
+        If _displayGradient OrElse _borderStyle <> BorderStyle.None OrElse _image IsNot Nothing Then
             e.Graphics.DrawImage(_bitmap, 0, 0, _bitmapWidth, _bitmapHeight)
         End If
 
         If _text.IsNotEmpty() Then
-            TextRenderer.DrawText(e.Graphics, _text, Font, e.ClipRectangle, ForeColor, _textFlags)
+            TextRenderer.DrawText(e.Graphics, _text, Font, ClientRectangle, ForeColor, _textFlags)
         End If
     End Sub
 
