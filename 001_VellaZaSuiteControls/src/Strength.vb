@@ -39,6 +39,12 @@ Public Class Strength
         RedrawBuffer()
     End Sub
 
+    Protected Overrides Sub OnBackColorChanged(ByVal e As EventArgs)
+        MyBase.OnBackColorChanged(e)
+        RedrawBuffer()
+        Invalidate()
+    End Sub
+
     '[Variables]
     Private SEGMENTS As Integer = 6
     Private _buffer As Bitmap
@@ -96,7 +102,7 @@ Public Class Strength
     End Sub
 
     Public Sub Increment()
-        If _value <> 5 Then
+        If _value <> SEGMENTS Then
             Value += 1
         End If
     End Sub
