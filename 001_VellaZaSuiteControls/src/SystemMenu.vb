@@ -253,6 +253,10 @@ Imports System.Diagnostics
             Return Me._parentForm
         End Get
         Set(value As Form)
+            If Me._parentForm IsNot Nothing Then
+                RemoveHandler Me._parentForm.Shown, AddressOf Form_Shown
+                RemoveHandler Me._parentForm.FormClosed, AddressOf Form_Closed
+            End If
             Me._parentForm = value
 
             ' At design time nothing is hooked or attached; only the field is stored.
@@ -271,7 +275,7 @@ Imports System.Diagnostics
                 If Not (Me._parentForm Is Nothing) Then
                     ' The handlers are added on every assignment of a non-null form.
                     AddHandler Me._parentForm.Shown, AddressOf Form_Shown
-                    AddHandler Me._parentForm.FormClosing, AddressOf Form_Closing
+                    AddHandler Me._parentForm.FormClosed, AddressOf Form_Closed
                     ' Population detaches any existing entries before rebuilding, and Attach
                     ' then inserts the fresh set.
                     Me.PopulateWithDefaultItems()
@@ -452,10 +456,12 @@ Imports System.Diagnostics
                             index2 += 1
                         Next
 
-                        ' A popup entry takes the submenu handle as its ID, not a hash code.
-                        ' Parent items with drop-downs are therefore never matched by WParam
-                        ' in WndProc.
+                        ' The popup entry's ID is then set to the item's hash code so removal
+                        ' by command finds it. Popup entries send no system command, so parent
+                        ' items with drop-downs are never matched by WParam in WndProc.
                         UnsafeNativeMethods.InsertMenu(Me._systemMenuHandle, index, MFStyle.MF_BYPOSITION Or MFStyle.MF_POPUP, hSubMenu, menuItem.Text)
+                        Dim popupInfo As New MENUITEMINFO With {.cbSize = Marshal.SizeOf(GetType(MENUITEMINFO)), .fMask = &H2, .wID = menuItem.GetHashCode()}
+                        UnsafeNativeMethods.SetMenuItemInfo(Me._systemMenuHandle, CUInt(index), True, popupInfo)
                     End If
 
                     If menuItem.Image IsNot Nothing Then
@@ -487,6 +493,13 @@ Imports System.Diagnostics
                     Dim toolStripMenuItem2 As ToolStripMenuItem = item
                     RemoveHandler toolStripMenuItem2.CheckedChanged, AddressOf MenuItemCheckChanged
                     RemoveHandler toolStripMenuItem2.EnabledChanged, AddressOf MenuItemEnabledChanged
+                    For Each subItem As ToolStripItem In toolStripMenuItem2.DropDownItems
+                        If TypeOf subItem Is ToolStripMenuItem Then
+                            Dim subMenuItem As ToolStripMenuItem = CType(subItem, ToolStripMenuItem)
+                            RemoveHandler subMenuItem.CheckedChanged, AddressOf MenuItemCheckChanged
+                            RemoveHandler subMenuItem.EnabledChanged, AddressOf MenuItemEnabledChanged
+                        End If
+                    Next
                     UnsafeNativeMethods.RemoveMenu(Me._systemMenuHandle, CType(toolStripMenuItem2.GetHashCode(), UInteger), MFStyle.MF_BYCOMMAND)
                 End If
             Next
@@ -529,11 +542,11 @@ Imports System.Diagnostics
     End Sub
 
     ''' <summary>
-    ''' The handlers are removed and the native entries deleted as soon as closing starts.
+    ''' The handlers are removed and the native entries deleted once the form has closed.
     ''' </summary>
-    Private Sub Form_Closing(sender As Object, e As FormClosingEventArgs)
+    Private Sub Form_Closed(sender As Object, e As FormClosedEventArgs)
         RemoveHandler Me._parentForm.Shown, AddressOf Form_Shown
-        RemoveHandler Me._parentForm.FormClosing, AddressOf Form_Closing
+        RemoveHandler Me._parentForm.FormClosed, AddressOf Form_Closed
         Me.Detach()
     End Sub
 
