@@ -229,6 +229,7 @@ Partial Public Class TabControlEx
 
     Protected Overrides Sub OnControlRemoved(ByVal e As ControlEventArgs)
         If TypeOf e.Control Is TabControlExPage Then
+            MyBase.OnControlRemoved(e)
             ' Keeps TabPages in step with Controls. Remove ignores pages that are not in the
             ' list.
             TabPages.Remove(TryCast(e.Control, TabControlExPage))
@@ -329,11 +330,13 @@ Partial Public Class TabControlEx
         Protected Overrides Sub OnRemoveComplete(index As Integer, value As Object)
             MyBase.OnRemoveComplete(index, value)
 
-            If Parent.PageIndex = index Then
+            If Parent.activePage Is value Then
                 If index < Me.InnerList.Count Then
                     Parent.PageIndex = index
-                Else
+                ElseIf Me.InnerList.Count > 0 Then
                     Parent.PageIndex = Me.InnerList.Count - 1
+                Else
+                    Parent.ActiveTabPage = Nothing
                 End If
             End If
 
