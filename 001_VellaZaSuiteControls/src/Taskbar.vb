@@ -142,13 +142,14 @@ Partial Public Class Taskbar
             ' A new icon handle is made from the bitmap on every assignment. The current overlay
             ' text goes along as the accessibility description, so set OverlayText first or use
             ' SetOverlay to apply both at once.
+            If (Taskbar.taskbarList Is Nothing) Then Return
             If (Me._overlayImage IsNot Nothing) Then
                 ' Unlike the progress setters, this runs on the calling thread with no
                 ' marshalling. Reading Form.Handle creates the window handle if it does not exist
                 ' yet.
-                Taskbar.taskbarList.SetOverlayIcon(Me._form.Handle,
-                    Icon.FromHandle(Me._overlayImage.GetHicon()).Handle,
-                    Me._overlayText)
+                Dim hIcon As IntPtr = Me._overlayImage.GetHicon()
+                Taskbar.taskbarList.SetOverlayIcon(Me._form.Handle, hIcon, Me._overlayText)
+                Utility.Win32.User32.UnsafeNativeMethods.DestroyIcon(hIcon)
             Else
                 ' A zero icon handle removes the overlay from the button.
                 Taskbar.taskbarList.SetOverlayIcon(
@@ -175,9 +176,11 @@ Partial Public Class Taskbar
             ' The overlay is sent again because the taskbar takes the description only together
             ' with an icon. With no image set, this call clears the overlay and keeps only the
             ' stored text.
+            If (Taskbar.taskbarList Is Nothing) Then Return
             If Me._overlayImage IsNot Nothing Then
-                Taskbar.taskbarList.SetOverlayIcon(Me._form.Handle,
-                                                   Icon.FromHandle(Me._overlayImage.GetHicon()).Handle, Me._overlayText)
+                Dim hIcon As IntPtr = Me._overlayImage.GetHicon()
+                Taskbar.taskbarList.SetOverlayIcon(Me._form.Handle, hIcon, Me._overlayText)
+                Utility.Win32.User32.UnsafeNativeMethods.DestroyIcon(hIcon)
             Else
                 Taskbar.taskbarList.SetOverlayIcon(Me._form.Handle, IntPtr.Zero, Me._overlayText)
             End If
@@ -292,15 +295,15 @@ Partial Public Class Taskbar
     ''' </summary>
     Private Sub SetProgressValueUiSafe()
 
-        If Me._enableTaskProgress Then
+        If Me._enableTaskProgress AndAlso (Taskbar.taskbarList IsNot Nothing) Then
 
             ' Off the UI thread the call is posted with BeginInvoke, and this method runs again on
             ' the form's thread, where InvokeRequired is False. Without a window handle
-            ' InvokeRequired is already False, so the direct branch runs on the calling thread.
+            ' InvokeRequired is already False and there is no taskbar button yet, so nothing is sent.
             If Me._form.InvokeRequired AndAlso Me._form.IsHandleCreated Then
                 Dim d As New SetProgressValueUiSafeDelegate(AddressOf SetProgressValueUiSafe)
                 Me._form.BeginInvoke(d)
-            Else
+            ElseIf Me._form.IsHandleCreated Then
                 ' Both numbers are read when this line runs, so a posted update uses the latest
                 ' Value and Maximum, not those at the time of the call. CULng throws
                 ' OverflowException for a negative Value or Maximum.
@@ -316,14 +319,14 @@ Partial Public Class Taskbar
     ''' </summary>
     Private Sub SetProgressStateUiSafe()
 
-        If Me._enableTaskProgress Then
+        If Me._enableTaskProgress AndAlso (Taskbar.taskbarList IsNot Nothing) Then
 
             ' This uses the same marshalling as SetProgressValueUiSafe. BeginInvoke returns at
             ' once, and the state field is read when the posted call runs.
             If Me._form.InvokeRequired AndAlso Me._form.IsHandleCreated Then
                 Dim d As New SetProgressStateUiSafeDelegate(AddressOf SetProgressStateUiSafe)
                 Me._form.BeginInvoke(d)
-            Else
+            ElseIf Me._form.IsHandleCreated Then
                 ' ProgressState is passed unchanged as the native flags, so its members must keep
                 ' their declared numbers.
                 Taskbar.taskbarList.SetProgressState(Me._form.Handle, Me._state)
