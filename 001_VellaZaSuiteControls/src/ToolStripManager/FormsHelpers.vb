@@ -687,6 +687,7 @@ Public Class Helpers
             Dim region = _old.Clone
             region.Intersect(path)
             _g.Clip = region
+            region.Dispose()
         End Sub
         ''' <summary>
         ''' Same as the path overload, but for a region. The region passed in is only read; the
@@ -699,6 +700,7 @@ Public Class Helpers
             Dim r = _old.Clone
             r.Intersect(region)
             _g.Clip = r
+            r.Dispose()
         End Sub
 
         Private _g As Graphics
@@ -710,6 +712,7 @@ Public Class Helpers
         ''' </summary>
         Public Sub Dispose() Implements IDisposable.Dispose
             _g.Clip = _old
+            _old.Dispose()
         End Sub
     End Class
     ''' <summary>
