@@ -132,6 +132,7 @@ Public Class ToolTipEx
             _borderColor = value
             ' A Pen keeps the colour it was created with, so a new one is needed for the change to
             ' show.
+            _borderPen.Dispose()
             _borderPen = New Pen(_borderColor)
         End Set
     End Property
@@ -154,7 +155,7 @@ Public Class ToolTipEx
     <Category("Appearance")>
     <Description("")>
     <Browsable(True)>
-    <DefaultValue(GetType(SystemColors), "HotTrack")>
+    <DefaultValue(GetType(Color), "HotTrack")>
     Public Property SubtitleColor As Color
         Get
             Return _subtitleColor
@@ -295,6 +296,7 @@ Public Class ToolTipEx
         ''' </summary>
         Private Sub GetIcon(value As String)
             value = value.ToUpperInvariant
+            If _iconWatermark IsNot Nothing Then _iconWatermark.Dispose()
             Select Case value
                 Case "INFORMATION", "INFO", "I"
                     _iconWatermark = My.Resources.icon_about128
@@ -392,7 +394,9 @@ Public Class ToolTipEx
 
         Dim toolTipText = Me.GetToolTip(e.AssociatedControl)
         Dim fields As String() = toolTipText.Split(Me._fieldSeparator)
+        Dim previousProperties = Me.activeToolTipProperties
         Me.activeToolTipProperties = New TooltipProperties(fields)
+        If previousProperties IsNot Nothing AndAlso previousProperties.IconWatermark IsNot Nothing Then previousProperties.IconWatermark.Dispose()
 
         ' With no title field, the associated control's own text becomes the title, cut to at most
         ' 64 characters.
@@ -458,8 +462,9 @@ Public Class ToolTipEx
             ' window.
             Dim bounds = New Rectangle(e.Bounds.X, e.Bounds.Y, e.Bounds.Width - 1, e.Bounds.Height - 1)
 
-            Dim linearGradientBrush = New LinearGradientBrush(bounds, _startColor, _endColor, _gradientMode)
-            e.Graphics.FillRectangle(linearGradientBrush, bounds)
+            Using linearGradientBrush As New LinearGradientBrush(bounds, _startColor, _endColor, _gradientMode)
+                e.Graphics.FillRectangle(linearGradientBrush, bounds)
+            End Using
 
             If Me.activeToolTipProperties.IconWatermark IsNot Nothing Then
                 e.Graphics.DrawImage(Me.activeToolTipProperties.IconWatermark, bounds.Width - Me.activeToolTipProperties.IconWatermarkOffset.X, bounds.Height - Me.activeToolTipProperties.IconWatermarkOffset.Y)
@@ -482,6 +487,13 @@ Public Class ToolTipEx
 
         End If
 
+    End Sub
+
+    Private Sub ToolTipEx_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        _borderPen.Dispose()
+        If Me.titleFont IsNot Nothing Then Me.titleFont.Dispose()
+        If Me.bodyFont IsNot Nothing Then Me.bodyFont.Dispose()
+        If Me.activeToolTipProperties IsNot Nothing AndAlso Me.activeToolTipProperties.IconWatermark IsNot Nothing Then Me.activeToolTipProperties.IconWatermark.Dispose()
     End Sub
 
 #End Region
