@@ -203,7 +203,9 @@ Public Class TrackPad
                 Else
                     ' Without an IndicatorImage, a built-in resource image is drawn at the
                     ' rectangle's top-left corner.
-                    e.Graphics.DrawImage(My.Resources.delete, Me.indicatorRectangle.Left, Me.indicatorRectangle.Top, My.Resources.delete.Width, My.Resources.delete.Height)
+                    Using deleteImage As Bitmap = My.Resources.delete
+                        e.Graphics.DrawImage(deleteImage, Me.indicatorRectangle.Left, Me.indicatorRectangle.Top, deleteImage.Width, deleteImage.Height)
+                    End Using
                 End If
 
         End Select
