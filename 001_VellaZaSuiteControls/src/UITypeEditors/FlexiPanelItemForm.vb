@@ -20,8 +20,8 @@ Friend Class FlexiPanelItemForm
     Private _editingType As ItemTypes = ItemTypes.None
     Private _editorService As System.Windows.Forms.Design.IWindowsFormsEditorService
     ''' <summary>
-    ''' False while code is filling the editor or before any item is first activated, so TextChanged
-    ''' and ItemChecked do not write back to items.
+    ''' False while code is filling the editor, so TextChanged and ItemChecked do not write back
+    ''' to items.
     ''' </summary>
     Private _userFired As Boolean
     Private _activeTextItem As FlexiPanel.TextItem
@@ -86,6 +86,7 @@ Friend Class FlexiPanelItemForm
         graFooter.SetupDefaultButtons
 
         Display
+        _userFired = True
         ' Only text items have an editing panel; image items can only be listed, checked and
         ' removed.
         If TextItemCollection IsNot Nothing Then panelTextItem.Visible = True
@@ -94,6 +95,7 @@ Friend Class FlexiPanelItemForm
 
     Private Sub tbrMain_Add_ButtonClick(sender As Object, e As EventArgs) Handles tbrMain_Add.ButtonClick
 
+        If _editingType <> ItemTypes.Text Then Exit Sub
         Dim newItem = New FlexiPanel.TextItem("Text Item")
         Display(newItem).Select(False)
         txtTextItem_Text.Focus()
@@ -104,6 +106,7 @@ Friend Class FlexiPanelItemForm
 
     Private Sub tbrMain_Add_TitleBody_Click(sender As Object, e As EventArgs) Handles tbrMain_Add_TitleBody.Click
 
+        If _editingType <> ItemTypes.Text Then Exit Sub
         Dim titleItem As New FlexiPanel.TextItem("Title", 50, 9) With {
             .Font = New Drawing.Font(Font.Name, 12, Drawing.FontStyle.Bold)
         }
