@@ -377,7 +377,7 @@ Namespace Utility.Win32.Constants
 
         FO_DELETE = &H3
         FOF_RENAMEONCOLLISION = &H8
-        FOF_SILENT = &H10
+        FOF_SILENT = &H4
         FOF_NOCONFIRMATION = &H10
         FOF_ALLOWUNDO = &H40
         FOF_NOCONFIRMMKDIR = &H200
