@@ -153,6 +153,8 @@ Public Class FileSystemTests
         image.SetPixel(1, 1, Color.Red)
         Dim back As Bitmap = JsonConvert.DeserializeObject(Of Bitmap)(JsonConvert.SerializeObject(image, New ImageConverter()), New ImageConverter())
         Assert.Equal(Color.Red.ToArgb(), back.GetPixel(1, 1).ToArgb())
+        ' An image saved as null loads back as Nothing.
+        Assert.Null(JsonConvert.DeserializeObject(Of Bitmap)(JsonConvert.SerializeObject(Nothing, New ImageConverter()), New ImageConverter()))
 
         Dim password As New SecureString()
         For Each c As Char In "pa55"

@@ -17,6 +17,7 @@ Namespace IO.JsonConverters
 		Public Overrides Function ReadJson(ByVal reader As JsonReader, ByVal objectType As Type, ByVal existingValue As Object, ByVal serializer As JsonSerializer) As Object
 			' The MemoryStream is left open because an Image from FromStream needs its stream for
 			' its whole lifetime.
+			If reader.TokenType = JsonToken.Null Then Return Nothing
 			Return CType(Image.FromStream(New MemoryStream(Convert.FromBase64String(DirectCast(reader.Value, String)))), Bitmap)
 		End Function
 
