@@ -14,9 +14,9 @@ Public Class System
 		''' </summary>
 		Private Declare Ansi Function GetFileSecurity Lib "advapi32.dll" Alias "GetFileSecurityA" (ByVal lpFileName As String, ByVal RequestedInformation As Integer, ByRef pSecurityDescriptor As Byte, ByVal nLength As Integer, ByRef lpnLengthNeeded As Integer) As Integer
 
-		Private Declare Ansi Function GetSecurityDescriptorOwner Lib "advapi32.dll" (ByRef ppSecurityDescriptor As Byte, ByRef ppOwner As Integer, ByRef lpbOwnerDefaulted As Integer) As Integer
+		Private Declare Ansi Function GetSecurityDescriptorOwner Lib "advapi32.dll" (ByRef ppSecurityDescriptor As Byte, ByRef ppOwner As Global.System.IntPtr, ByRef lpbOwnerDefaulted As Integer) As Integer
 
-		Private Declare Ansi Function LookupAccountSid Lib "advapi32.dll" Alias "LookupAccountSidA" (ByVal lpSystemName As String, ByVal Sid As Integer, ByVal name As String, ByRef cbName As Integer, ByVal ReferencedDomainName As String, ByRef cbReferencedDomainName As Integer, ByRef peUse As Integer) As Integer
+		Private Declare Ansi Function LookupAccountSid Lib "advapi32.dll" Alias "LookupAccountSidA" (ByVal lpSystemName As String, ByVal Sid As Global.System.IntPtr, ByVal name As String, ByRef cbName As Integer, ByVal ReferencedDomainName As String, ByRef cbReferencedDomainName As Integer, ByRef peUse As Integer) As Integer
 
 		Private Const OWNER_SECURITY_INFORMATION As Integer = &H1
 		Private Const ERROR_INSUFFICIENT_BUFFER As Integer = 122
@@ -54,9 +54,9 @@ Public Class System
 			Dim nLengthNeeded As Integer
 			Dim secResult As Integer
 			Dim pFileSD() As Byte
-			' pOwner receives an address inside pFileSD, so pFileSD must stay alive until both
+			' pOwner receives an address inside pFileSD, so pFileSD stays pinned until both
 			' LookupAccountSid calls are done.
-			Dim pOwner As Integer
+			Dim pOwner As Global.System.IntPtr
 			Dim accNameLen As Integer
 			Dim domNameLen As Integer
 			Dim accNameType As Integer
@@ -79,43 +79,48 @@ Public Class System
 			End If
 
 			'Pull the owner information out of the array of bytes into pOwner.
-			secResult = GetSecurityDescriptorOwner(pFileSD(0), pOwner, 0)
-			'Make sure there was nothing wrong.
-			If (secResult = 0) Then
-				Return ownerInfo
-			End If
-
-			' This first call passes zero lengths so that Windows reports the needed sizes in
-			' accNameLen and domNameLen and fails with ERROR_INSUFFICIENT_BUFFER.
+			Dim sdHandle As Global.System.Runtime.InteropServices.GCHandle = Global.System.Runtime.InteropServices.GCHandle.Alloc(pFileSD, Global.System.Runtime.InteropServices.GCHandleType.Pinned)
 			Try
-				'Get the actual account name by calling LookupAccountSid.
+				secResult = GetSecurityDescriptorOwner(pFileSD(0), pOwner, 0)
+				'Make sure there was nothing wrong.
+				If (secResult = 0) Then
+					Return ownerInfo
+				End If
+
+				' This first call passes zero lengths so that Windows reports the needed sizes in
+				' accNameLen and domNameLen and fails with ERROR_INSUFFICIENT_BUFFER.
+				Try
+					'Get the actual account name by calling LookupAccountSid.
+					secResult = LookupAccountSid(Nothing, pOwner, sAccountName, accNameLen, sDomainName, domNameLen, accNameType)
+				Catch ex As Exception
+					Return ownerInfo
+				End Try
+
+				'Make sure we get what we expected.
+				If (secResult = 0 And Not (Err.LastDllError = ERROR_INSUFFICIENT_BUFFER)) Then
+					Return ownerInfo
+				End If
+
+				'Give the variables some space in memory.
+				sAccountName = Space(accNameLen - 1)
+				' The reported lengths count the terminating null, so one less space is allocated
+				' for the text itself.
+				sDomainName = Space(domNameLen - 1)
+
+				'Now that we have set it up, make the call again.
 				secResult = LookupAccountSid(Nothing, pOwner, sAccountName, accNameLen, sDomainName, domNameLen, accNameType)
-			Catch ex As Exception
-				Return ownerInfo
+
+				'Make sure all is well.
+				If (Not (secResult <> 0)) Then
+					Return ownerInfo
+				End If
+
+				'Pull just what we want from the VB strings we created.
+				ownerInfo.Domain = sDomainName.ToString
+				ownerInfo.Account = sAccountName.ToString
+			Finally
+				sdHandle.Free()
 			End Try
-
-			'Make sure we get what we expected.
-			If (secResult = 0 And Not (Err.LastDllError = ERROR_INSUFFICIENT_BUFFER)) Then
-				Return ownerInfo
-			End If
-
-			'Give the variables some space in memory.
-			sAccountName = Space(accNameLen - 1)
-			' The reported lengths count the terminating null, so one less space is allocated
-			' for the text itself.
-			sDomainName = Space(domNameLen - 1)
-
-			'Now that we have set it up, make the call again.
-			secResult = LookupAccountSid(Nothing, pOwner, sAccountName, accNameLen, sDomainName, domNameLen, accNameType)
-
-			'Make sure all is well.
-			If (Not (secResult <> 0)) Then
-				Return ownerInfo
-			End If
-
-			'Pull just what we want from the VB strings we created.
-			ownerInfo.Domain = sDomainName.ToString
-			ownerInfo.Account = sAccountName.ToString
 
 			Return ownerInfo
 		End Function
