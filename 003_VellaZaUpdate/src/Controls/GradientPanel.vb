@@ -392,23 +392,28 @@ Namespace Controls
 
 		'TEXT drawing
 		If (_Text IsNot Nothing AndAlso _Text.Length > 0) Then
-			Dim fmt As New StringFormat()
-			fmt.Alignment = _horizontalAlignment
-			fmt.LineAlignment = _verticalAlignment
+			Using fmt As New StringFormat()
+				fmt.Alignment = _horizontalAlignment
+				fmt.LineAlignment = _verticalAlignment
 
-			e.Graphics.DrawString(_Text, Me.Font, New SolidBrush(_textColor), New RectangleF(1, 0, Me.Width, Me.Height + 2), fmt)
-			' The white copy is drawn after the main text and 2 pixels up and left of it, so it
-			' lies on top as a highlight rather than underneath.
-			If _text3D Then e.Graphics.DrawString(_Text, Me.Font, New SolidBrush(Color.White), New RectangleF(-1, -2, Me.Width, Me.Height + 2), fmt)
+				Using textBrush As New SolidBrush(_textColor)
+					e.Graphics.DrawString(_Text, Me.Font, textBrush, New RectangleF(1, 0, Me.Width, Me.Height + 2), fmt)
+				End Using
+				' The white copy is drawn after the main text and 2 pixels up and left of it, so it
+				' lies on top as a highlight rather than underneath.
+				If _text3D Then e.Graphics.DrawString(_Text, Me.Font, Brushes.White, New RectangleF(-1, -2, Me.Width, Me.Height + 2), fmt)
+			End Using
 		End If
 
 		'paint the title
 		If _title.Length > 0 Then
-			If PanelStyle = GradientStyle.Normal Then
-				e.Graphics.DrawString(_title, TitleFont, New SolidBrush(_titleColor), _titleBodyOffset.X, _titleBodyOffset.Y)
-			Else
-				e.Graphics.DrawString(_title, TitleFont, New SolidBrush(_titleColor), _titleBodyOffset.X, _titleBodyOffset.Y)
-			End If
+			Using titleBrush As New SolidBrush(_titleColor)
+				If PanelStyle = GradientStyle.Normal Then
+					e.Graphics.DrawString(_title, TitleFont, titleBrush, _titleBodyOffset.X, _titleBodyOffset.Y)
+				Else
+					e.Graphics.DrawString(_title, TitleFont, titleBrush, _titleBodyOffset.X, _titleBodyOffset.Y)
+				End If
+			End Using
 		End If
 
 		'paint the body
@@ -417,13 +422,15 @@ Namespace Controls
 			' below it, shifted by BodyOffset. The line height comes from Me.Font, not TitleFont.
 			' With the defaults and Width 238 the box starts at x = 74 + 10 + 0 = 84 and y = 10 +
 			' Font.Height + 10 - 5, and is 238 - 0 - 74 - 15 = 149 wide.
+			Using bodyBrush As New SolidBrush(_textColor)
 			e.Graphics.DrawString(_body,
 						  Me.Font,
-						  New SolidBrush(_textColor),
+						  bodyBrush,
 						  New RectangleF(_titleBodyOffset.X + 10 + _bodyOffset.X,
 									  _titleBodyOffset.Y + Font.Height + 10 + _bodyOffset.Y,
 									  Me.Width - _bodyOffset.X - _titleBodyOffset.X - BodyWidthPadding,
 									  Me.Height))
+			End Using
 		End If
 
 		'paint the image
@@ -456,18 +463,26 @@ Namespace Controls
 		End If
 
 		'overlay
-		If _overlayAlpha > 0 Then e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(_overlayAlpha, _overlayColour)), 0, 0, Me.Width, Me.Height)
+		If _overlayAlpha > 0 Then
+			Using overlayBrush As New SolidBrush(Color.FromArgb(_overlayAlpha, _overlayColour))
+				e.Graphics.FillRectangle(overlayBrush, 0, 0, Me.Width, Me.Height)
+			End Using
+		End If
 
 		Select Case _borderStyle
 			Case BorderFlags.SingleSolid
 				' Width and height are one less because a one-pixel pen over a W x H rectangle
 				' covers W + 1 pixels and would lose the right and bottom lines.
-				e.Graphics.DrawRectangle(New Pen(_borderColor), 0, 0, Me.Width - 1, Me.Height - 1)
+				Using borderPen As New Pen(_borderColor)
+					e.Graphics.DrawRectangle(borderPen, 0, 0, Me.Width - 1, Me.Height - 1)
+				End Using
 			Case BorderFlags.DoubleSolid
-				e.Graphics.DrawRectangle(New Pen(_borderHighlight), 0, 0, Me.Width - 1, Me.Height - 1)
-				' The inner rectangle starts one pixel in and ends at Width - 2, directly inside
-				' the outer one.
-				e.Graphics.DrawRectangle(New Pen(_borderLowlight), 1, 1, Me.Width - 3, Me.Height - 3)
+				Using highlightPen As New Pen(_borderHighlight), lowlightPen As New Pen(_borderLowlight)
+					e.Graphics.DrawRectangle(highlightPen, 0, 0, Me.Width - 1, Me.Height - 1)
+					' The inner rectangle starts one pixel in and ends at Width - 2, directly inside
+					' the outer one.
+					e.Graphics.DrawRectangle(lowlightPen, 1, 1, Me.Width - 3, Me.Height - 3)
+				End Using
 			Case BorderFlags.SingleDash
 				ControlPaint.DrawBorder(e.Graphics, New Rectangle(0, 0, Me.Width, Me.Height), _borderColor, ButtonBorderStyle.Dashed)
 			Case BorderFlags.SingleDotted
@@ -475,10 +490,12 @@ Namespace Controls
 			Case BorderFlags.Single3D
 				' Highlight goes on the top and left edges and lowlight on the right and bottom,
 				' which looks raised when the highlight is lighter.
-				e.Graphics.DrawLine(New Pen(_borderHighlight), 0, 0, Me.Width - 1, 0)
-				e.Graphics.DrawLine(New Pen(_borderLowlight), Me.Width - 1, 0, Me.Width - 1, Me.Height - 2)
-				e.Graphics.DrawLine(New Pen(_borderLowlight), 0, Me.Height - 1, Me.Width - 1, Me.Height - 1)
-				e.Graphics.DrawLine(New Pen(_borderHighlight), 0, 0, 0, Me.Height - 2)
+				Using highlightPen As New Pen(_borderHighlight), lowlightPen As New Pen(_borderLowlight)
+					e.Graphics.DrawLine(highlightPen, 0, 0, Me.Width - 1, 0)
+					e.Graphics.DrawLine(lowlightPen, Me.Width - 1, 0, Me.Width - 1, Me.Height - 2)
+					e.Graphics.DrawLine(lowlightPen, 0, Me.Height - 1, Me.Width - 1, Me.Height - 1)
+					e.Graphics.DrawLine(highlightPen, 0, 0, 0, Me.Height - 2)
+				End Using
 		End Select
 
 		Dim bottomOffset As Integer = 2
@@ -882,7 +899,7 @@ Namespace Controls
 		End Get
 		Set(ByVal value As Color)
 			_borderHighlight = value
-			If _borderStyle = BorderFlags.Single3D Then Me.Invalidate()
+			If _borderStyle = BorderFlags.Single3D OrElse _borderStyle = BorderFlags.DoubleSolid Then Me.Invalidate()
 		End Set
 	End Property
 
@@ -893,7 +910,7 @@ Namespace Controls
 		End Get
 		Set(ByVal value As Color)
 			_borderLowlight = value
-			If _borderStyle = BorderFlags.Single3D Then Me.Invalidate()
+			If _borderStyle = BorderFlags.Single3D OrElse _borderStyle = BorderFlags.DoubleSolid Then Me.Invalidate()
 		End Set
 	End Property
 
