@@ -58,11 +58,13 @@ Namespace Controls
                 Select Case _seperatorStyle
 
                     Case StyleFlag.Standard
-                        e.Graphics.DrawLine(New Pen(_darkColor), -1, 0, Me.Width + 1, 0)
-                        e.Graphics.DrawLine(New Pen(_lightColor), -1, 1, Me.Width + 1, 1)
+                        Using darkPen As New Pen(_darkColor), lightPen As New Pen(_lightColor)
+                            e.Graphics.DrawLine(darkPen, -1, 0, Me.Width + 1, 0)
+                            e.Graphics.DrawLine(lightPen, -1, 1, Me.Width + 1, 1)
+                        End Using
 
                     Case StyleFlag.WindowsXP
-                        e.Graphics.DrawLine(New Pen(System.Drawing.SystemColors.ActiveBorder), -1, 0, Me.Width + 1, 0)
+                        e.Graphics.DrawLine(System.Drawing.SystemPens.ActiveBorder, -1, 0, Me.Width + 1, 0)
 
                     Case Else
 
@@ -71,11 +73,13 @@ Namespace Controls
                 Select Case _seperatorStyle
 
                     Case StyleFlag.Standard
-                        e.Graphics.DrawLine(New Pen(_darkColor), 0, 0, 0, Me.Height)
-                        e.Graphics.DrawLine(New Pen(_lightColor), 1, 0, 1, Me.Height)
+                        Using darkPen As New Pen(_darkColor), lightPen As New Pen(_lightColor)
+                            e.Graphics.DrawLine(darkPen, 0, 0, 0, Me.Height)
+                            e.Graphics.DrawLine(lightPen, 1, 0, 1, Me.Height)
+                        End Using
 
                     Case StyleFlag.WindowsXP
-                        e.Graphics.DrawLine(New Pen(System.Drawing.SystemColors.ActiveBorder), 0, 0, 0, Me.Height)
+                        e.Graphics.DrawLine(System.Drawing.SystemPens.ActiveBorder, 0, 0, 0, Me.Height)
 
                     Case StyleFlag.Automatic
 
@@ -83,7 +87,9 @@ Namespace Controls
             End If
 
             If BorderStyle = BorderStyle.FixedSingle Then
-                e.Graphics.DrawRectangle(New Pen(_borderColor), 0, 0, Me.Width - 1, Me.Height - 1)
+                Using borderPen As New Pen(_borderColor)
+                    e.Graphics.DrawRectangle(borderPen, 0, 0, Me.Width - 1, Me.Height - 1)
+                End Using
             End If
 
         End Sub
