@@ -155,7 +155,11 @@ Namespace Forms
         Private Sub doDownloadChangelog()
 
             Dim changelog As String = TouchUrl(currentUpdater.ChangelogUrl)
-            txtChangelog.BeginInvoke(New SetChangelogDelegate(AddressOf SetChangelog), changelog)
+            Try
+                txtChangelog.BeginInvoke(New SetChangelogDelegate(AddressOf SetChangelog), changelog)
+            Catch ex As InvalidOperationException
+                ' The window was closed before the change log arrived.
+            End Try
         End Sub
 
         Private Sub SetChangelog(text As String)
