@@ -328,7 +328,7 @@ Partial Public Class ComboBoxEx
 		End Set
 	End Property
 
-	<Category(""), DefaultValue(GetType(SystemColors), "Control"), Description(""), Browsable(True)>
+	<Category(""), DefaultValue(GetType(Color), "Control"), Description(""), Browsable(True)>
 	Public Overrides Property BackColor As Color
 		Get
 			Return _backColor
@@ -350,7 +350,7 @@ Partial Public Class ComboBoxEx
 		End Set
 	End Property
 
-	<Category("Appearance"), DefaultValue(GetType(SystemColors), "Window"), Description(""), Browsable(True)>
+	<Category("Appearance"), DefaultValue(GetType(Color), "Window"), Description(""), Browsable(True)>
 	Public Property DropDownBackStartColor As Color
 		Get
 			Return _dropDownBackStartColor
@@ -361,7 +361,7 @@ Partial Public Class ComboBoxEx
 		End Set
 	End Property
 
-	<Category("Appearance"), DefaultValue(GetType(SystemColors), "Window"), Description(""), Browsable(True)>
+	<Category("Appearance"), DefaultValue(GetType(Color), "Window"), Description(""), Browsable(True)>
 	Public Property DropDownBackEndColor As Color
 		Get
 			Return _dropDownBackEndColor
@@ -1111,11 +1111,11 @@ Partial Public Class ComboBoxEx
 		Public Property TextSubtitle As String = ""
 		<Category(""), DefaultValue(GetType(Image), Nothing), Description(""), Browsable(True)>
 		Public Property Image As Image
-		<Category(""), DefaultValue(GetType(SystemColors), "ControlText"), Description(""), Browsable(True)>
+		<Category(""), DefaultValue(GetType(Color), "ControlText"), Description(""), Browsable(True)>
 		Public Property ForeColor As Color = SystemColors.ControlText
-		<Category(""), DefaultValue(GetType(SystemColors), "MenuHighlight"), Description(""), Browsable(True)>
+		<Category(""), DefaultValue(GetType(Color), "MenuHighlight"), Description(""), Browsable(True)>
 		Public Property TextSubtitleForeColor As Color = SystemColors.MenuHighlight
-		<Category(""), DefaultValue(GetType(SystemColors), "HighlightText"), Description(""), Browsable(True)>
+		<Category(""), DefaultValue(GetType(Color), "HighlightText"), Description(""), Browsable(True)>
 		Public Property HighlightColor As Color = SystemColors.HighlightText
 		<Category(""), DefaultValue(False), Description(""), Browsable(True)>
 		Public Property IsLink As Boolean
@@ -1234,7 +1234,7 @@ Partial Public Class ComboBoxEx
 			End Set
 		End Property
 
-		<Category(""), DefaultValue(GetType(SystemColors), "ActiveCaption"), Description(""), Browsable(True)>
+		<Category(""), DefaultValue(GetType(Color), "ActiveCaption"), Description(""), Browsable(True)>
 		Public Property ForeColor As Color
 			Get
 				Return _foreColor

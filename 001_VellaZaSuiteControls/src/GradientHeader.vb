@@ -81,7 +81,7 @@ Public Class GradientHeader
     ''' OnPaint uses this field. A value set through a plain Control reference goes to the base
     ''' property and is not drawn.
     ''' </summary>
-    <System.ComponentModel.Description(""), CategoryAttribute(""), BrowsableAttribute(True), DefaultValue(GetType(SystemColors), "Black")> _
+    <System.ComponentModel.Description(""), CategoryAttribute(""), BrowsableAttribute(True), DefaultValue(GetType(Color), "Black")> _
     Public Overloads Property ForeColor() As Color
         Get
             Return _foreColor

@@ -364,7 +364,7 @@ Public Class ItemList
         <System.ComponentModel.Category("")> _
         <System.ComponentModel.Description("")> _
         <System.ComponentModel.Browsable(True)> _
-        <System.ComponentModel.DefaultValue(GetType(SystemColors), "ControlText")> _
+        <System.ComponentModel.DefaultValue(GetType(Color), "ControlText")> _
         Public Property ForeColor() As Color
             Get
                 Return _foreColor

@@ -115,7 +115,7 @@ Partial Public Class SimpleLabel
 	End Property
 
 	<Category("Appearance")>
-	<DefaultValue(GetType(SystemColors), "ActiveCaption")>
+	<DefaultValue(GetType(Color), "ActiveCaption")>
 	<Description("")>
 	<Browsable(True)>
 	Public Property BorderColor As Color
