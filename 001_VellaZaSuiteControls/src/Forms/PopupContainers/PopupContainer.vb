@@ -26,6 +26,9 @@ Public Class PopupContainer
                  ControlStyles.OptimizedDoubleBuffer, True)
 
         CreateLinearGradientBrush()
+        AddHandler Disposed, Sub(s, ev)
+                                 If LinearGradientBrush IsNot Nothing Then LinearGradientBrush.Dispose()
+                             End Sub
     End Sub
 
 #Region "Properties"
@@ -109,7 +112,7 @@ Public Class PopupContainer
     Private Sub CreateLinearGradientBrush()
         If LinearGradientBrush IsNot Nothing Then LinearGradientBrush.Dispose()
         ControlBounds = New Rectangle(0, 0, Width, Height)
-        LinearGradientBrush = New LinearGradientBrush(ControlBounds, _startColor, _endColor, _gradientDirection)
+        LinearGradientBrush = New LinearGradientBrush(New Rectangle(0, 0, Math.Max(Width, 1), Math.Max(Height, 1)), _startColor, _endColor, _gradientDirection)
     End Sub
 #End Region
 
