@@ -29,6 +29,16 @@ Public Class ColorTests
         Assert.True(heard(2).B > heard(2).R AndAlso heard(2).B > heard(2).G, heard(2).ToString())
         Assert.Equal(Color.Yellow.ToArgb(), heard(3).ToArgb())
         Assert.Equal(Color.Yellow.ToArgb(), picker.Color.ToArgb())
+
+        ' The shorter overloads keep the callback that the picker holds.
+        heard.Clear()
+        WhenShown(Sub()
+                      Dim dialog As ColorPickerControl.ColorPicker = Open(Of ColorPickerControl.ColorPicker)()
+                      dialog.updGreen.Value = 100
+                      dialog.graBottom.Button2.PerformClick()
+                  End Sub)
+        picker.ShowDialog()
+        Assert.Equal(100, heard.Single().G)
     End Sub
 
     <Theory>

@@ -143,6 +143,12 @@ Public Class JobsTests
             flexi.Redraw()
             flexi.Controls.OfType(Of System.Windows.Forms.Button)().Single().PerformClick()
             Assert.Equal("go", clicked)
+            ' A button hidden and shown again comes back at the next layout.
+            flexi.Buttons(0).Visible = False
+            flexi.ButtonsRightInitialOffset = 3
+            flexi.Buttons(0).Visible = True
+            flexi.ButtonsRightInitialOffset = 3
+            Assert.True(flexi.Buttons(0).Button.Visible)
             Dim red As New Bitmap(4, 4)
             Graphics.FromImage(red).Clear(Color.Red)
             flexi.Images.Add(New FlexiPanel.ImageItem(red, 10, 10))
@@ -163,6 +169,9 @@ Public Class JobsTests
                 ' The third title is drawn in orange in its own slot, below the second.
                 Assert.Contains(Pixels(shot, 64), Function(c) c.R > 200 AndAlso c.B < 100)
             End Using
+            ' Removing the active page makes the page that takes its place active.
+            tabs.TabPages.Remove(tabs.ActiveTabPage)
+            Assert.Equal("Two", tabs.ActiveTabPage.Text)
 
             Dim first As New ListPageItem("First"), second As New ListPageItem("Second")
             pages.Pages.AddRange({first, second})
@@ -324,6 +333,27 @@ Public Class JobsTests
                     Assert.True(colours > 1, control.GetType().Name)
                 End Using
             Next
+
+            ' The fill counts from Minimum, so 75 of 50 to 100 leaves the right half empty.
+            Dim bar As VellaZa.Suite.Controls.ProgressBar = DirectCast(controls(0), VellaZa.Suite.Controls.ProgressBar)
+            bar.Minimum = 50
+            bar.Value = 75
+            Using shot As New Bitmap(160, 40)
+                bar.DrawToBitmap(shot, New Rectangle(0, 0, 160, 40))
+                Assert.Equal(bar.BackColor.ToArgb(), shot.GetPixel(150, 20).ToArgb())
+            End Using
+
+            ' A hovered segment is still drawn, so the last one keeps its place at the end.
+            Dim crumbs As BreadcrumbLabel = DirectCast(controls(8), BreadcrumbLabel)
+            Dim lastInk = Function() As Integer
+                              Using shot As New Bitmap(160, 40)
+                                  crumbs.DrawToBitmap(shot, New Rectangle(0, 0, 160, 40))
+                                  Return Enumerable.Range(0, 160).Last(Function(x) Enumerable.Range(0, 40).Any(Function(y) shot.GetPixel(x, y).ToArgb() <> crumbs.BackColor.ToArgb()))
+                              End Using
+                          End Function
+            Dim before As Integer = lastInk()
+            Raise(crumbs, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, before - 2, 5, 0))
+            Assert.Equal(before, lastInk())
         End Using
     End Sub
 
