@@ -228,16 +228,14 @@ Partial Public Class TabControlEx
     End Sub
 
     Protected Overrides Sub OnControlRemoved(ByVal e As ControlEventArgs)
+        MyBase.OnControlRemoved(e)
         If TypeOf e.Control Is TabControlExPage Then
-            MyBase.OnControlRemoved(e)
             ' Keeps TabPages in step with Controls. Remove ignores pages that are not in the
             ' list.
             TabPages.Remove(TryCast(e.Control, TabControlExPage))
             MeasureTabs()
             Me.Refresh2()
             EnsureSelection()
-        Else
-            MyBase.OnControlRemoved(e)
         End If
     End Sub
 
