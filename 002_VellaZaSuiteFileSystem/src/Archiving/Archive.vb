@@ -287,6 +287,9 @@ Namespace Archiving
             p = Process.Start(startInfo)
             Dim output As Global.System.IO.StreamReader = p.StandardOutput
             Dim errorOutput As Global.System.IO.StreamReader = p.StandardError
+            ' The error stream is read alongside, so that a tool writing much to it never blocks
+            ' on a full pipe while its output is read.
+            Dim errorRead As Task(Of String) = errorOutput.ReadToEndAsync()
             ' ReadToEnd returns only once the tool closes its standard output, so the process has
             ' usually finished by the wait below.
             _outputStandard = output.ReadToEnd
@@ -298,7 +301,7 @@ Namespace Archiving
             ' skews the value.
             _lastOperationTime = DateTime.Now - startTime
 
-            _outputError = errorOutput.ReadToEnd
+            _outputError = errorRead.Result
             ' Success means only exit code 0; any other code returns False with the details left
             ' in OutputError.
             Return (p.ExitCode = 0)
@@ -323,13 +326,14 @@ Namespace Archiving
             p = Process.Start(startInfo)
             Dim output As Global.System.IO.StreamReader = p.StandardOutput
             Dim errorOutput As Global.System.IO.StreamReader = p.StandardError
+            Dim errorRead As Task(Of String) = errorOutput.ReadToEndAsync()
             _outputStandard = output.ReadToEnd
             If p IsNot Nothing AndAlso Not p.HasExited Then
                 p.WaitForExit()
             End If
 
             _lastOperationTime = DateTime.Now - startTime
-            _outputError = errorOutput.ReadToEnd
+            _outputError = errorRead.Result
 
             ' Read after the wait above, so the exit code is available.
             Return (p.ExitCode = 0)
