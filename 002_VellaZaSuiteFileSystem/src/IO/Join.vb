@@ -236,7 +236,7 @@ Namespace IO
 
 				Using fileStream = New FileStream(currentFilePart, FileMode.Open, FileAccess.Read, FileShare.Read, BUFFER_SIZE, FileOptions.SequentialScan)
 					Using binaryReader = New BinaryReader(fileStream)
-						Dim chunkSize As Long = CInt(fileStream.Length)
+						Dim chunkSize As Long = fileStream.Length
 						Dim partCurrentLength As Long
 						Dim partRemainingLength As Long
 
@@ -306,7 +306,8 @@ Namespace IO
 				' "part1" and 2 gives "part001". The match ignores case, and only the first part
 				' of a set qualifies.
 				If fileNameWithoutExtension.ToLower.EndsWith("part".PadRight(length + 4, "0"c) & "1") Then
-					pattern = fileNameWithoutExtension.Replace("part".PadRight(length + 4, "0"c) & "1", "part?")
+					' The zeros and the 1 are cut off, so the marker keeps the case it was written in.
+					pattern = fileNameWithoutExtension.Substring(0, fileNameWithoutExtension.Length - length - 1) & "?"
 					Exit For
 				End If
 			Next
