@@ -42,6 +42,14 @@ Public Class FileSystemTests
         Dim archive As New Archive("7z") With {.Filename = Path.Combine(folder, "missing.7z"), .DecompressionDestination = folder}
         Assert.False(archive.Decompress())
         Assert.NotEmpty(archive.OutputError)
+        ' Many warnings fill the error pipe while the output is read.
+        archive.Filename = Path.Combine(folder, "warned.7z")
+        archive.Items.Add(Write("a.txt"))
+        archive.Items.AddRange(Enumerable.Range(1, 1000).Select(Function(i) Path.Combine(folder, "missing-" & i)))
+        Dim compress As Task(Of Boolean) = Task.Run(Function() archive.Compress())
+        Assert.True(compress.Wait(60000))
+        Assert.False(compress.Result)
+        Assert.Contains("missing-1000", archive.OutputError)
     End Sub
 
     <Fact>
@@ -126,6 +134,9 @@ Public Class FileSystemTests
         Assert.True(finished)
         Assert.False(Global.System.IO.File.Exists(Path.Combine(folder, "movie.part02.bin")))
         Assert.Equal(0, New FS.IO.Join(Path.Combine(folder, "movie.part05.bin")).GetFileParts())
+        ' The part marker keeps the case it was written in.
+        Write("Show.Part1.bin") : Write("Show.Part2.bin")
+        Assert.Equal(2, New FS.IO.Join(Path.Combine(folder, "Show.Part1.bin")).GetFileParts())
     End Sub
 
     <Fact>
