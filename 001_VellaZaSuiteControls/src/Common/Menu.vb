@@ -438,7 +438,8 @@ Namespace Common
                 Dim item As Item
                 If _items IsNot Nothing AndAlso _items.Count <> 0 Then
                     For Each item In _items
-                        ParentMenu.DropDownItems.Insert(0, _
+                        ' Each entry takes its item's place, so the menu keeps the list's order.
+                        ParentMenu.DropDownItems.Insert(_items.IndexOf(item), _
                         New ToolStripMenuItem(item.Name, Nothing, _
                         AddressOf DoItemClick) With { _
                         .Tag = item _
