@@ -332,10 +332,14 @@ Public Class ListPageItemCollection
             Throw New IndexOutOfRangeException()
         End If
         Dim page As ListPageItem = DirectCast(Me.List.Item(index), ListPageItem)
+        ' A selected page is hidden and let go first, as its panel is about to be cleared.
+        If Me.Owner.SelectedPage Is page Then Me.Owner.SelectedPage = Nothing
         ' The page's links to the owner, node and panel are cleared before it leaves the list.
         page.ListPage = Nothing
         page.TreeNode = Nothing
         page.Panel = Nothing
         Me.List.Remove(page)
+        ' The tree is rebuilt so that the removed page's node goes with it.
+        Me.Owner.BuildPages()
     End Sub
 End Class
