@@ -126,7 +126,7 @@ Partial Public Class TabControlExTabs
                 Next
 
                 Dim recalc As Boolean
-                Dim newHeight As Integer = Me.ClientSize.Height - 16
+                Dim newHeight As Integer = tc.ClientSize.Height - 16
 
                 If Me.Width <> maxWidth OrElse Me.Height <> newHeight Then
                     recalc = True
