@@ -120,9 +120,9 @@ Public Class TextBoxEx
             Return tmrDelayedAcceptance.Interval
         End Get
         Set(ByVal value As Integer)
-            ' Negative values are clamped to 0. In design mode the value is not applied, and the
-            ' getter keeps returning the timer's interval.
-            If value < 0 Then value = 0
+            ' Values below 1 are clamped to 1, the timer's smallest interval. In design mode the
+            ' value is not applied, and the getter keeps returning the timer's interval.
+            If value < 1 Then value = 1
 
             If Not DesignMode Then
                 tmrDelayedAcceptance.Interval = value
@@ -356,8 +356,7 @@ Public Class TextBoxEx
         ' Stopping first makes each pause in typing raise the event only once.
         tmrDelayedAcceptance.Enabled = False
 
-        ' The sender passed on is the Timer, not this TextBox.
-        RaiseEvent TextDelayedAcceptanceChanged(sender, e)
+        RaiseEvent TextDelayedAcceptanceChanged(Me, e)
     End Sub
 
     Private Sub tmrFocus_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmrFocus.Tick
