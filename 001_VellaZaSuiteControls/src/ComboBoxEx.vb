@@ -1040,7 +1040,9 @@ Partial Public Class ComboBoxEx
 				End If
 			End Get
 			Set(ByVal value As ComboBoxExBaseItem)
-				list(index) = value
+				' Removed and inserted again, so that both raise CollectionChanged for the base list.
+				RemoveAt(index)
+				Insert(index, value)
 			End Set
 		End Property
 
