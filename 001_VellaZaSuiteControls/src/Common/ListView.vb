@@ -261,8 +261,9 @@ Partial Public Class ListView
 
             listView.BeginInvoke(d, New Object() {listView})
         Else
-            ' Nothing changes when the first selected item is already at index 0.
-            If listView Is Nothing OrElse listView.Items.Count <= 0 OrElse listView.SelectedItems(0).Index <= 0 Then
+            ' Nothing changes without a selection, or when the first selected item is already at
+            ' index 0.
+            If listView Is Nothing OrElse listView.Items.Count <= 0 OrElse listView.SelectedItems.Count = 0 OrElse listView.SelectedItems(0).Index <= 0 Then
                 Exit Sub
             End If
 
@@ -290,8 +291,8 @@ Partial Public Class ListView
             listView.BeginInvoke(d, New Object() {listView})
         Else
             ' The last item's Index is Items.Count - 1, so this stops once the selection is at the
-            ' bottom.
-            If listView Is Nothing OrElse listView.Items.Count <= 0 OrElse listView.SelectedItems(0).Index >= listView.Items(listView.Items.Count - 1).Index Then
+            ' bottom, and without a selection.
+            If listView Is Nothing OrElse listView.Items.Count <= 0 OrElse listView.SelectedItems.Count = 0 OrElse listView.SelectedItems(0).Index >= listView.Items(listView.Items.Count - 1).Index Then
                 Exit Sub
             End If
 
@@ -627,8 +628,9 @@ Partial Public Class ListView
             ' Items order.
             If listView.Groups.Count > 0 AndAlso listView.ShowGroups AndAlso item.Group IsNot Nothing Then
                 Dim grp As ListViewGroup = item.Group
-                ' The item's position in the group before removal, minus one.
-                Dim pos As Integer = item.Group.Items.IndexOf(item) - 1
+                ' The item's position in the group before removal, minus one. The first item of a
+                ' group stays first.
+                Dim pos As Integer = Math.Max(item.Group.Items.IndexOf(item) - 1, 0)
 
                 grp.Items.Remove(item)
                 grp.Items.Insert(pos, item)
