@@ -123,7 +123,8 @@ Partial Public Class HtmlLabel
             ' The control owns its font. The previous one is disposed here, so a Font must not be
             ' used elsewhere once it is replaced.
             If Not Me._font Is Nothing Then Me._font.Dispose()
-            Me._font = value
+            ' Nothing, as a reset to the default gives, falls back to the starting font.
+            Me._font = If(value, New Font("Tahoma", 8.25!, FontStyle.Regular))
             MyBase.Font = Me._font
             ' Must follow the assignment above, because RecreateFonts derives every style from
             ' Me.Font.
