@@ -248,9 +248,9 @@ Public Class ManagedMagnifier
                 ' stretched to 258 + 4 + 1 = 263 pixels.
                 e.Graphics.DrawImage(desktopBmp, 0, 0, _destWidth, _destHeight)
                 If _showGrid Then
-                    ' The zoom is rounded here too, so a zoom below 0.5 gives 0 and the division
-                    ' below throws. Zooms from 0.5 to 1.5 draw a line at every pixel.
-                    Dim zoomFactor As Integer = CInt(Me.Zoom)
+                    ' The zoom is rounded here too, at least to 1, so zooms below 1.5 draw a line
+                    ' at every pixel.
+                    Dim zoomFactor As Integer = Math.Max(CInt(Me.Zoom), 1)
                     ' Both directions use the width, so the grid is a square. For example, width
                     ' 259 at zoom 4 gives 64 cells, with lines from 0 to 252 spanning 256 pixels.
                     Dim zoomSize As Integer = Me.Width \ zoomFactor
