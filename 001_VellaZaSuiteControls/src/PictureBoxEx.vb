@@ -118,27 +118,28 @@ Partial Public Class PictureBoxEx
         Border2DNone = 0
 
         ''' <summary>This border style specifies that the image should have a dashed line type border.</summary>
-        Border2DDashed = 2
+        Border2DDashed = &H10002
 
         ''' <summary>This border style specifies that the image should have a dotted line type border.</summary>
-        Border2DDotted = 1
+        Border2DDotted = &H10001
 
         ''' <summary>This border style specifies that the image should have a inset line type border.</summary>
-        Border2DInset = 4
+        Border2DInset = &H10004
 
         ''' <summary>This border style specifies that the image should have a outset line type border.</summary>
-        Border2DOutset = 5
+        Border2DOutset = &H10005
 
         ''' <summary>This border style specifies that the image should have a solid line type border.</summary>
-        Border2DSolid = 3
+        Border2DSolid = &H10003
 
 
         ''' <summary>This border style specifies that the image should have a 3D border.</summary>
         Border3DAdjust = 8192
 
         ''' <summary>
-        ''' The values of the 2D and 3D names mirror ButtonBorderStyle and Border3DStyle, because
-        ''' OnPaint casts them directly to those types.
+        ''' The 3D values mirror Border3DStyle, because OnPaint casts them directly to that type.
+        ''' The 2D values are ButtonBorderStyle's plus 65536, which OnPaint takes off, so
+        ''' that no 2D value equals a 3D one.
         ''' </summary>
         Border3DBump = 9
 
@@ -539,7 +540,7 @@ Partial Public Class PictureBoxEx
             If _borderStyle <> BorderStyleFlags.Border2DNone Then
                 Select Case _borderStyle
                     Case BorderStyleFlags.Border2DDashed, BorderStyleFlags.Border2DDotted, BorderStyleFlags.Border2DInset, BorderStyleFlags.Border2DOutset, BorderStyleFlags.Border2DSolid
-                        ControlPaint.DrawBorder(e.Graphics, ClientRectangle, _border2DColor, CType(_borderStyle, ButtonBorderStyle))
+                        ControlPaint.DrawBorder(e.Graphics, ClientRectangle, _border2DColor, CType(_borderStyle - &H10000, ButtonBorderStyle))
                     Case Else
                         ControlPaint.DrawBorder3D(e.Graphics, ClientRectangle, CType(_borderStyle, Border3DStyle))
                 End Select
@@ -676,7 +677,7 @@ Partial Public Class PictureBoxEx
             ' The border is drawn after the image so that it sits on top.
             Select Case _borderStyle
                 Case BorderStyleFlags.Border2DDashed, BorderStyleFlags.Border2DDotted, BorderStyleFlags.Border2DInset, BorderStyleFlags.Border2DOutset, BorderStyleFlags.Border2DSolid
-                    ControlPaint.DrawBorder(e.Graphics, ClientRectangle, _border2DColor, CType(_borderStyle, ButtonBorderStyle))
+                    ControlPaint.DrawBorder(e.Graphics, ClientRectangle, _border2DColor, CType(_borderStyle - &H10000, ButtonBorderStyle))
                 Case Else
                     ControlPaint.DrawBorder3D(e.Graphics, ClientRectangle, CType(_borderStyle, Border3DStyle))
             End Select
