@@ -103,8 +103,8 @@ Public Class Popup
       y += padding.Top
     End If
 
-    If x < 0 Then
-      x = 0
+    If x < currentScreen.Bounds.Left Then
+      x = currentScreen.Bounds.Left
     End If
 
     ' The right and bottom checks run after the left and top ones, so a popup wider than the
@@ -114,8 +114,8 @@ Public Class Popup
       x = currentScreen.Bounds.Right - Container.Width
     End If
 
-    If y < 0 Then
-      y = 0
+    If y < currentScreen.Bounds.Top Then
+      y = currentScreen.Bounds.Top
     End If
     If y + popupCandidate.Height > currentScreen.Bounds.Bottom Then
       y = currentScreen.Bounds.Bottom - Container.Height
