@@ -210,7 +210,7 @@ Public Class ItemList
 
             For Each Text As TextItem In Item.Text
                 ' Set subitem bounds
-                Text.Bounds = New Rectangle(x, y, 80, Font.Height + 2)
+                Text.Bounds = New Rectangle(x, y, If(columnIndex <= _columns.Count - 1, _columns(columnIndex).Width, 80), Font.Height + 2)
 
                 ' Increment the x position by the width of this column, so the
                 ' next subitem starts after the previous column.
@@ -347,6 +347,12 @@ Public Class ItemList
 
         Public Sub New(ByVal text As String)
             _text = text
+        End Sub
+
+        ''' <summary>
+        ''' Used by the XML serializer.
+        ''' </summary>
+        Public Sub New()
         End Sub
 
         <System.ComponentModel.Category("")> _
