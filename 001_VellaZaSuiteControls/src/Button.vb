@@ -228,7 +228,7 @@ Partial Public Class Button
 
         ' The dashed outline is drawn only at design time, so a borderless button stays visible on
         ' the designer surface.
-        If Me.DesignMode Then ControlPaint.DrawBorder(e.Graphics, e.ClipRectangle, Color.Black, ButtonBorderStyle.Dashed)
+        If Me.DesignMode Then ControlPaint.DrawBorder(e.Graphics, ClientRectangle, Color.Black, ButtonBorderStyle.Dashed)
 
     End Sub
 

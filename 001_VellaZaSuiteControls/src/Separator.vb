@@ -279,8 +279,8 @@ Public Class Separator
                 End If
             Case Styles.HeaderGradientHorizontal
                 If e.ClipRectangle.Width > 0 AndAlso e.ClipRectangle.Height > 0 Then
-                    Using br As New LinearGradientBrush(New Rectangle(0, 0, e.ClipRectangle.Width, 1), _separatorCustomColor, Me.BackColor, LinearGradientMode.Horizontal)
-                        e.Graphics.FillRectangle(br, 2, textSize.Height + 1, e.ClipRectangle.Width, 1)
+                    Using br As New LinearGradientBrush(New Rectangle(0, 0, Me.Width, 1), _separatorCustomColor, Me.BackColor, LinearGradientMode.Horizontal)
+                        e.Graphics.FillRectangle(br, 2, textSize.Height + 1, Me.Width, 1)
                     End Using
                 End If
             Case Styles.HeaderGradientVertical

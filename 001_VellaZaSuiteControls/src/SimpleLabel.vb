@@ -75,24 +75,24 @@ Partial Public Class SimpleLabel
 			Select Case TextAlign
 				Case ContentAlignment.TopLeft
 					TextRenderer.DrawText(e.Graphics, Text, Font, New Rectangle(
-										  e.ClipRectangle.Left + _textX,
-										  e.ClipRectangle.Top + _textY,
-										  e.ClipRectangle.Width - _textX,
-										  e.ClipRectangle.Height),
+										  ClientRectangle.Left + _textX,
+										  ClientRectangle.Top + _textY,
+										  ClientRectangle.Width - _textX,
+										  ClientRectangle.Height),
 										  ForeColor, TextFormatFlags.Default)
 				Case ContentAlignment.TopCenter
 					TextRenderer.DrawText(e.Graphics, Text, Font, New Rectangle(
-										  e.ClipRectangle.Left + _textX,
-										  e.ClipRectangle.Top + _textY,
-										  e.ClipRectangle.Width - _textX,
-										  e.ClipRectangle.Height),
+										  ClientRectangle.Left + _textX,
+										  ClientRectangle.Top + _textY,
+										  ClientRectangle.Width - _textX,
+										  ClientRectangle.Height),
 										  ForeColor, TextFormatFlags.HorizontalCenter)
 				Case ContentAlignment.MiddleCenter
 					TextRenderer.DrawText(e.Graphics, Text, Font, New Rectangle(
-										  e.ClipRectangle.Left + _textX,
-										  e.ClipRectangle.Top + _textY,
-										  e.ClipRectangle.Width - _textX,
-										  e.ClipRectangle.Height),
+										  ClientRectangle.Left + _textX,
+										  ClientRectangle.Top + _textY,
+										  ClientRectangle.Width - _textX,
+										  ClientRectangle.Height),
 										  ForeColor, TextFormatFlags.HorizontalCenter Or
 										  TextFormatFlags.VerticalCenter)
 			End Select

@@ -36,9 +36,9 @@ Namespace Design
 
             Dim pen As Pen = New Pen(System.Drawing.SystemColors.ControlDark, 1)
             pen.DashStyle = System.Drawing.Drawing2D.DashStyle.Dash
-            ' DrawRectangle draws Width + 1 pixels. For a 100-pixel-wide clip, width 99 keeps the
+            ' DrawRectangle draws Width + 1 pixels. For a 100-pixel-wide control, width 99 keeps the
             ' right and bottom edges inside the rectangle.
-            pe.Graphics.DrawRectangle(pen, pe.ClipRectangle.X, pe.ClipRectangle.Y, pe.ClipRectangle.Width - 1, pe.ClipRectangle.Height - 1)
+            pe.Graphics.DrawRectangle(pen, 0, 0, Control.ClientSize.Width - 1, Control.ClientSize.Height - 1)
             pen.Dispose()
         End Sub
 

@@ -43,13 +43,13 @@ Public Class ToolStripStatusSwatchLabel
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
-        ' For a 40x20 clip, w = 39 and h = 18. The fill covers x 1 to 38 and y 1 to 17, inside the
+        ' For a 40x20 label, w = 39 and h = 18. The fill covers x 1 to 38 and y 1 to 17, inside the
         ' border lines.
-        Dim w As Integer = e.ClipRectangle.Width - 1
-        Dim h As Integer = e.ClipRectangle.Height - 2
+        Dim w As Integer = Me.Width - 1
+        Dim h As Integer = Me.Height - 2
 
 
-        e.Graphics.FillRectangle(_backBrush, e.ClipRectangle.Left + 1, e.ClipRectangle.Top + 1, w - 1, h - 1)
+        e.Graphics.FillRectangle(_backBrush, 1, 1, w - 1, h - 1)
         ' Dark top and left edges with light right and bottom edges give the sunken look.
         e.Graphics.DrawLine(Pens.Black, 0, 0, 0, h)   'Den vänsta sidan
         e.Graphics.DrawLine(Pens.Black, 0, 0, w, 0)
