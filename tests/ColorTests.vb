@@ -119,6 +119,12 @@ Public Class ColorTests
                 strip.DrawToBitmap(shot, New Rectangle(Point.Empty, shot.Size))
                 Assert.Equal(Color.Red.ToArgb(), shot.GetPixel(label.Bounds.Left + 10, label.Bounds.Top + 8).ToArgb())
             End Using
+            ' Repainting the right half only still puts the light edge at the right.
+            Using shot As New Bitmap(40, 20), g As Graphics = Graphics.FromImage(shot)
+                g.SetClip(New Rectangle(20, 0, 20, 20))
+                GetType(ToolStripItem).GetMethod("OnPaint", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(label, {New PaintEventArgs(g, New Rectangle(20, 0, 20, 20))})
+                Assert.Equal(Color.White.ToArgb(), shot.GetPixel(39, 5).ToArgb())
+            End Using
         End Using
     End Sub
 End Class

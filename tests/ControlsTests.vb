@@ -30,6 +30,9 @@ Public Class ControlsTests
             Dim zero As New ComboBoxEx.ComboBoxExItem With {.Text = "Zero"}
             combo.Items.Insert(0, zero)
             Assert.Same(zero, DirectCast(combo, System.Windows.Forms.ComboBox).Items(0))
+            Dim replacement As New ComboBoxEx.ComboBoxExItem With {.Text = "New"}
+            combo.Items(0) = replacement
+            Assert.Same(replacement, DirectCast(combo, System.Windows.Forms.ComboBox).Items(0))
 
             Dim clicked As Boolean
             AddHandler panel.Button1Clicked, Sub(s, e) clicked = True
@@ -47,6 +50,9 @@ Public Class ControlsTests
                 html.DrawToBitmap(shot, New Rectangle(Point.Empty, shot.Size))
                 Assert.DoesNotContain(Pixels(shot), Function(c) c.R > 200 AndAlso c.G < 80)
             End Using
+            ' A reset font falls back to the label's starting font.
+            html.Font = Nothing
+            Assert.Equal("Tahoma", html.Font.Name)
         End Using
     End Sub
 
@@ -65,6 +71,12 @@ Public Class ControlsTests
                 magnifier.DrawToBitmap(shot, New Rectangle(0, 0, 160, 160))
                 Assert.Equal(Color.Black.ToArgb(), shot.GetPixel(80, 80).ToArgb())
             End Using
+            ' Below a zoom of 0.5 the grid still draws a line at every pixel.
+            magnifier.ShowGrid = True
+            magnifier.Zoom = 0.4F
+            Using shot As New Bitmap(160, 160)
+                magnifier.DrawToBitmap(shot, New Rectangle(0, 0, 160, 160))
+            End Using
         End Using
     End Sub
 
@@ -80,10 +92,14 @@ Public Class ControlsTests
             box.Options = TextBoxEx.InputOptions.NumberWithPlusMinus
             Press(box, "-"c, handled) : Assert.False(handled)
 
-            Dim accepted As Integer, clicked As String = Nothing
-            AddHandler box.TextDelayedAcceptanceChanged, Sub(s, e) accepted += 1
+            Dim accepted As Integer, acceptedBy As Object = Nothing, clicked As String = Nothing
+            AddHandler box.TextDelayedAcceptanceChanged, Sub(s, e)
+                                                             accepted += 1
+                                                             acceptedBy = s
+                                                         End Sub
             AddHandler box.ButtonClicked, Sub(s, e) clicked = e.Button.Key
             box.DelayedAcceptance = True
+            box.DelayedAcceptanceTimeout = 0
             box.DelayedAcceptanceTimeout = 20
             box.Text = "1" : box.Text = "12"
             Dim until As Date = Date.Now.AddSeconds(2)
@@ -91,6 +107,7 @@ Public Class ControlsTests
                 Application.DoEvents()
             End While
             Assert.Equal(1, accepted)
+            Assert.Same(box, acceptedBy)
             box.AddButton("clear", New Bitmap(16, 16))
             Raise(box.Controls.OfType(Of PictureBox)().Single(), "OnClick", EventArgs.Empty)
             Assert.Equal("clear", clicked)

@@ -181,6 +181,12 @@ Public Class JobsTests
             pages.SelectedPage = second
             Assert.Equal({False, True}, {first.Panel.Visible, second.Panel.Visible})
             Assert.Equal(Color.White, second.Panel.BackColor)
+            ' A removed page leaves the tree, and the page left can be chosen.
+            pages.Pages.Remove(1)
+            Dim pageTree As System.Windows.Forms.TreeView = pages.Controls.OfType(Of System.Windows.Forms.TreeView)().Single()
+            Assert.Equal(1, pageTree.Nodes.Count)
+            Raise(pageTree, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, pageTree.Nodes(0).Bounds.X + 2, pageTree.Nodes(0).Bounds.Y + 2, 0))
+            Assert.True(first.Panel.Visible)
 
             grid.Items.Add(New LabelGrid.Item("Parent", "Child"))
             grid.Items.Add(New LabelGrid.Item("Second"))
@@ -192,6 +198,13 @@ Public Class JobsTests
             list.Columns.AddRange({New ItemList.Column(120), New ItemList.Column(80)})
             list.CalculateBounds()
             Assert.Equal({0, 120}, list.Items(1).Text.Select(Function(t) t.Bounds.X))
+            Assert.Equal({120, 80}, list.Items(1).Text.Select(Function(t) t.Bounds.Width))
+            Dim xml As New Xml.Serialization.XmlSerializer(GetType(ItemList.Item))
+            Using text As New StringWriter()
+                xml.Serialize(text, list.Items(1))
+                Dim copy As ItemList.Item = DirectCast(xml.Deserialize(New StringReader(text.ToString())), ItemList.Item)
+                Assert.Equal({"two", "2"}, copy.Text.Select(Function(t) t.Text))
+            End Using
             Dim row As Rectangle = list.Items(1).Bounds
             Dim listClicked As Object = Nothing
             AddHandler list.ItemClick, Sub(s, e) listClicked = s
@@ -246,8 +259,7 @@ Public Class JobsTests
         Dim loaded As MostRecentlyUsed = MostRecentlyUsed.Load(loadedMenu, file)
         loaded.PopulateMenu()
         loaded.AddItem(New MostRecentlyUsed.Item("three", "/tmp/three.txt"))
-        Assert.Equal({"1. three", "2. two", "3. one"}.OrderBy(Function(t) t.Substring(3)), texts(loadedMenu).OrderBy(Function(t) t.Substring(3)))
-        Assert.Equal("1. three", texts(loadedMenu)(0))
+        Assert.Equal({"1. three", "2. one", "3. two"}, texts(loadedMenu))
         Dim chosen As MostRecentlyUsed.Item = Nothing
         AddHandler loaded.ItemClick, Sub(s, e) chosen = e.Item
         loadedMenu.DropDownItems(0).PerformClick()
@@ -285,6 +297,21 @@ Public Class JobsTests
         list.Items(0).Selected = True
         Common.ListView.SelectItems(list, Common.ListView.ItemSelections.Inverse)
         Assert.Equal({1, 2}, list.SelectedIndices.Cast(Of Integer)())
+        ' Without a selection, next and previous leave the list as it is.
+        list.SelectedItems.Clear()
+        Common.ListView.SelectNextItem(list)
+        Common.ListView.SelectPreviousItem(list)
+        Assert.Empty(list.SelectedIndices)
+        ' The first item of a group that is not first in the list stays first in its group.
+        Dim upper As New ListViewGroup("upper"), lower As New ListViewGroup("lower")
+        list.Groups.AddRange({upper, lower})
+        list.ShowGroups = True
+        list.Items(0).Group = upper
+        list.Items(1).Group = lower
+        list.Items(2).Group = lower
+        list.Items(1).Selected = True
+        Common.ListView.MoveItemUp(list, Nothing)
+        Assert.Same(list.Items(1), lower.Items(0))
         form.Dispose()
     End Sub
 
@@ -354,6 +381,27 @@ Public Class JobsTests
             Dim before As Integer = lastInk()
             Raise(crumbs, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, before - 2, 5, 0))
             Assert.Equal(before, lastInk())
+
+            ' Repainting the right half only leaves the text on the left out of it, and draws the
+            ' right half of a separator's line.
+            Dim label As New SimpleLabel With {.Text = "Hi", .Size = New Size(160, 40)}
+            Dim line As New Separator With {.SeparatorStyle = Separator.Styles.HeaderGradientHorizontal, .SeparatorCustomColor = Color.Red, .BackColor = Color.White, .Size = New Size(160, 40)}
+            form.Controls.AddRange({label, line})
+            Using shot As New Bitmap(160, 40), g As Graphics = Graphics.FromImage(shot)
+                g.SetClip(New Rectangle(80, 0, 80, 40))
+                Raise(label, "OnPaint", New PaintEventArgs(g, New Rectangle(80, 0, 80, 40)))
+                Assert.DoesNotContain(Pixels(shot), Function(c) c.A > 0 AndAlso c.GetBrightness() < 0.3)
+                Raise(line, "OnPaint", New PaintEventArgs(g, New Rectangle(80, 0, 80, 40)))
+                Assert.Contains(Pixels(shot, 0).Skip(100 * 40), Function(c) c.R > c.G + 50)
+            End Using
+
+            ' A raised 3D border is drawn in 3D shades, not as an outset in the 2D colour.
+            Dim framed As New PictureBoxEx With {.Size = New Size(40, 40), .Border2DColor = Color.Red, .BorderStyle = PictureBoxEx.BorderStyleFlags.Border3DRaised}
+            form.Controls.Add(framed)
+            Using shot As New Bitmap(40, 40)
+                framed.DrawToBitmap(shot, New Rectangle(0, 0, 40, 40))
+                Assert.DoesNotContain(Pixels(shot), Function(c) c.R > c.G + 50)
+            End Using
         End Using
     End Sub
 
