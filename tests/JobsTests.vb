@@ -392,7 +392,7 @@ Public Class JobsTests
                 Raise(label, "OnPaint", New PaintEventArgs(g, New Rectangle(80, 0, 80, 40)))
                 Assert.DoesNotContain(Pixels(shot), Function(c) c.A > 0 AndAlso c.GetBrightness() < 0.3)
                 Raise(line, "OnPaint", New PaintEventArgs(g, New Rectangle(80, 0, 80, 40)))
-                Assert.Contains(Pixels(shot, 0).Skip(100 * 40), Function(c) c.R > c.G + 50)
+                Assert.Contains(Pixels(shot).Skip(100 * 40), Function(c) c.R > c.G + 50)
             End Using
 
             ' A raised 3D border is drawn in 3D shades, not as an outset in the 2D colour.
