@@ -28,9 +28,9 @@ Partial Public NotInheritable Class Directory
     ' Keep track of whether or not we are searching a network path.
     Dim isPathNetwork As Boolean = path.StartsWith("\\")
 
-    ' We assume we have a root, relative or absolute path.
+    ' We assume we have a root, relative or absolute path; a local one is made absolute for the extended-length prefix.
     Dim relativeOrAbsoluteRoot As String = path
-    If Not isPathNetwork Then relativeOrAbsoluteRoot = relativeOrAbsoluteRoot
+    If Not isPathNetwork Then relativeOrAbsoluteRoot = Global.System.IO.Path.GetFullPath(relativeOrAbsoluteRoot)
 
     ' Stack used for search paths.
     Dim stack = New Stack(Of String)()
