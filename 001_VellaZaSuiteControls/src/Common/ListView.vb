@@ -463,14 +463,16 @@ Partial Public Class ListView
             iH = listView.GetItemRect(0).Height
         End If
 
-        ' Converts rows to pixels. For example, position 5 with 17-pixel rows gives 85.
-        Dim iPosition As Integer = position * iH
+        ' Message 4116 scrolls relatively, so the distance is taken from the current position.
+        ' A vertical distance in rows is converted to pixels. For example, from row 2 to row 5
+        ' with 17-pixel rows gives 51. A horizontal one is in the bar's own units.
+        Dim iPosition As Integer = (position - GetScrollBarPositionNew(listView, orientation)) * If(orientation = System.Windows.Forms.Orientation.Vertical, iH, 1)
 
-        ' Message 4116 is sent with wParam zero and the pixel amount in lParam.
+        ' The distance goes in wParam for a horizontal bar and in lParam for a vertical one.
         VellaZa.Suite.Controls.Utility.Win32.User32.UnsafeNativeMethods.SendMessage(listView.Handle, _
                                                                                     CType(4116, UInt32),
-                                                                                    IntPtr.Zero,
-                                                                                    New IntPtr(iPosition))
+                                                                                    If(orientation = System.Windows.Forms.Orientation.Horizontal, New IntPtr(iPosition), IntPtr.Zero),
+                                                                                    If(orientation = System.Windows.Forms.Orientation.Horizontal, IntPtr.Zero, New IntPtr(iPosition)))
         ' Always 0, whatever the message returned.
         Return 0
     End Function
@@ -512,8 +514,9 @@ Partial Public Class ListView
                                                    bar As VellaZa.Suite.Controls.Common.ListView.ScrollBar,
                                                    ByRef scrollInfo As VellaZa.Suite.Controls.Utility.Win32.Structures.SCROLLINFO)
 
-        ' Applies scrollInfo to the bar first. The view is then scrolled separately by nTrackPos
-        ' rows.
+        ' Applies scrollInfo to the bar first. The view is then scrolled separately to the
+        ' nTrackPos row, from the position it had before.
+        Dim iCurrent As Integer = UnsafeNativeMethods.GetScrollPos(listView.Handle, bar)
         UnsafeNativeMethods.SetScrollInfo(listView.Handle, bar, scrollInfo, True)
 
         Dim iH As Integer = 16
@@ -522,15 +525,16 @@ Partial Public Class ListView
             iH = listView.GetItemRect(0).Height
         End If
 
-        ' nTrackPos is taken as a row count. For example, 3 rows at 16 pixels gives 48.
-        Dim iPosition As Integer = scrollInfo.nTrackPos * iH
+        ' nTrackPos is the target: a row on the vertical bar, the bar's own units on the horizontal
+        ' one. For example, from row 1 to row 4 at 16 pixels gives 48.
+        Dim iPosition As Integer = (scrollInfo.nTrackPos - iCurrent) * If(bar = ScrollBar.Vertical, iH, 1)
 
         Console.WriteLine("nTrackPos: " + scrollInfo.nTrackPos.ToString + ", Pos: " + iPosition.ToString)
 
         UnsafeNativeMethods.SendMessage(listView.Handle, _
                                         CType(4116, UInt32), _
-                                        IntPtr.Zero, _
-                                        New IntPtr(iPosition))
+                                        If(bar = ScrollBar.Horizontal, New IntPtr(iPosition), IntPtr.Zero), _
+                                        If(bar = ScrollBar.Horizontal, IntPtr.Zero, New IntPtr(iPosition)))
     End Sub
 
 #End Region

@@ -76,8 +76,8 @@ Public Module ListViewExtensions
     ''' <returns>Returns the scroll position of the scroll bar.</returns>
     ''' <remarks></remarks>
     Public Function SetScrollBarPosition(ByVal listView As System.Windows.Forms.ListView, ByVal orientation As System.Windows.Forms.Orientation, ByVal position As Integer) As Integer
-        ' Position counts rows, not pixels. It is multiplied by the first item's height, or by 16
-        ' when the list is empty. The return value is always 0.
+        ' A vertical position counts rows, not pixels. It is multiplied by the first item's height,
+        ' or by 16 when the list is empty. The return value is always 0.
         Return VellaZa.Suite.Controls.Common.ListView.SetScrollBarPositionNew(listView, orientation, position)
     End Function
 
