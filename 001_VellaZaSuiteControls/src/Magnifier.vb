@@ -289,10 +289,10 @@ Public Class Magnifier
 	Private Function Uninitialize() As Boolean
 		If _isInitialized Then
 			If _isLayered Then
-				' Only the WS_EX_LAYERED bit is cleared from the host form; the other extended
-				' style bits are kept.
-				_isLayered = User32.UnsafeNativeMethods.SetWindowLong(Me._form.Handle, SetWindowLongOffsets.GWL_EXSTYLE, _
-				User32.UnsafeNativeMethods.GetWindowLong(Me._form.Handle, SetWindowLongOffsets.GWL_EXSTYLE) And Not WindowExStyle.WS_EX_LAYERED)
+				' Only the WS_EX_LAYERED bit that SetupMagnifier set is cleared from the excluded
+				' form; the other extended style bits are kept.
+				_isLayered = User32.UnsafeNativeMethods.SetWindowLong(_excludeForms.Item(0), SetWindowLongOffsets.GWL_EXSTYLE, _
+				User32.UnsafeNativeMethods.GetWindowLong(_excludeForms.Item(0), SetWindowLongOffsets.GWL_EXSTYLE) And Not WindowExStyle.WS_EX_LAYERED)
 				_isLayered = False
 			End If
 
@@ -334,6 +334,7 @@ Public Class Magnifier
 			User32.UnsafeNativeMethods.GetWindowLong(_excludeForms.Item(0), SetWindowLongOffsets.GWL_EXSTYLE) Or WindowExStyle.WS_EX_LAYERED)
 
 			User32.UnsafeNativeMethods.SetLayeredWindowAttributes(_excludeForms.Item(0), 0, 90, LayeredWindowAttributes.LWA_ALPHA)
+			_isLayered = True
 			Utility.Win32.Magnification.UnsafeNativeMethods.MagSetWindowFilterList(_magnificationHwnd, Utility.Win32.Magnification.MagFilterModes.MW_FILTERMODE_EXCLUDE, _
 			_excludeForms.Count, _excludeForms.Item(0))
 		End If
